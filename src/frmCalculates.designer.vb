@@ -1,0 +1,51 @@
+Partial Public Class frmCalculates
+    Inherits UC.DI_UCRTLControl.RTLForm
+
+    Friend WithEvents lv3_1_Selected As UC.DI_UCRTLControl.RTLListView
+    Friend WithEvents lbl3_1_AvailableCount As UC.DI_UCLabelPanelControl.DI5_LabelPanel
+    Friend WithEvents lbl3_1_SelectedCount As UC.DI_UCLabelPanelControl.DI5_LabelPanel
+    Friend WithEvents btn3_1_SelectHighlighted As System.Windows.Forms.PictureBox
+    Friend WithEvents btn3_1_SelectAll As System.Windows.Forms.PictureBox
+    Friend WithEvents btn3_1_RemoveAll As System.Windows.Forms.PictureBox
+    Friend WithEvents btn3_1_RemoveHighlighted As System.Windows.Forms.PictureBox
+    Friend WithEvents dg3_2_Weight As System.Windows.Forms.DataGrid
+    Friend WithEvents lblWizardType As System.Windows.Forms.Label
+    Friend WithEvents lbl3_3_Indicator As System.Windows.Forms.Label
+    Friend WithEvents lbl3_3_Unit As System.Windows.Forms.Label
+    Friend WithEvents lbl3_3_Subgroup As System.Windows.Forms.Label
+    Friend WithEvents lbl3_3_Decimals As System.Windows.Forms.Label
+    Friend WithEvents cbo3_3_Indicator As System.Windows.Forms.ComboBox
+    Friend WithEvents cbo3_3_Subgroup As System.Windows.Forms.ComboBox
+    Friend WithEvents txt3_3_Unit As System.Windows.Forms.TextBox
+    Friend WithEvents lbl3_3_Min As System.Windows.Forms.Label
+    Friend WithEvents lbl3_3_Max As System.Windows.Forms.Label
+    Friend WithEvents nud3_3_Decimals As System.Windows.Forms.NumericUpDown
+    Friend WithEvents nud3_3_Min As System.Windows.Forms.NumericUpDown
+    Friend WithEvents nud3_3_Max As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Splitter2 As UC.DI_UCRTLControl.RTLSplitter
+    Friend WithEvents pnl3_1_SubgrpSelTop As UC.DI_UCRTLControl.RTLPanel
+    Friend WithEvents pnl3_1_SubgrpAvlTop As UC.DI_UCRTLControl.RTLPanel
+    Friend WithEvents pnl1_1 As UC.DI_UCRTLControl.RTLPanel
+    Friend WithEvents pnl1_1_Selected As UC.DI_UCRTLControl.RTLPanel
+    Friend WithEvents pnl1_1_SubgrpSelTop As UC.DI_UCRTLControl.RTLPanel
+    Friend WithEvents pnl1_1_Available As UC.DI_UCRTLControl.RTLPanel
+    Friend WithEvents pnl1_1_SubgrpAvlTop As UC.DI_UCRTLControl.RTLPanel
+    Friend WithEvents lv1_1_Selected As UC.DI_UCRTLControl.RTLListView
+    Friend WithEvents lbl1_1_SelectedCount As UC.DI_UCLabelPanelControl.DI5_LabelPanel
+    Friend WithEvents btn1_1_RemoveHighlighted As System.Windows.Forms.PictureBox
+    Friend WithEvents btn1_1_RemoveAll As System.Windows.Forms.PictureBox
+    Friend WithEvents lv1_1_Available As UC.DI_UCRTLControl.RTLListView
+    Friend WithEvents lbl1_1_AvailableCount As UC.DI_UCLabelPanelControl.DI5_LabelPanel
+    Friend WithEvents btn1_1_SelectHighlighted As System.Windows.Forms.PictureBox
+    Friend WithEvents btn1_1_SelectAll As System.Windows.Forms.PictureBox
+    Friend WithEvents pnl1_2 As UC.DI_UCRTLControl.RTLPanel
+    Friend WithEvents pnl1_2_Selected As UC.DI_UCRTLControl.RTLPanel
+    Friend WithEvents pnl1_2_SubgrpSelTop As UC.DI_UCRTLControl.RTLPanel
+    Friend WithEvents btn1_2_RemoveHighlighted As System.Windows.Forms.PictureBox
+    Friend WithEvents btn1_2_RemoveAll As System.Windows.Forms.PictureBox
+    Friend WithEvents Splitter3 As UC.DI_UCRTLControl.RTLSplitter
+    Friend WithEvents pnl1_2_Available As UC.DI_UCRTLControl.RTLPanel
+    Friend WithEvents pnl1_2_SubgrpAvlTop As UC.DI_UCRTLControl.RTLPanel
+    Friend WithEvents btn1_2_SelectHighlighted As System.Windows.Forms.PictureBox
+    Friend WithEvents btn1_2_SelectAll As System.Windows.Forms.PictureBox
+End Class

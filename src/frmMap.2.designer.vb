@@ -1,0 +1,50 @@
+Partial Public Class frmMap
+    Inherits UC.DI_UCRTLControl.RTLForm
+
+    Friend WithEvents rdBtnPieAutoSize As System.Windows.Forms.RadioButton
+    Friend WithEvents rdBtnPieCustomSize As System.Windows.Forms.RadioButton
+    Friend WithEvents rtlListStep1TimeSeries As UC.DI_UCRTLControl.RTLListView
+    Friend WithEvents lblStep1ChartGroupBy As System.Windows.Forms.Label
+    Friend WithEvents cmbStep1ChartGroupBy As System.Windows.Forms.ComboBox
+    Friend WithEvents TimePeriod As System.Windows.Forms.ColumnHeader
+    Friend WithEvents lblStep1ChartSubgroups As System.Windows.Forms.Label
+    Friend WithEvents cmbStep1ChartSubgroups As System.Windows.Forms.ComboBox
+    Friend WithEvents PnlStep1ChartGroupBy As UC.DI_UCRTLControl.RTLPanel
+    Friend WithEvents rdbStep1ChartTimeSeries As System.Windows.Forms.RadioButton
+    Friend WithEvents rdbStep1ChartMRD As System.Windows.Forms.RadioButton
+    Friend WithEvents pnlStep1ChartTimeSeries As UC.DI_UCRTLControl.RTLPanel
+    Friend WithEvents chkStep1ChartShowAxis As System.Windows.Forms.CheckBox
+    Friend WithEvents lblStep1ChartColumnGap As System.Windows.Forms.Label
+    Friend WithEvents lblChartLineThickness As System.Windows.Forms.Label
+    Friend WithEvents lblStep1ChartDecimals As System.Windows.Forms.Label
+    Friend WithEvents pnlStep1ChartAxis As UC.DI_UCRTLControl.RTLPanel
+    Friend WithEvents lblChartAxisColor As System.Windows.Forms.Label
+    Friend WithEvents lblChartCustomSize As System.Windows.Forms.Label
+    Friend WithEvents lblStep1ChartShowAxis As System.Windows.Forms.Label
+    Friend WithEvents cmbChartRoundDecimals As System.Windows.Forms.NumericUpDown
+    Friend WithEvents cmbStep1ChartColumnGap As System.Windows.Forms.NumericUpDown
+    Friend WithEvents cmbStep1PieSize As System.Windows.Forms.NumericUpDown
+    Friend WithEvents cmbChartLineThickness As System.Windows.Forms.NumericUpDown
+    Friend WithEvents picBoxStep1Chart As System.Windows.Forms.PictureBox
+    Friend WithEvents xptbsWizard As SteepValley.Windows.Forms.ThemedControls.XPTaskBoxSpecial
+    Friend WithEvents xptbsFormat As SteepValley.Windows.Forms.ThemedControls.XPTaskBoxSpecial
+    Friend WithEvents btnFormatImport As UC.DI_UCXPControl.DI5_HoverGradientButton
+    Friend WithEvents btnFormatSaveAs As UC.DI_UCXPControl.DI5_HoverGradientButton
+    Friend WithEvents btnFormatEdit As UC.DI_UCXPControl.DI5_HoverGradientButton
+    Friend WithEvents btnFormatNew As UC.DI_UCXPControl.DI5_HoverGradientButton
+    Friend WithEvents Splitter2 As UC.DI_UCRTLControl.RTLSplitter
+    Friend WithEvents xptbsIndicators As SteepValley.Windows.Forms.ThemedControls.XPTaskBoxSpecial
+    Friend WithEvents Splitter4 As UC.DI_UCRTLControl.RTLSplitter
+    Friend WithEvents xptbsPrint As SteepValley.Windows.Forms.ThemedControls.XPTaskBoxSpecial
+    Friend WithEvents lnlSave As System.Windows.Forms.LinkLabel
+    Friend WithEvents lnlPrint As System.Windows.Forms.LinkLabel
+    Friend WithEvents lnlMoveToSidebar As System.Windows.Forms.LinkLabel
+    Friend WithEvents pnlStep2SubTitle As UC.DI_UCRTLControl.RTLPanel
+    Friend WithEvents pnlStep2Disclaimer As UC.DI_UCRTLControl.RTLPanel
+    Friend WithEvents pnlStep2Title As UC.DI_UCRTLControl.RTLPanel
+    Friend WithEvents pnlBottomPopup As UC.DI_UCRTLControl.RTLPanel
+    Friend WithEvents btnPopupCancel As System.Windows.Forms.Button
+    Friend WithEvents btnPopupApply As System.Windows.Forms.Button
+    Friend WithEvents btnPopupOK As System.Windows.Forms.Button
+    Friend WithEvents pnlStep2FormatInner As UC.DI_UCRTLControl.RTLPanel
+End Class

@@ -1,0 +1,57 @@
+Partial Public Class frmMap
+    Inherits GaltaRio.UC.DI_UCRTLControl.RTLForm
+
+    Friend WithEvents pnlStep3ThemeLegend As GaltaRio.UC.DI_UCRTLControl.RTLPanel
+    Friend WithEvents ToolBarButton1 As System.Windows.Forms.ToolBarButton
+    Friend WithEvents ToolBarButton2 As System.Windows.Forms.ToolBarButton
+    Friend WithEvents ToolBarButton3 As System.Windows.Forms.ToolBarButton
+    Friend WithEvents ToolBarButton4 As System.Windows.Forms.ToolBarButton
+    Friend WithEvents ToolBarButton8 As System.Windows.Forms.ToolBarButton
+    Friend WithEvents ToolBarButton9 As System.Windows.Forms.ToolBarButton
+    Friend WithEvents tbThemes As System.Windows.Forms.ToolBar
+    Friend WithEvents tbAddTheme As System.Windows.Forms.ToolBarButton
+    Friend WithEvents tbEditTheme As System.Windows.Forms.ToolBarButton
+    Friend WithEvents tbDeleteTheme As System.Windows.Forms.ToolBarButton
+    Friend WithEvents pnlInsets As GaltaRio.UC.DI_UCRTLControl.RTLPanel
+    Friend WithEvents tbInsets As System.Windows.Forms.ToolBar
+    Friend WithEvents tbtnAddInset As System.Windows.Forms.ToolBarButton
+    Friend WithEvents tbtnEditInset As System.Windows.Forms.ToolBarButton
+    Friend WithEvents tbtnDelInset As System.Windows.Forms.ToolBarButton
+    Friend WithEvents tbLayers2 As System.Windows.Forms.ToolBar
+    Friend WithEvents tbbAddBaseLayer As System.Windows.Forms.ToolBarButton
+    Friend WithEvents tbbAddLayer As System.Windows.Forms.ToolBarButton
+    Friend WithEvents tbbAddBuffer As System.Windows.Forms.ToolBarButton
+    Friend WithEvents tbbSeperator2 As System.Windows.Forms.ToolBarButton
+    Friend WithEvents RtlSplitter4 As GaltaRio.UC.DI_UCRTLControl.RTLSplitter
+    Friend WithEvents RtlSplitter3 As GaltaRio.UC.DI_UCRTLControl.RTLSplitter
+    Friend WithEvents RtlSplitter1 As GaltaRio.UC.DI_UCRTLControl.RTLSplitter
+    Friend WithEvents RtlSplitter6 As GaltaRio.UC.DI_UCRTLControl.RTLSplitter
+    Friend WithEvents RtlSplitter5 As GaltaRio.UC.DI_UCRTLControl.RTLSplitter
+    Friend WithEvents pnlBottomClose As GaltaRio.UC.DI_UCRTLControl.RTLPanel
+    Friend WithEvents btnClose As System.Windows.Forms.Button
+    Friend WithEvents tvLayers As GaltaRio.UC.DI_UCRTLControl.RTLTreeView
+    Friend WithEvents tbbAddCFL As System.Windows.Forms.ToolBarButton
+    Friend WithEvents pnlToolBarBottom As GaltaRio.UC.DI_UCRTLControl.RTLPanel
+    Friend WithEvents picShowLeftPanel As System.Windows.Forms.PictureBox
+    Friend WithEvents lstExcludeChartAreas As GaltaRio.UC.DI_UCRTLControl.RTLListView
+    Friend WithEvents ColumnHeaderChartAreas As System.Windows.Forms.ColumnHeader
+    Friend WithEvents chkStep1ChartAreas As System.Windows.Forms.CheckBox
+    Friend WithEvents DiPresentationPageSetupControl1 As GaltaRio.UC.DI_UCPresentationPageSetupControl.DIPresentationPageSetupControl
+    Friend WithEvents nudChartOpacity As System.Windows.Forms.NumericUpDown
+    Friend WithEvents lblPolyFillOpacity As System.Windows.Forms.Label
+    Friend WithEvents pnlStep1Opacity As GaltaRio.UC.DI_UCRTLControl.RTLPanel
+    Friend WithEvents pnlStep1DotOpacity As GaltaRio.UC.DI_UCRTLControl.RTLPanel
+    Friend WithEvents nudDotDensityOpacity As System.Windows.Forms.NumericUpDown
+    Friend WithEvents lblDotOpacity As System.Windows.Forms.Label
+    Friend WithEvents nudPieAutoSizeFactor As System.Windows.Forms.NumericUpDown
+    Friend WithEvents lblStep1PieAutoSize As System.Windows.Forms.Label
+    Friend WithEvents lnlSaveAs As System.Windows.Forms.LinkLabel
+    Friend WithEvents dgDotCustomSymbol As System.Windows.Forms.DataGridView
+    Friend WithEvents ToolBarFormatControl1 As GaltaRio.UC.DI_UCToolbarFormatControl.ToolBarFormatControl
+    Friend WithEvents tbFormatControl As UC.DI_UCRTLControl.RTLTabControl
+    Friend WithEvents tbFormat As UC.DI_UCRTLControl.RTLTabPage
+    Friend WithEvents MapOverviewControl1 As GaltaRio.UC.DI_UCMapOverviewControl.MapOverviewControl
+    Friend WithEvents pnlStep2LegendOptions As GaltaRio.UC.DI_UCRTLControl.RTLPanel
+    Friend WithEvents pnlStep3SaveAs As GaltaRio.UC.DI_UCRTLControl.RTLPanel
+    Friend WithEvents chkShowLegendRange As System.Windows.Forms.CheckBox
+End Class

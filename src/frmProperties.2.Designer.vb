@@ -1,0 +1,4 @@
+Partial Class frmProperties
+    Inherits UC.DI_UCRTLControl.RTLForm
+
+End Class
