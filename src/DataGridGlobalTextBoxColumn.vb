@@ -183,3 +183,20 @@ Public Class DataGridGlobalTextBoxColumn
 
     End Sub
 End Class
+
+''' <summary>
+''' Per-cell settings a CheckCellGlobal handler fills in; the options other than EnableValue start off.
+''' </summary>
+Public Class DataGridEnableEventArgs
+    Inherits EventArgs
+    Public Row, Column As Integer
+    Public EnableValue, ClrGlobal, ApplyBGClr, ApplyForeClr, ApplyFont, ShowFootnote, AlignRight As Boolean
+    Public BackClr, ForeClr As String
+    Public TextFont As Font
+
+    Public Sub New(ByVal row As Integer, ByVal column As Integer, ByVal enableValue As Boolean)
+        Me.Row = row
+        Me.Column = column
+        Me.EnableValue = enableValue
+    End Sub
+End Class

@@ -1106,7 +1106,7 @@ Public Module [Global]
         ' Only the first frmData child is updated. It is skipped unless frmData is the active
         ' control or the change affects the graph and map views.
         For loopVar As Integer = 0 To Global.GaltaRio.DI_UserInterface.goFrmMain.MdiChildren.Length - 1
-            If goFrmMain.MdiChildren(loopVar).Name.ToLower = frmData.Name.ToLower Then
+            If goFrmMain.MdiChildren(loopVar).Name.ToLower = "frmdata" Then
                 If goFrmMain.ActiveControl.Name.ToLower = "frmdata" OrElse goUserPreference.UserPreferenceChanged = GaltaRio.Lib.DI_LibBAL.UI.UserPreference.UserPreference.AffectedDataview.GraphMapview Then
                     DirectCast(goFrmMain.MdiChildren(loopVar), frmData).UpdateDataContent()
                     Return
@@ -1121,8 +1121,8 @@ Public Module [Global]
     ' will be called when any layout changes are made in the grid in the grid page
     Private Sub DataLayoutAffected() Handles goUserPreference.DataLayoutChangedEvent
         For loopVar As Integer = 0 To Global.GaltaRio.DI_UserInterface.goFrmMain.MdiChildren.Length - 1
-            If goFrmMain.MdiChildren(loopVar).Name.ToLower = frmData.Name.ToLower Then
-                If goFrmMain.ActiveControl.Name.ToLower = frmData.Name.ToLower OrElse goUserPreference.UserPreferenceChanged = GaltaRio.Lib.DI_LibBAL.UI.UserPreference.UserPreference.AffectedDataview.GraphMapview Then
+            If goFrmMain.MdiChildren(loopVar).Name.ToLower = "frmdata" Then
+                If goFrmMain.ActiveControl.Name.ToLower = "frmdata" OrElse goUserPreference.UserPreferenceChanged = GaltaRio.Lib.DI_LibBAL.UI.UserPreference.UserPreference.AffectedDataview.GraphMapview Then
                     DirectCast(goFrmMain.MdiChildren(loopVar), frmData).UpdateLayout()
                     Return
                 End If
@@ -1132,8 +1132,8 @@ Public Module [Global]
 
     Private Sub goUserPreference_PreviewChangedEvent1(ByVal presentationType As GaltaRio.Lib.DI_LibBAL.UI.Presentations.Presentation.PresentationType) Handles goUserPreference.PreviewChangedEvent
         For loopVar As Integer = 0 To Global.GaltaRio.DI_UserInterface.goFrmMain.MdiChildren.Length - 1
-            If goFrmMain.MdiChildren(loopVar).Name.ToLower = frmData.Name.ToLower Then
-                If goFrmMain.ActiveControl.Name.ToLower = frmData.Name.ToLower OrElse goUserPreference.UserPreferenceChanged = GaltaRio.Lib.DI_LibBAL.UI.UserPreference.UserPreference.AffectedDataview.GraphMapview Then
+            If goFrmMain.MdiChildren(loopVar).Name.ToLower = "frmdata" Then
+                If goFrmMain.ActiveControl.Name.ToLower = "frmdata" OrElse goUserPreference.UserPreferenceChanged = GaltaRio.Lib.DI_LibBAL.UI.UserPreference.UserPreference.AffectedDataview.GraphMapview Then
                     DirectCast(goFrmMain.MdiChildren(loopVar), frmData).UpdatePreviews(presentationType)
                     Return
                 End If
@@ -1149,7 +1149,7 @@ Public Module [Global]
     ''' </summary>
     Private Sub goDIDataView_PagingProgress(ByVal PageExecuted As Integer, ByVal TotalPages As Integer) Handles goDIDataView.PagingProgress
         For loopVar As Integer = 0 To Global.GaltaRio.DI_UserInterface.goFrmMain.MdiChildren.Length - 1
-            If goFrmMain.MdiChildren(loopVar).Name.ToLower = frmData.Name.ToLower Then
+            If goFrmMain.MdiChildren(loopVar).Name.ToLower = "frmdata" Then
                 DirectCast(goFrmMain.MdiChildren(loopVar), frmData).DIDataView_PagingProgress(PageExecuted, TotalPages)
                 Return
             End If
@@ -1163,7 +1163,7 @@ Public Module [Global]
     ''' </summary>
     Private Sub IndicatorAffected() Handles goUserPreference.IndicatorContentChangedEvent
         For loopVar As Integer = 0 To Global.GaltaRio.DI_UserInterface.goFrmMain.MdiChildren.Length - 1
-            If goFrmMain.MdiChildren(loopVar).Name.ToLower = frmIndicator.Name.ToLower Then
+            If goFrmMain.MdiChildren(loopVar).Name.ToLower = "frmindicator" Then
                 DirectCast(goFrmMain.MdiChildren(loopVar), frmIndicator).ActivateForm(True)
                 Return
             End If
@@ -1172,7 +1172,7 @@ Public Module [Global]
 
     Private Sub TimePeriodAffected() Handles goUserPreference.TimePeriodContentChangedEvent
         For loopVar As Integer = 0 To Global.GaltaRio.DI_UserInterface.goFrmMain.MdiChildren.Length - 1
-            If goFrmMain.MdiChildren(loopVar).Name.ToLower = frmTime.Name.ToLower Then
+            If goFrmMain.MdiChildren(loopVar).Name.ToLower = "frmtime" Then
                 DirectCast(goFrmMain.MdiChildren(loopVar), frmTime).ActivateForm(True)
                 Return
             End If
@@ -1181,7 +1181,7 @@ Public Module [Global]
 
     Private Sub AreaAffected() Handles goUserPreference.AreaContentChangedEvent
         For loopVar As Integer = 0 To Global.GaltaRio.DI_UserInterface.goFrmMain.MdiChildren.Length - 1
-            If goFrmMain.MdiChildren(loopVar).Name.ToLower = frmArea.Name.ToLower Then
+            If goFrmMain.MdiChildren(loopVar).Name.ToLower = "frmarea" Then
                 DirectCast(goFrmMain.MdiChildren(loopVar), frmArea).ActivateForm(True)
                 Return
             End If

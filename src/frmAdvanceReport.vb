@@ -191,7 +191,7 @@ Public Class frmAdvanceReport
 #End Region
 
 #Region "Form Level Events"
-    Private Sub frmReportWizard_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub frmReportWizard_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         'To close application
         If Not (IsNothing(goExcel)) AndAlso Not (IsNothing(goExcel.ExcelApp)) Then
             goExcel.CloseWorkbook()
@@ -806,6 +806,19 @@ Public Class frmAdvanceReport
         Next
         If Me.pnlPreview.Controls.Count > 0 Then Call ResetImageSize(True)
 
+    End Sub
+
+    Private Sub picThumbnail_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs)
+        ' The chosen size is used for the picture placed in the report sheet.
+        oImageInfo = New frmPresentationImageSize
+        oImageInfo.MapPresentation = (Presentation.GetPresentationType(sender.Tag) = Presentation.PresentationType.Map)
+        oImageInfo.PresentationImageSize = FormThumbnailSize
+        If oImageInfo.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+            FormThumbnailSize = oImageInfo.PresentationImageSize
+            MapThumbnailSize = oImageInfo.PresentationImageSize
+            If goUserPreference.General.ShowExcel Then CopyExcelObjects(sender.Tag) Else CopySpreadsheetGearObjects(sender.Tag)
+        End If
+        oImageInfo.Dispose()
     End Sub
 
     Private Function DrawBorderAroundThumbnail(ByVal thumnailImage As System.Drawing.Image) As Image

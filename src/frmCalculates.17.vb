@@ -8,8 +8,6 @@ Partial Public Class frmCalculates
 
     ' Need to store the NId from this form for calculation
 
-    Private Property Calculate() As GaltaRio.Lib.DI_LibBAL.UI.Calculates.Calculates
-
     Private Sub FillTransformUnitSummaryLog()
         Try
             Dim dt As DataTable

@@ -24,7 +24,6 @@ Imports Infragistics.Win.UltraWinGrid
 Imports Infragistics.Win
 
 Imports tempdao = GaltaRio.Lib.DI_LibDAL.DAL_ODBC_Engine
-Imports Interop.Microsoft.Office.Core
 
 Imports GaltaRio.Lib.DI_LibBAL.UI.Calculates
 #End Region
@@ -75,8 +74,6 @@ Partial Public Class frmCalculates
     'Used in Dimension weight tab to store Cols
     Private msClassification(6) As String
 
-    Private Calculate As New GaltaRio.Lib.DI_LibBAL.UI.Calculates.Calculates
-
     ''' <summary>
     ''' This culture is fixed to en-US whatever the user's own culture is.
     ''' </summary>
@@ -99,19 +96,6 @@ Partial Public Class frmCalculates
         CalculateCSV
         ImportCSV
         Results
-    End Enum
-
-    ''' <summary>
-    ''' Values run from 0 to 5 in the order declared, and 0 (Calculate_WithWeight) is what an
-    ''' unset field holds.
-    ''' </summary>
-    Enum WizardType As Integer
-        Calculate_WithWeight
-        Calculate_WithFormula
-        Calculate_CSV
-        Calculate_Subgroup
-        Calculate_Undefine
-        Import_CSV
     End Enum
 
 #End Region

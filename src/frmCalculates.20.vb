@@ -22,6 +22,18 @@ Partial Public Class frmCalculates
         SubTotal = 4
         TransformUnit = 5
         UserDefinedFormula = 6
+        ' Other names the code uses for the same calculations (by the panel each one drives).
+        CombineSubgroups = 1
+        MinusIndex = 2
+        HundredPercentMinus = 2
+        _100Minus = 2
+        DivideSubgroup = 2
+        NetIndex = 3
+        Subtotals = 4
+        CountOutput = 5
+        MultiFactor = 5
+        TransformData = 5
+        QuadCalculations = 6
     End Enum
 
     Private Structure LanguageStrings

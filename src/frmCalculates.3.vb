@@ -28,7 +28,7 @@ Partial Public Class frmCalculates
     ''' <summary>
     ''' Declared WithEvents so the form can handle events raised by the calculation object.
     ''' </summary>
-    Private WithEvents Calculate As GaltaRio.Lib.DI_LibBAL.UI.Calculates.Calculates
+    Private WithEvents Calculate As New GaltaRio.Lib.DI_LibBAL.UI.Calculates.Calculates
 
 #Region " Events "
 
@@ -49,7 +49,7 @@ Partial Public Class frmCalculates
     ''' Shows the option panel on top and hides the navigation bar so the wizard opens on the
     ''' choice of calculation type.
     ''' </summary>
-    Private Sub frmCalculates_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmCalculates_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim oToolTip As New System.Windows.Forms.ToolTip
         oToolTip.SetToolTip(btnOk, DILanguage.GetLanguageString("OK"))
         oToolTip.SetToolTip(btnCancel, DILanguage.GetLanguageString("CANCEL"))
@@ -73,7 +73,7 @@ Partial Public Class frmCalculates
     ''' <summary>
     ''' Drops the form's references and shuts Excel down when the wizard closes.
     ''' </summary>
-    Private Sub frmCalculates_Closing(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub frmCalculates_Closing(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
 
         miSelNId = Nothing
         miSelNId2 = Nothing

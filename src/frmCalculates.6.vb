@@ -20,6 +20,12 @@ Partial Public Class frmCalculates
     Inherits GaltaRio.UC.DI_UCRTLControl.RTLForm
 
 #Region " Spreadsheet functions "
+    ' Writes the data-entry sheet's indicator, unit, subgroup, classification and data rows into
+    ' the output database; written with the calculations' finish job (JOBS.md H-J12).
+    Private Sub InsertNewRecords(ByVal desFile As String, ByVal databaseFile As String, ByVal password As String)
+        Throw New NotImplementedException("frmCalculates.InsertNewRecords")
+    End Sub
+
     <Obsolete()> _
     Private Sub FillDESheetData()
         'Shared with frmDECalculationsWizard.FillDESheetData()

@@ -84,7 +84,7 @@ Partial Public Class frmData
                     ' The animator is also hidden on failure before the message appears, so it
                     ' does not stay on screen behind the message box.
                     goWaitControl.HideWaitAnimator()
-                    UC.DI_UCMessageBoxControl.MessageBoxControl.ShowMsg(GaltaRio.Lib.DI_LibBAL.UI.DIMessage.INVALID_START_FILE, GaltaRio.UC.DI_UCMessageBoxControl.Msg_IconType.DIExclamation, GaltaRio.UC.DI_UCMessageBoxControl.Msg_ButtonType.DIOk)
+                    UC.DI_UCMessageBoxControl.MessageBoxControl.ShowMsg(GaltaRio.UC.DI_UCMessageBoxControl.DIMessage.INVALID_START_FILE, GaltaRio.UC.DI_UCMessageBoxControl.Msg_IconType.DIExclamation, GaltaRio.UC.DI_UCMessageBoxControl.Msg_ButtonType.DIOk)
                 End Try
             End If
         End If
@@ -354,11 +354,11 @@ Partial Public Class frmData
                 If frmExportOptions.IsCanceled = False Then
                     Me.Cursor = Cursors.WaitCursor
                     Select Case frmExportOptions.GetExportOption
-                        Case frmExportOptions.ExportOptions.eExcel, frmExportOptions.ExportOptions.eCSV, _
-                        frmExportOptions.ExportOptions.eProprietaryCSV, frmExportOptions.ExportOptions.eProprietaryXML, _
-                        frmExportOptions.ExportOptions.eAreDTXML, frmExportOptions.ExportOptions.etDAP
+                        Case ExportData.DIExportType.XLS, ExportData.DIExportType.CSV, _
+                        ExportData.DIExportType.PDF, ExportData.DIExportType.HTML, _
+                        ExportData.DIExportType.XML, ExportData.DIExportType.DES
                             ExportData.ExportDataValue(Me.GetDataViewForExport, frmExportOptions.GetExportOption)
-                        Case frmExportOptions.ExportOptions.eMSAccDB
+                        Case ExportData.DIExportType.MDB
                             With goFrmMain.SaveFileDialog1
                                 If IsDILiteSetup = True Then
                                     .InitialDirectory = gsFldrLiteAdaptation
@@ -391,7 +391,7 @@ Partial Public Class frmData
                                 ExportData.ExportDatabase(goDIConnection, goDIQueries, False, ofileName)
                                 Me.Cursor = Cursors.Default
                             End If
-                        Case frmExportOptions.ExportOptions.eSDMX
+                        Case ExportData.DIExportType.SDMX
                             ExportData.ExportDataValue(Me.GetDataViewForSDMXExport, ExportData.DIExportType.SDMX)
                     End Select
                     Me.Cursor = Cursors.Default

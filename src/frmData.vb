@@ -106,7 +106,7 @@ Partial Public Class frmData
 		InitializeComponent()
 		' Runs after InitializeComponent so that every designer-created control exists before the
 		' form is mirrored for a right-to-left language.
-		Mirrored = Utility.DILanguage.IsRTL
+		Mirrored = DILanguage.IsRTL
 
 		'Add any initialization after the InitializeComponent() call
 

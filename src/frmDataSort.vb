@@ -49,7 +49,7 @@ Public Class frmDataSort
         LoadImages()
         ApplyLanguageSettings()
 
-        lstSortAvl.Columns.Add(DILanguage.GetLanguageString("SORT"), 0.95 * lstSortAvl.Width, HorizontalAlignment.Left)
+        lstSortAvl.Columns.Add(DILanguage.GetLanguageString("SORT"), CInt(0.95 * lstSortAvl.Width), HorizontalAlignment.Left)
         lstSortAvl.Columns.Add("", 0, HorizontalAlignment.Left)
         lstSortAvl.Columns.Add("", 0, HorizontalAlignment.Left)
         lstSortAvl.SmallImageList = goFrmMain.imgLst_16x16
@@ -57,7 +57,7 @@ Public Class frmDataSort
         ' SubItems(1) holds the sort order.
         lstSortAvl.Columns.Item(0).Width = 500
 
-        lstSortSel.Columns.Add(DILanguage.GetLanguageString("SORT"), 0.95 * lstSortSel.Width, HorizontalAlignment.Left)
+        lstSortSel.Columns.Add(DILanguage.GetLanguageString("SORT"), CInt(0.95 * lstSortSel.Width), HorizontalAlignment.Left)
         lstSortSel.Columns.Add("", 0, HorizontalAlignment.Left)
         lstSortSel.Columns.Add("", 0, HorizontalAlignment.Left)
         lstSortSel.SmallImageList = goFrmMain.imgLst_16x16

@@ -316,7 +316,7 @@ Partial Public Class frmGallery
                                 Dim iGraphPresentaion As GaltaRio.Lib.DI_LibBAL.UI.Presentations.Graph.GraphPresentation = Graph.GraphPresentation.LoadFromSerializeText(serializeText)
                                 GaltaRio.Lib.DI_LibBAL.Utility.DILanguage.Open(System.IO.Path.Combine(gsFldrLng, iGraphPresentaion.TablePresentation.UserPreference.Language.InterfaceLanguage + ".xml"))
                             Case Presentation.PresentationType.Map
-                                Dim iMappresentation As GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map.Map = Map.Map.LoadFromSerializeText(serializeText)
+                                Dim iMappresentation As GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map.Map = GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map.Map.LoadFromSerializeText(serializeText)
                                 GaltaRio.Lib.DI_LibBAL.Utility.DILanguage.Open(System.IO.Path.Combine(gsFldrLng, iMappresentation.UserPreference.Language.InterfaceLanguage + ".xml"))
                             Case Presentation.PresentationType.Table
                                 Dim iTablePres As GaltaRio.Lib.DI_LibBAL.UI.Presentations.Table.TablePresentation = Table.TablePresentation.LoadFromSerializeText(serializeText)

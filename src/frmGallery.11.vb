@@ -211,7 +211,7 @@ Partial Public Class frmGallery
             If (selectedPresentaionsForPublish.Count > 0) Then
 
 
-                With frmMain.FolderBrowserDialog1
+                With goFrmMain.FolderBrowserDialog1
                     .ShowNewFolderButton = True
                     .Description = ""
                     Result = .ShowDialog()

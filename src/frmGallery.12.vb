@@ -197,7 +197,7 @@ Partial Public Class frmGallery
     ''' search is run again, rather than counted locally.
     ''' </summary>
     Private Sub frmTable_PresentationSave() Handles frmTable.PresentationSave, PresentationRefresh.PresentationSave, frmGraph.PresentationSave, frmMap.Presentation_Saved
-        TotalPresentations = GaltaRio.Lib.DI_LibBAL.Utility.BALGallerySearch.GetPresentaionCount(LastUsedGalleryId)
+        TotalPresentations = New GaltaRio.Lib.DI_LibBAL.UI.Presentations.Gallery.Search.Search.GallerySearch(Me.GalleryDatabashPath).GetPresentaionCount(LastUsedGalleryId)
         PerformSearch()
     End Sub
 
@@ -354,7 +354,7 @@ Partial Public Class frmGallery
             If bSearchOnGalleryChange Then
                 ' bGalleryChanged is True only while this search runs.
                 bGalleryChanged = True
-                TotalPresentations = GaltaRio.Lib.DI_LibBAL.Utility.BALGallerySearch.GetPresentaionCount(LastUsedGalleryId)
+                TotalPresentations = New GaltaRio.Lib.DI_LibBAL.UI.Presentations.Gallery.Search.Search.GallerySearch(Me.GalleryDatabashPath).GetPresentaionCount(LastUsedGalleryId)
                 PerformSearch()
                 bGalleryChanged = False
             End If

@@ -12,6 +12,12 @@ Partial Public Class frmGallery
         ClassicView = 0
         Tiles = 1
         Details = 2
+        ' Other names the code uses for the same views.
+        Classic = 0
+        Folders = 0
+        TileView = 1
+        DetailsView = 2
+        Table = 2
     End Enum
 
 #End Region

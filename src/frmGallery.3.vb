@@ -178,8 +178,8 @@ Partial Public Class frmGallery
             Dim BackgroundImageName As String = "digallery_background.jpg"
 
             If Directory.Exists(GallleryImageFolderPath) Then
-                If System.IO.File.Exists(Path.Combine(GallleryImageFolderPath, frmGallery.LOGO_IMAGE)) Then
-                    Me.picLogo.ImageLocation = Path.Combine(GallleryImageFolderPath, frmGallery.LOGO_IMAGE)
+                If System.IO.File.Exists(Path.Combine(GallleryImageFolderPath, LOGO_IMAGE)) Then
+                    Me.picLogo.ImageLocation = Path.Combine(GallleryImageFolderPath, LOGO_IMAGE)
                 End If
 
                 ' If the background file is missing, FromFile throws. The outer Catch then also

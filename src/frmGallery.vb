@@ -140,7 +140,7 @@ Partial Public Class frmGallery
     ''' </summary>
     Private SelectNodeAfterTreeFill As Boolean = True
     Private ResizeExcelPanel As Boolean = False
-    Private PreviousViewType As ViewType
+    Private PreviousViewType As GalleryPresentationView
     ''' <summary>
     ''' Field initializers like this one read the global folder path once, when the form is
     ''' constructed. The global must hold its final value before the form is created, and later

@@ -16,7 +16,7 @@ Public Class frmGalleryAreaRefresh
     Private _DbConnection As DIConnection = _DbConnection
     Private _DbQuery As DIQueries = _DbQuery
     Private _FileNameWithPath As String
-    Private _PresentationType As Global.ReplicateType = ReplicateType.Gallery
+    Private _PresentationType As [Global].ReplicateType = ReplicateType.Gallery
 
     Private Sub frmGalleryAreaRefresh_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
         ' These are shared static settings, so they are set again each time this form becomes
@@ -31,7 +31,7 @@ Public Class frmGalleryAreaRefresh
 
     Private Sub frmGalleryAreaReferesh_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ApplyLanguageSettings()
-        moUserPreference = Global.goUserPreference.Clone
+        moUserPreference = [Global].goUserPreference.Clone
 
         treeSelectionControl.TreeType = UC.DI_UCTreeControl.TreeType.Area
         treeSelectionControl.DITreeControl.EnableContextMenu = True
@@ -46,11 +46,11 @@ Public Class frmGalleryAreaRefresh
             treeSelectionControl.ShowAutoSelector = False
         End If
 
-        treeSelectionControl.GlobalColor = ColorTranslator.FromHtml(Global.goUserPreference.General.GlobalColor)
+        treeSelectionControl.GlobalColor = ColorTranslator.FromHtml([Global].goUserPreference.General.GlobalColor)
         ' The tree takes its display settings from the saved file rather than from the current
         ' global preferences.
         treeSelectionControl.LoadTreeSelectionControl(_DbConnection, _
-        _DbQuery, Global.gsLanguageFilePath, Global.gsFldrStock & "Temp", GetPresentationUserPrefrence)
+        _DbQuery, [Global].gsLanguageFilePath, [Global].gsFldrStock & "Temp", GetPresentationUserPrefrence)
         ' The dictionary is created on every load, so anything assigned through SelectedArea
         ' before showing is replaced. Cancel leaves it empty, which is how a caller can tell no
         ' areas were chosen.
@@ -131,7 +131,7 @@ Public Class frmGalleryAreaRefresh
         Catch ex As Exception
             ' Any failure to read or parse the file falls back to default preferences built from
             ' the language file.
-            Return New GaltaRio.Lib.DI_LibBAL.UI.UserPreference.UserPreference(Global.gsLanguageFilePath)
+            Return New GaltaRio.Lib.DI_LibBAL.UI.UserPreference.UserPreference([Global].gsLanguageFilePath)
         End Try
     End Function
 
@@ -161,8 +161,8 @@ Public Class frmGalleryAreaRefresh
         End Set
     End Property
 
-    Public WriteOnly Property PresentationType() As Global.ReplicateType
-        Set(ByVal value As Global.ReplicateType)
+    Public WriteOnly Property PresentationType() As [Global].ReplicateType
+        Set(ByVal value As [Global].ReplicateType)
             _PresentationType = value
         End Set
     End Property

@@ -425,7 +425,7 @@ Partial Public Class frmGraphWizard
         SupressSortByDataValueEvent = True
         If Me.GraphPresentation.TablePresentation.Fields.Sort.Count > 0 Then
             chkDataValue.Checked = False
-            If Not IsNothing(Me.GraphPresentation.TablePresentation.Fields.Sort("Data_Value").FieldID) Then
+            If Not IsNothing(Me.GraphPresentation.TablePresentation.Fields.Sort("Data_Value")) Then
 
                 If GraphPresentation.TablePresentation.Fields.Sort("Data_Value").SortType = TableGraph.OrderType.Ascending Then
                     ' Image 9 marks ascending and image 10 descending. picOrderType_Click uses

@@ -1,3 +1,4 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class frmGraphWizard
     Inherits GaltaRio.UC.DI_UCRTLControl.RTLForm
 

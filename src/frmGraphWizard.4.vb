@@ -35,7 +35,7 @@ Partial Public Class frmGraphWizard
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub frmGraphWizard_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmGraphWizard_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim FrameNewSize As Size
         Dim iScreeWidth, iScreeHeight As Integer
         Dim iWidth, iHeight As Integer
@@ -160,7 +160,7 @@ Partial Public Class frmGraphWizard
 
                     Try
                         'If the Last Presentation is Saved successfully 
-                        GraphPresentation = Graph.GraphPresentation.Load(Path.Combine(msFldrCache, SERIALIZE_GRAPH_CACHE), _DbConnection, _DbQuery)
+                        GraphPresentation = GaltaRio.Lib.DI_LibBAL.UI.Presentations.Graph.GraphPresentation.Load(Path.Combine(msFldrCache, SERIALIZE_GRAPH_CACHE), _DbConnection, _DbQuery)
 
                         'When Graph Saved and Graph wizard cache exists means There 
                         'is not Unsaved changes, so restore the Last saved presentation
@@ -201,7 +201,7 @@ Partial Public Class frmGraphWizard
                 If File.Exists(_ReportName) Then
 
 
-                    GraphPresentation = Graph.GraphPresentation.Load(_ReportName)
+                    GraphPresentation = GaltaRio.Lib.DI_LibBAL.UI.Presentations.Graph.GraphPresentation.Load(_ReportName)
                     If IsNothing(GraphPresentation) Then
                         goWaitControl.HideWaitAnimator()
                         MessageBoxControl.ShowMsg(DIMessage.LOAD_PRESENTATION_FAILED, Msg_IconType.INFO, Msg_ButtonType.OK, True)
@@ -213,7 +213,7 @@ Partial Public Class frmGraphWizard
                     ' The selection is cloned before UpdateNIdsFromGIds runs, so the comparison
                     ' below sees the saved selection against the one re-mapped to this database.
                     ' Moving the clone after the update would compare the selection with itself.
-                    Dim sSelectionOldTable As UserSelection.UserSelection = CType(GraphPresentation.TablePresentation.UserPreference.UserSelection.Clone, UserSelection.UserSelection)
+                    Dim sSelectionOldTable As GaltaRio.Lib.DI_LibDAL.UserSelection.UserSelection = CType(GraphPresentation.TablePresentation.UserPreference.UserSelection.Clone, GaltaRio.Lib.DI_LibDAL.UserSelection.UserSelection)
 
                     GraphPresentation.TablePresentation.UserPreference.UserSelection.UpdateNIdsFromGIds(_DbConnection, _DbQuery)
                     'Upadate the NIDs_ for all the GIds related records
@@ -400,7 +400,7 @@ Partial Public Class frmGraphWizard
     ''' <remarks>
     ''' Avoid form closing on cancel buton pressed on save dialogue box
     ''' </remarks>
-    Private Sub frmGraphWizard_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub frmGraphWizard_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Dim oCultureInfo As CultureInfo
         ' When the save prompt returned Cancel the close is being abandoned, so Excel, the cache
         ' files and the template must all be left untouched.
@@ -537,7 +537,7 @@ Partial Public Class frmGraphWizard
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub frmGraphWizard_Closing(ByVal sender As Object, ByVal e As CancelEventArgs)
+    Private Sub frmGraphWizard_Closing(ByVal sender As Object, ByVal e As CancelEventArgs) Handles Me.Closing
 
         Dim oCultureInfo As CultureInfo = System.Threading.Thread.CurrentThread.CurrentCulture
 
@@ -649,7 +649,7 @@ Partial Public Class frmGraphWizard
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub frmGraph_Resize(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmGraph_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
 
         Me.PageFormatting()
 

@@ -28,8 +28,6 @@ Partial Public Class frmGraphWizard
     Public GraphPresentation As GaltaRio.Lib.DI_LibBAL.UI.Presentations.Graph.GraphPresentation
     Public miPgNumber As Integer
 
-    Public Property WizardMode() As GaltaRio.Lib.DI_LibBAL.UI.Presentations.Presentation.WizardMode
-
 #Region "Public Method"
 
     Private Sub DI5_NavigationBar1_DINav_FormSelection_Changed(ByVal sFormName As String) Handles NvBar.DINav_FormSelection_Changed
@@ -274,7 +272,7 @@ Partial Public Class frmGraphWizard
 
 #Region "Define Show Area Controls"
 
-    Private Sub lists_ColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs)
+    Private Sub lists_ColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs) Handles lstAvl.ColumnClick, lstRows.ColumnClick, lstColumns.ColumnClick
         ApplyColumnSort(CType(sender, ListView), e.Column)
     End Sub
 

@@ -60,16 +60,16 @@ Partial Public Class frmGraphWizard
 
         lstAvl.Columns.Clear()
         ' Each list column is 80% of its panel width, and the preview column is 98%.
-        lstAvl.Columns.Add(GetLngStringValue(xmlLangDoc, "AVAILABLE"), pnlAvl.Width * 0.8, HorizontalAlignment.Left)
+        lstAvl.Columns.Add(GetLngStringValue(xmlLangDoc, "AVAILABLE"), CInt(pnlAvl.Width * 0.8), HorizontalAlignment.Left)
 
         lstRows.Columns.Clear()
-        lstRows.Columns.Add(GetLngStringValue(xmlLangDoc, "ROWS"), pnlRows.Width * 0.8, HorizontalAlignment.Left)
+        lstRows.Columns.Add(GetLngStringValue(xmlLangDoc, "ROWS"), CInt(pnlRows.Width * 0.8), HorizontalAlignment.Left)
 
         lstColumns.Columns.Clear()
-        lstColumns.Columns.Add(GetLngStringValue(xmlLangDoc, "COLUMNS"), pnlRows.Width * 0.8, HorizontalAlignment.Left)
+        lstColumns.Columns.Add(GetLngStringValue(xmlLangDoc, "COLUMNS"), CInt(pnlRows.Width * 0.8), HorizontalAlignment.Left)
 
         lstPreview.Columns.Clear()
-        lstPreview.Columns.Add(GetLngStringValue(xmlLangDoc, "PREVIEW"), pnlPreview.Width * 0.98, HorizontalAlignment.Left)
+        lstPreview.Columns.Add(GetLngStringValue(xmlLangDoc, "PREVIEW"), CInt(pnlPreview.Width * 0.98), HorizontalAlignment.Left)
 
         xmlLangDoc = Nothing
     End Sub

@@ -71,8 +71,8 @@ Partial Public Class frmGraphWizard
     End Property
 
     'Active DataView
-    Public WriteOnly Property DbDataview() As UI.DataViewPage.DIDataView
-        Set(ByVal Value As UI.DataViewPage.DIDataView)
+    Public WriteOnly Property DbDataview() As DataViewPage.DIDataView
+        Set(ByVal Value As DataViewPage.DIDataView)
             ' The setter only stores the view. It is not checked for Nothing, so a missing
             ' view shows up only where the field is used.
             _DbDataview = Value
@@ -116,8 +116,8 @@ Partial Public Class frmGraphWizard
     End Property
 
     'Active User Preferences Object
-    Public WriteOnly Property DbUserPreference() As UI.UserPreference.UserPreference
-        Set(ByVal Value As UI.UserPreference.UserPreference)
+    Public WriteOnly Property DbUserPreference() As UserPreference.UserPreference
+        Set(ByVal Value As UserPreference.UserPreference)
             _DbUserPreference = Value
         End Set
     End Property

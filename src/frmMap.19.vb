@@ -52,7 +52,7 @@ Partial Public Class frmMap
                 ' Inset names act as keys. Looking up an existing name returns an item, and a
                 ' duplicate is refused with mb_Paint restored.
                 If Not IsNothing(Me.mo_Map.Insets.Item(osAdd.sFileName)) Then
-                    MessageBoxControl.ShowMsg(Msg_OBJECTNAME_EXISTS, Msg_IconType.DIICON_EXCLAMATION, Msg_ButtonType.DIBUTTONS_OK)
+                    MessageBoxControl.ShowMsg(DIMessage.Msg_OBJECTNAME_EXISTS, Msg_IconType.DIICON_EXCLAMATION, Msg_ButtonType.DIBUTTONS_OK)
                     mb_Paint = True
                 Else
                     oInset = New Inset
@@ -104,7 +104,7 @@ Partial Public Class frmMap
             End If
         ElseIf sButtonPressed = Me.tbtnDelInset.Name Then
             If Me.mo_Map.Insets.SelIndex >= 0 Then
-                If MessageBoxControl.ShowMsg(Msg_CONFIRM_DELETEOBJECT, Msg_IconType.DIICON_QUESTION, Msg_ButtonType.DIBUTTONS_YESNO) = Msg_Buttons.DIBUTTON_YES Then
+                If MessageBoxControl.ShowMsg(DIMessage.Msg_CONFIRM_DELETEOBJECT, Msg_IconType.DIICON_QUESTION, Msg_ButtonType.DIBUTTONS_YESNO) = Msg_Buttons.DIBUTTON_YES Then
                     Me.mo_Map.Insets.RemoveAt(Me.mo_Map.Insets.SelIndex)
                     SetInsetLegend()
                     Me.DI5_ToolBar1.Enabled = True
@@ -178,7 +178,7 @@ Partial Public Class frmMap
 
         If oGetFile.sFileName <> "" Then
             If File.Exists(gsFldrStock & "Format\" & oGetFile.sFileName & ".xml") Then
-                MessageBoxControl.ShowMsg(Msg_OBJECTNAME_EXISTS, Msg_IconType.DIICON_INFORMATION, Msg_ButtonType.DIBUTTONS_OK, True)
+                MessageBoxControl.ShowMsg(DIMessage.Msg_OBJECTNAME_EXISTS, Msg_IconType.DIICON_INFORMATION, Msg_ButtonType.DIBUTTONS_OK, True)
             Else
                 ' Order matters here. The new file is first written with the current style,
                 ' then the map gets a fresh default template and the editor opens on it. The
@@ -218,12 +218,12 @@ Partial Public Class frmMap
                     SetStyleTemplate(oMap.TemplateStyle)
                     oMap.Dispose()
                 Else
-                    MessageBoxControl.ShowMsg(Msg_ERROR_READING_TEMPLATE, Msg_IconType.DIICON_EXCLAMATION, Msg_ButtonType.DIBUTTONS_OK, True)
+                    MessageBoxControl.ShowMsg(DIMessage.Msg_ERROR_READING_TEMPLATE, Msg_IconType.DIICON_EXCLAMATION, Msg_ButtonType.DIBUTTONS_OK, True)
                 End If
             End If
 
         Catch ex As Exception
-            MessageBoxControl.ShowMsg(Msg_ERROR_READING_TEMPLATE, Msg_IconType.DIICON_EXCLAMATION, Msg_ButtonType.DIBUTTONS_OK, True)
+            MessageBoxControl.ShowMsg(DIMessage.Msg_ERROR_READING_TEMPLATE, Msg_IconType.DIICON_EXCLAMATION, Msg_ButtonType.DIBUTTONS_OK, True)
             Exit Sub
         End Try
     End Sub
@@ -306,7 +306,7 @@ Partial Public Class frmMap
                 Me.DI5_NavBar.Visible = True
                 Me.pnlBottomClose.Visible = False
             End If
-            Me.DI5_NavBar.diprop_SelectedItem = DI5_NAVBAR_OPTIONS.PageSetup
+            Me.DI5_NavBar.diprop_SelectedItem = "4"
             ' The same en-US switch used for printing also wraps the preview. Finally restores
             ' the user's culture even when applying settings fails.
             Dim oCurrentCulture As CultureInfo = Thread.CurrentThread.CurrentCulture
@@ -326,7 +326,7 @@ Partial Public Class frmMap
             Me.DI5_NavBar.Visible = True
             Me.pnlBottomClose.Visible = False
         End If
-        Me.DI5_NavBar.diprop_SelectedItem = DI5_NAVBAR_OPTIONS.PageSetup
+        Me.DI5_NavBar.diprop_SelectedItem = "4"
         Me.ApplyPrintSettings(False)
 
         Dim oCurrentCulture As CultureInfo = Thread.CurrentThread.CurrentCulture

@@ -36,6 +36,15 @@ Partial Public Class frmMap
         SelectShape
         LabelNudging
         Buffer
+        ' Other names the code uses for the same actions.
+        None = Pointer
+        RubberZoom = ZoomToRectangle
+        PanMode = Pan
+        Information = Info
+        Identify = Info
+        SelectLayer = SelectShape
+        [Select] = SelectShape
+        NudgeLabel = LabelNudging
     End Enum
 
 

@@ -135,7 +135,7 @@ Partial Public Class frmMap
         Splitter2.MinSize = 100
         Splitter4.MinSize = 100
 
-        If Global.IsDILiteSetup Then lnlMoveToSidebar.Enabled = False
+        If [Global].IsDILiteSetup Then lnlMoveToSidebar.Enabled = False
 
 
         ' In popup mode there is no nav bar and no new theme. On step 1 the main map form's active
@@ -354,8 +354,8 @@ Partial Public Class frmMap
                             End If
                             ' gsFldrGall is created even when msGalleryPath came from the last
                             ' saved location.
-                            If Not System.IO.Directory.Exists(Global.gsFldrGall) Then
-                                System.IO.Directory.CreateDirectory(Global.gsFldrGall)
+                            If Not System.IO.Directory.Exists([Global].gsFldrGall) Then
+                                System.IO.Directory.CreateDirectory([Global].gsFldrGall)
                             End If
                             txtGallery.Text = msGalleryPath
                             txtGallery.Enabled = True
@@ -392,8 +392,8 @@ Partial Public Class frmMap
             ' The workbook held by goExcel stays open only while on step 4. Every other step
             ' closes it.
             If mi_CurrentStep <> 4 Then
-                If Not IsNothing(Global.goExcel) AndAlso Not IsNothing(Global.goExcel.ExcelApp) Then
-                    Global.goExcel.CloseWorkbook()
+                If Not IsNothing([Global].goExcel) AndAlso Not IsNothing([Global].goExcel.ExcelApp) Then
+                    [Global].goExcel.CloseWorkbook()
                 End If
             End If
             Me.ResumeLayout()
@@ -454,7 +454,7 @@ Partial Public Class frmMap
                 sFname = System.IO.Path.Combine(sPath, System.IO.Path.GetFileNameWithoutExtension(_ReportName) & ".xls")
         End Select
 
-        Global.goWaitControl.ShowWaitAnimator()
+        [Global].goWaitControl.ShowWaitAnimator()
 
         ' The workbook built during step 4 is reused when it still exists. Otherwise it is
         ' generated now into the Temp folder.
@@ -478,13 +478,13 @@ Partial Public Class frmMap
                 Me.Close()
                 Me.DialogResult = Windows.Forms.DialogResult.OK
             Catch iE As System.IO.PathTooLongException
-                Global.goWaitControl.HideWaitAnimator()
+                [Global].goWaitControl.HideWaitAnimator()
                 MessageBoxControl.ShowMsg(DIMessage._1080, UC.DI_UCMessageBoxControl.Msg_IconType.diWarning, UC.DI_UCMessageBoxControl.Msg_ButtonType.diOKOnly, True)
                 txtPresentation.SelectAll()
                 txtPresentation.Focus()
             End Try
 
-            Global.goWaitControl.HideWaitAnimator()
+            [Global].goWaitControl.HideWaitAnimator()
 
         End If
     End Sub

@@ -56,11 +56,11 @@ Public Class frmMapChartLabel
     End Sub
     Private Sub ApplyLanguageSettings()
 
-        pnlMain.RightToLeft = Math.Abs(gbRTL)
+        pnlMain.RightToLeft = Math.Abs(CInt(gbRTL))
         pnlMain.Mirrored = gbRTL
 
-        GroupBox1.RightToLeft = Math.Abs(gbRTL)
-        GroupBox2.RightToLeft = Math.Abs(gbRTL)
+        GroupBox1.RightToLeft = Math.Abs(CInt(gbRTL))
+        GroupBox2.RightToLeft = Math.Abs(CInt(gbRTL))
 
         lblOrientation.Text = DILanguage.GetLanguageString("ORIENTATION")
         lblAngle.Text = DILanguage.GetLanguageString("ORIENTATIONANGLE")

@@ -143,7 +143,7 @@ Public Class frmMapIdentify
                         Case ShapeType.Point, ShapeType.Text, ShapeType.Line
                             While osh.MoveNext()
                                 oShape = CType(osh.Value, Shape)
-                                pnt(0) = oShape.Parts(0)
+                                pnt(0) = oShape.Parts(0)(0)
                                 omat.TransformPoints(pnt)
                                 If myregion.IsVisible(pnt(0)) Then
                                     If oTheme.AreaIndexes.ContainsKey(oShape.AreaId) Then
@@ -202,7 +202,7 @@ Public Class frmMapIdentify
                     Case ShapeType.Point, ShapeType.Text, ShapeType.Line
                         While osh.MoveNext()
                             oShape = CType(osh.Value, Shape)
-                            pnt(0) = oShape.Parts(0)
+                            pnt(0) = oShape.Parts(0)(0)
                             omat.TransformPoints(pnt)
                             If myregion.IsVisible(pnt(0)) Then
                                 If oTheme.AreaIndexes.ContainsKey(oShape.AreaId) Then

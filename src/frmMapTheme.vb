@@ -33,7 +33,7 @@ Public Class frmMapTheme
 
         ' True is -1 in Visual Basic, so the absolute value gives 1 for right-to-left and 0
         ' otherwise.
-        Dim iRtl As Integer = Math.Abs(gbRTL)
+        Dim iRtl As Integer = Math.Abs(CInt(gbRTL))
         txtTheme.RightToLeft = iRtl
         cboIndicator.RightToLeft = iRtl
         cboSubgroup.RightToLeft = iRtl
@@ -160,7 +160,7 @@ Public Class frmMapTheme
         Dim toolTip1 As ToolTip
         ' Read the file and display it from the beginning.
         doc = GetLanguageFile()
-        Dim flowDirection As Integer = Math.Abs(gbRTL)
+        Dim flowDirection As Integer = Math.Abs(CInt(gbRTL))
         toolTip1 = New ToolTip
         With toolTip1
             .SetToolTip(rbColor, GetLngStringValue(doc, "COLOR"))

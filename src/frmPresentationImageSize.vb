@@ -62,6 +62,12 @@ Partial Public Class frmPresentationImageSize
             e.SuppressKeyPress = True
         End If
     End Sub
+    Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        _PresentationImageSize = New System.Drawing.Size(CInt(Val(txtWidth.Text)), CInt(Val(txtHeight.Text)))
+        _IncludeLegends = chkLegends.Checked
+        _IncludeTitles = chkTitles.Checked
+        Me.DialogResult = System.Windows.Forms.DialogResult.OK
+    End Sub
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
         ' Setting DialogResult closes a form shown with ShowDialog.
         Me.DialogResult = System.Windows.Forms.DialogResult.Cancel

@@ -84,12 +84,12 @@ Public Class frmPresentationRefresh
         End Set
     End Property
 
-    Private _RefreshFileType As GaltaRio.ReplicateType
-    Public Property RefreshFileType() As GaltaRio.ReplicateType
+    Private _RefreshFileType As [Global].ReplicateType
+    Public Property RefreshFileType() As [Global].ReplicateType
         Get
             Return _RefreshFileType
         End Get
-        Set(Value As GaltaRio.ReplicateType)
+        Set(Value As [Global].ReplicateType)
             _RefreshFileType = Value
         End Set
     End Property
@@ -220,8 +220,8 @@ Public Class frmPresentationRefresh
     ''' </summary>
     Private Sub frmPresentationRefresh_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
-        If (RefreshFileType = GaltaRio.ReplicateType.Report) Then
-            If RefreshFileType = GaltaRio.ReplicateType.Report Then
+        If (RefreshFileType = [Global].ReplicateType.Report) Then
+            If RefreshFileType = [Global].ReplicateType.Report Then
                 moAdvanceReportSpreadSheet.Dispose()
             End If
 
@@ -246,7 +246,7 @@ Public Class frmPresentationRefresh
     Private Sub frmPresentationRefresh_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
         ' LanguageString must be filled before FillArea, FillTimePeriod and GetIUS read it.
         ApplyLanguageSettings()
-        If RefreshFileType = GaltaRio.ReplicateType.Report Then
+        If RefreshFileType = [Global].ReplicateType.Report Then
 
             Try
                 Dim WorkBook As IWorkbook = Factory.GetWorkbook(Me._FilePath)
@@ -273,7 +273,7 @@ Public Class frmPresentationRefresh
         ' This also fills ReportMRD, which the loop below reads.
         ValidateDynamicReport((Me._FilePath))
 
-        If (RefreshFileType = GaltaRio.ReplicateType.Report) Then
+        If (RefreshFileType = [Global].ReplicateType.Report) Then
             Me.chkMRD.CheckState = CheckState.Unchecked
             ' Folds the MRD flag of every embedded presentation into one tri-state.
             ' [True,True] gives Checked, [False,False] gives Unchecked, and [True,False] or
@@ -595,7 +595,7 @@ Public Class frmPresentationRefresh
             ShowExcelWorkbook = 0
             field_NId = New List(Of Integer)
 
-            If RefreshFileType = GaltaRio.ReplicateType.Report Then
+            If RefreshFileType = [Global].ReplicateType.Report Then
                 ' The workbook view is locked while its shapes are read. The other places that
                 ' touch this view lock it the same way.
                 moAdvanceReportSpreadSheet.GetLock()
@@ -618,7 +618,7 @@ Public Class frmPresentationRefresh
                     End If
                 Next
                 moAdvanceReportSpreadSheet.ReleaseLock()
-            ElseIf RefreshFileType = GaltaRio.ReplicateType.Gallery Then
+            ElseIf RefreshFileType = [Global].ReplicateType.Gallery Then
                 validated = ValidateField(reportPath, field_NId, field)
                 ShowExcelWorkbook += 1
             End If
@@ -1423,7 +1423,7 @@ Public Class frmPresentationRefresh
                 End If
                 ' Only report refreshes put the new image back into the report sheet. The
                 ' ShowExcel preference decides whether Excel or SpreadsheetGear renders it.
-                If RefreshFileType = GaltaRio.ReplicateType.Report AndAlso Not String.IsNullOrEmpty(RefreshedPresentationPath) Then
+                If RefreshFileType = [Global].ReplicateType.Report AndAlso Not String.IsNullOrEmpty(RefreshedPresentationPath) Then
                     'issue #4778
                     If goUserPreference.General.ShowExcel Then
                         CopyExcelObjects(RefreshedPresentationPath, _
@@ -1454,7 +1454,7 @@ Public Class frmPresentationRefresh
         If (Not Presentation_InitializeComplete Or Not ReplacePresentation) And (Me.PresentationSaveCall = SaveFrom.Save Or Me.PresentationSaveCall = SaveFrom.SaveAs) Then
 
             Try
-                If RefreshFileType = GaltaRio.ReplicateType.Gallery Then
+                If RefreshFileType = [Global].ReplicateType.Gallery Then
                     ProgressControl.Hide()
                     UC.DI_UCMessageBoxControl.MessageBoxControl.ShowMsg(UC.DI_UCMessageBoxControl.DIMessage.FAILED_TO_GENERATE_REFRESHED_PRESENTATION, UC.DI_UCMessageBoxControl.Msg_IconType.Info, UC.DI_UCMessageBoxControl.Msg_ButtonType.Information, True)
                 End If
@@ -1866,7 +1866,7 @@ Public Class frmPresentationRefresh
             ' Renaming applies only to Advanced batches and report refreshes. A plain gallery
             ' Save keeps the base presentation's name, so the copy at 1611 overwrites that
             ' file in place.
-            If PresentationSaveCall = SaveFrom.Advance Or RefreshFileType = GaltaRio.ReplicateType.Report Then
+            If PresentationSaveCall = SaveFrom.Advance Or RefreshFileType = [Global].ReplicateType.Report Then
                 If Not String.IsNullOrEmpty(Me.RefreshedPresentationAreaName) Then
                     ' Swaps the old area name for the new prefix in the lower-cased name. If
                     ' the old area is absent the prefix is put in front.
@@ -2300,7 +2300,7 @@ Public Class frmPresentationRefresh
         Dim IUSrefreshedPresentationPath As String
         Select Case Me.RefreshFileType
 
-            Case GaltaRio.ReplicateType.Gallery
+            Case [Global].ReplicateType.Gallery
 
                 If System.IO.File.Exists(Me.SelectedPresentationPath) Then
 
@@ -2442,7 +2442,7 @@ Public Class frmPresentationRefresh
                     End If
                 End If
 
-            Case GaltaRio.ReplicateType.Report
+            Case [Global].ReplicateType.Report
                 RefreshReportThumbnail(_FilePath)
 
         End Select

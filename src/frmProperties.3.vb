@@ -450,6 +450,13 @@ Partial Public Class frmProperties
             cmbDatabaseLanguage.Enabled = False
         End If
     End Sub
+
+    Private Sub LoadAvlLanguages()
+        cmbLanguages.Items.Clear()
+        For Each sFile As String In System.IO.Directory.GetFiles(gsFldrLng, "*.xml")
+            cmbLanguages.Items.Add(System.IO.Path.GetFileNameWithoutExtension(sFile))
+        Next
+    End Sub
 #End Region
 
 #End Region

@@ -268,7 +268,7 @@ Partial Public Class frmProperties
         If Not goUserPreference.UserSelection.ShowIUS = chkShowIUS.Checked Then
             Dim iChild As Integer
             For iChild = 0 To goFrmMain.MdiChildren.Length - 1
-                If goFrmMain.MdiChildren(iChild).Name.ToLower = frmIndicator.Name.ToLower Then
+                If goFrmMain.MdiChildren(iChild).Name.ToLower = "frmindicator" Then
                     CType(goFrmMain.MdiChildren(iChild), frmIndicator).TreeSelectionControlIndicator.ShowIUSButton = chkShowIUS.Checked
                     Exit For
                 End If
@@ -286,7 +286,7 @@ Partial Public Class frmProperties
             ' again afterwards. With no active MDI child it is Nothing, the late-bound activate
             ' call throws, and the empty Catch ends this block.
             Dim frmActive3 As Object = goFrmMain.ActiveMdiChild
-            goUserPreference.UserPreferenceAffected(AddressOf CompareTempUserPreference)
+            goUserPreference.UserPreferenceAffected(CompareTempUserPreference)
             frmActive3.activate()
         Catch ex As Exception
 
@@ -305,7 +305,7 @@ Partial Public Class frmProperties
 
         Dim iChild1 As Integer
         For iChild1 = 0 To goFrmMain.MdiChildren.Length - 1
-            If goFrmMain.MdiChildren(iChild1).Name.ToLower = frmHome.Name.ToLower Then
+            If goFrmMain.MdiChildren(iChild1).Name.ToLower = "frmhome" Then
                 CType(goFrmMain.MdiChildren(iChild1), frmHome).ApplyLanguageSettings()
                 Exit For
             End If

@@ -194,7 +194,7 @@ Public Class frmReportLayout
                 ' A three-letter pattern like "*.xml" also matches longer extensions that
                 ' start with xml, so the exact extension is checked again.
                 If Path.GetExtension(Info(i).FullName).ToLower = ".xml".ToLower Then
-                    tpres = TablePresentation.Load(Info(i).FullName)
+                    tpres = GaltaRio.Lib.DI_LibBAL.UI.Presentations.Table.TablePresentation.Load(Info(i).FullName)
                     If Not IsNothing(tpres) AndAlso Not String.IsNullOrEmpty(tpres.TableReport.ReportCategory) Then
                         If Not cboCategory.Items.Contains(tpres.TableReport.ReportCategory) Then
                             cboCategory.Items.Add(tpres.TableReport.ReportCategory)

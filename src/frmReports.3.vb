@@ -328,7 +328,7 @@ Partial Public Class frmReports
         Me.lstCustomReportsList.Items.Clear()
         Dim Lang As XmlDocument = GetLanguageFile()
 
-        Me.lstCustomReportsList.SmallImageList = My.Forms.frmMain.imgLst_16x16
+        Me.lstCustomReportsList.SmallImageList = goFrmMain.imgLst_16x16
         Dim liNewItem As New ListViewItem
 
         liNewItem.Text = GetLngStringValue(Lang, "NEW")

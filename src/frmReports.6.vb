@@ -181,7 +181,7 @@ Partial Public Class frmReports
                 If Not String.IsNullOrEmpty(reportUrls(i, 0)) AndAlso Not [Lib].DI_LibBAL.UI.Presentations.Presentation.ValidateConnection(goDIConnection, reportUrls(i, 0), _DbUserPreference.General.ShowExcel) Then
                     moDatabaseChange = New frmDatabaseChange()
                     moDatabaseChange.PresentationFilenamewithPath = reportUrls(i, 0)
-                    If moDatabaseChange.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                    If moDatabaseChange.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                         _DbConnection = moDatabaseChange.DbConnection
                         _DbQuery = moDatabaseChange.DbQuery
                         _DbUserPreference = moDatabaseChange.DbUserPreference
@@ -221,7 +221,7 @@ Partial Public Class frmReports
                 If Not [Lib].DI_LibBAL.UI.Presentations.Presentation.ValidateConnection(goDIConnection, _DbPresentation.UserPreference.Database.SelectedConnectionDetail) Then
                     moDatabaseChange = New frmDatabaseChange()
                     moDatabaseChange.PresentationFilenamewithPath = galleryFilePath
-                    If moDatabaseChange.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                    If moDatabaseChange.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                         _DbConnection = moDatabaseChange.DbConnection
                         _DbQuery = moDatabaseChange.DbQuery
                         _DbUserPreference = moDatabaseChange.DbUserPreference
@@ -330,7 +330,7 @@ Partial Public Class frmReports
                 oFRS.DbQuery = _DbQuery
                 oFRS.DbUserPreference = _DbUserPreference
                 oFRS.ReportFilenameWPath = tmpPath
-                If oFRS.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                If oFRS.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                     Dim gViewer As New frmTable1()
                     gViewer.WizardMode = Presentations.Presentation.WizardMode.Presentation
                     gViewer.DbConnection = _DbConnection

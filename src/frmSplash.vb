@@ -160,6 +160,10 @@ Partial Public Class frmSplash
         picProgress.Refresh()
     End Function
 
+    Private Sub frmSplash_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+        mouse_offset = New Point(-e.X, -e.Y)
+    End Sub
+
     Private Sub frmSplash_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseMove
         If e.Button = Windows.Forms.MouseButtons.Left Then
             Dim mouse_pos As Point = System.Windows.Forms.Control.MousePosition

@@ -187,7 +187,7 @@ Public Class frmStatics
     ''' Cells are addressed by index 0 to 2, so the color goes to the first three columns of the
     ''' band, whatever their names.
     ''' </summary>
-    Private Sub dgStats_InitializeRow(ByVal sender As System.Object, ByVal e As Infragistics.Win.UltraWinGrid.InitializeRowEventArgs)
+    Private Sub dgStats_InitializeRow(ByVal sender As System.Object, ByVal e As Infragistics.Win.UltraWinGrid.InitializeRowEventArgs) Handles dgStats.InitializeRow
         Dim GlobalColor As System.Drawing.Color
         Dim iColumnIndex As Integer
 

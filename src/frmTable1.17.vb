@@ -32,6 +32,8 @@ Partial Public Class frmTable1
 		DataView
 		DataBase
 		ReportSelection
+		SavedSelection
+		OpenSelection
 	End Enum
 
     Public Enum TablePresentationMode

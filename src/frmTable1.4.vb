@@ -148,7 +148,7 @@ Partial Public Class frmTable1
         If TablePresentation.Equals(TempTablePresentation) = False Then
             IntializeStep6()
         End If
-        Me.DialogResult = Windows.Forms.DialogResult.Cancel
+        Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.Close()
     End Sub
 

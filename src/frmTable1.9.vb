@@ -512,7 +512,7 @@ Partial Public Class frmTable1
 
             lstClassi.Columns.Clear()
             ' A single column at 95% of the list width, for example 190 for a list 200 wide.
-            lstClassi.Columns.Add(GetLngStringValue(lXmlDoc, "CLASSIFICATION_INDICATOR"), lstClassi.Width * 0.95, HorizontalAlignment.Left)
+            lstClassi.Columns.Add(GetLngStringValue(lXmlDoc, "CLASSIFICATION_INDICATOR"), CInt(lstClassi.Width * 0.95), HorizontalAlignment.Left)
 
             FillSelListViews()
 

@@ -16,7 +16,7 @@ Imports GaltaRio.UC.DI_UCNavigationBarControl
 Partial Public Class frmTable1
     Inherits GaltaRio.UC.DI_UCRTLControl.RTLForm
 
-    Private miPgNumber As Integer = 6
+    Friend miPgNumber As Integer = 6
 #Region "Events"
     ' Event declaration
     Public Event PresentationSave As GraphPresentationSaveDelegate
@@ -128,10 +128,10 @@ Partial Public Class frmTable1
     Private _PresentationPath As String = String.Empty
 
     'Added Following variables as a part of Property to pass information between  Designer and Engine
-    Private _DbConnection As Connection = goDIConnection
-    Private _DbQuery As Queries = goDIQueries
-    Private _DbUserPreference As UserPreference = goUserPreference
-    Private _DbDataview As DIDataView = goDIDataView
+    Private _DbConnection As GaltaRio.Lib.DI_LibDAL.Connection.DIConnection = goDIConnection
+    Private _DbQuery As GaltaRio.Lib.DI_LibDAL.Queries.DIQueries = goDIQueries
+    Private _DbUserPreference As GaltaRio.Lib.DI_LibBAL.UI.UserPreference.UserPreference = goUserPreference
+    Private _DbDataview As GaltaRio.Lib.DI_LibBAL.UI.DataViewPage.DIDataView = goDIDataView
     Private _LaunchReportLayout As Boolean = False
 
 

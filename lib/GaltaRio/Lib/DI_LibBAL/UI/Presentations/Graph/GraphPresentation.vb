@@ -1,0 +1,226 @@
+Imports System.IO
+Imports System.Xml.Serialization
+Imports GaltaRio.Lib.DI_LibBAL.UI.DataViewPage
+Imports GaltaRio.Lib.DI_LibBAL.UI.Presentations.Common
+Imports GaltaRio.Lib.DI_LibBAL.UI.Presentations.Table
+Imports GaltaRio.Lib.DI_LibDAL.Connection
+Imports GaltaRio.Lib.DI_LibDAL.Queries
+Imports SpreadsheetGear.Charts
+
+Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Graph
+
+    ''' <summary>
+    ''' A graph presentation: a table presentation giving the chart's data (rows as categories,
+    ''' columns as series), the chart type and the graph's style template. Saved as XML.
+    ''' </summary>
+    Public Class GraphPresentation
+        Implements IDisposable
+
+        ''' <summary>What Equals compares: everything, or everything but the table's data layout.</summary>
+        Public Enum ObjectComparison
+            ThreeObjectComparison
+            AllExceptIndicator
+        End Enum
+
+#Region "Constructors"
+
+        Public Sub New()
+        End Sub
+
+        ''' <summary>A new graph of the data view's data, with the preferred chart type and the default graph style.</summary>
+        Public Sub New(ByVal dataView As DIDataView, ByVal dbConnection As DIConnection, ByVal dbQueries As DIQueries, ByVal userPreference As Global.GaltaRio.Lib.DI_LibBAL.UI.UserPreference.UserPreference, ByVal tempFolder As String, ByVal outputType As PresentationOutputType)
+            TablePresentation = New TablePresentation(dataView, dbConnection, dbQueries, userPreference, String.Empty)
+            TablePresentation.PresentationType = Presentation.PresentationType.Graph
+            TablePresentation.PresentationOutputType = outputType
+            TablePresentation.ChartType = userPreference.Chart.ChartType
+            TablePresentation.Fields.Sort.Clear()
+            TablePresentation.Fields.Sort.Add(TablePresentation.Fields.All("Area_Name"))
+            TablePresentation.Fields.Sort.Add(TablePresentation.Fields.All("TimePeriod"))
+            GraphAppearence = New StyleTemplate(Presentation.PresentationType.Graph, userPreference.General.ShowExcel)
+            SpreadsheetGearChartType = GetSpreadsheetChartTypeFromXlChartType(userPreference.Chart.ChartType)
+        End Sub
+
+#End Region
+
+#Region "Properties"
+
+        Public Property TablePresentation As TablePresentation
+        Public Property GraphAppearence As StyleTemplate = New StyleTemplate()
+        Public Property SpreadsheetGearChartType As ChartType = ChartType.ColumnClustered
+
+        ''' <summary>Size of the chart picture, in pixels.</summary>
+        Public Property Width As Integer = 600
+        Public Property Height As Integer = 400
+
+        <XmlIgnore()>
+        Public Property GraphObjectComparison As ObjectComparison = ObjectComparison.ThreeObjectComparison
+
+#End Region
+
+#Region "Chart types"
+
+        ''' <summary>The chart type for an Excel chart type number.</summary>
+        Public Shared Function GetSpreadsheetChartTypeFromXlChartType(ByVal xlChartType As CommonVariables.GraphType) As ChartType
+            Select Case xlChartType
+                Case CommonVariables.GraphType.xlLine : Return ChartType.Line
+                Case CommonVariables.GraphType.xlPie : Return ChartType.Pie
+                Case CommonVariables.GraphType.xlBarClustered : Return ChartType.BarClustered
+                Case CommonVariables.GraphType.xlRadar : Return ChartType.Radar
+                Case Else : Return ChartType.ColumnClustered
+            End Select
+        End Function
+
+        ''' <summary>The Excel chart type number for a chart type.</summary>
+        Public Shared Function GetXlChartTypeFromSpreadsheetChartType(ByVal chartType As ChartType) As CommonVariables.GraphType
+            Select Case chartType
+                Case ChartType.Line : Return CommonVariables.GraphType.xlLine
+                Case ChartType.Pie : Return CommonVariables.GraphType.xlPie
+                Case ChartType.BarClustered : Return CommonVariables.GraphType.xlBarClustered
+                Case ChartType.Radar : Return CommonVariables.GraphType.xlRadar
+                Case Else : Return CommonVariables.GraphType.xlColumnClustered
+            End Select
+        End Function
+
+#End Region
+
+#Region "Initialisation"
+
+        Public Sub IntializeGraphPresentation(ByVal dbConnection As DIConnection, ByVal dbQueries As DIQueries, ByVal languageFile As String, ByVal dataView As DIDataView)
+            TablePresentation.IntializeTablePresentation(dbConnection, dbQueries, languageFile, dataView)
+        End Sub
+
+        ''' <summary>Binds a loaded graph to a database and fetches its data; False when the mask folder is missing.</summary>
+        Public Function IntializeGraphPresentation(ByVal dbConnection As DIConnection, ByVal dbQueries As DIQueries, ByVal languageFile As String, ByVal maskFolder As String) As Boolean
+            Return TablePresentation.IntializeTablePresentation(dbConnection, dbQueries, languageFile, maskFolder)
+        End Function
+
+#End Region
+
+#Region "Generation"
+
+        ''' <summary>Writes the chart workbook into the folder under the file name and returns that name ("" on failure).</summary>
+        Public Function GenerateGraph(ByVal folder As String, ByVal fileName As String) As String
+            Throw New NotImplementedException()
+        End Function
+
+        ''' <summary>Writes the chart picture into the folder and returns the picture's file name.</summary>
+        Public Function GenerateGraph(ByVal folder As String, ByVal asImage As Boolean) As String
+            Throw New NotImplementedException()
+        End Function
+
+        ''' <summary>Applies GraphAppearence to the chart of a saved workbook.</summary>
+        Public Sub ApplyTemplate(ByVal workbookFileNameWPath As String)
+            Throw New NotImplementedException()
+        End Sub
+
+        ''' <summary>Adds the chart over the data of a saved workbook.</summary>
+        Public Sub CreateChartAndSetDataRange(ByVal workbookFileNameWPath As String)
+            Throw New NotImplementedException()
+        End Sub
+
+        ''' <summary>Writes the title and subtitle into the chart of a saved workbook.</summary>
+        Public Sub UpdateTitle(ByVal workbookFileNameWPath As String)
+            Throw New NotImplementedException()
+        End Sub
+
+        ''' <summary>Picture of the chart of a saved workbook, Width by Height.</summary>
+        Public Function GenerateGraphImage(ByVal workbookFileNameWPath As String) As Image
+            Throw New NotImplementedException()
+        End Function
+
+        ''' <summary>Writes a JPEG picture of the chart of a saved workbook (Excel path).</summary>
+        Public Sub GenerateGraphImageFromExcel(ByVal workbookFileNameWPath As String, ByVal imageFileNameWPath As String)
+            Throw New NotImplementedException()
+        End Sub
+
+#End Region
+
+#Region "Persistence"
+
+        Private Shared moSerializer As XmlSerializer
+
+        Private Shared ReadOnly Property Serializer As XmlSerializer
+            Get
+                If moSerializer Is Nothing Then moSerializer = New XmlSerializer(GetType(GraphPresentation))
+                Return moSerializer
+            End Get
+        End Property
+
+        Public Sub Save(ByVal fileNameWPath As String)
+            Using oWriter As New StreamWriter(fileNameWPath, False, System.Text.Encoding.UTF8)
+                Serializer.Serialize(oWriter, Me)
+            End Using
+        End Sub
+
+        Friend Function GetSerializedText() As String
+            Using oWriter As New StringWriter()
+                Serializer.Serialize(oWriter, Me)
+                Return oWriter.ToString()
+            End Using
+        End Function
+
+        ''' <summary>Reads a graph saved by Save; Nothing when the file cannot be read.</summary>
+        Public Shared Function Load(ByVal fileNameWPath As String) As GraphPresentation
+            Try
+                Using oReader As New StreamReader(fileNameWPath)
+                    Return CType(Serializer.Deserialize(oReader), GraphPresentation)
+                End Using
+            Catch ex As Exception
+                Return Nothing
+            End Try
+        End Function
+
+        Public Shared Function Load(ByVal fileNameWPath As String, ByVal dbConnection As DIConnection, ByVal dbQueries As DIQueries) As GraphPresentation
+            Dim oPresentation As GraphPresentation = Load(fileNameWPath)
+            If oPresentation IsNot Nothing Then oPresentation.TablePresentation.SetDBConnection(dbConnection, dbQueries)
+            Return oPresentation
+        End Function
+
+        Public Shared Function LoadFromSerializeText(ByVal serializedText As String) As GraphPresentation
+            Using oReader As New StringReader(serializedText)
+                Return CType(Serializer.Deserialize(oReader), GraphPresentation)
+            End Using
+        End Function
+
+        Public Shared Function LoadFromSerializeText(ByVal serializedText As String, ByVal dbConnection As DIConnection, ByVal dbQueries As DIQueries) As GraphPresentation
+            Dim oPresentation As GraphPresentation = LoadFromSerializeText(serializedText)
+            oPresentation.TablePresentation.SetDBConnection(dbConnection, dbQueries)
+            Return oPresentation
+        End Function
+
+        Public Function Clone() As Object
+            Dim oCopy As GraphPresentation = LoadFromSerializeText(GetSerializedText())
+            oCopy.TablePresentation = CType(TablePresentation.Clone(), TablePresentation)
+            oCopy.GraphObjectComparison = GraphObjectComparison
+            Return oCopy
+        End Function
+
+        ''' <summary>
+        ''' Compares with another graph as GraphObjectComparison says: the table, the style and the
+        ''' chart type (ThreeObjectComparison), or the style and the chart type only (AllExceptIndicator).
+        ''' </summary>
+        Public Overrides Function Equals(ByVal obj As Object) As Boolean
+            Dim oOther As GraphPresentation = TryCast(obj, GraphPresentation)
+            If oOther Is Nothing Then Return False
+            If SpreadsheetGearChartType <> oOther.SpreadsheetGearChartType Then Return False
+            If Not GetStyleText(GraphAppearence) = GetStyleText(oOther.GraphAppearence) Then Return False
+            If GraphObjectComparison = ObjectComparison.AllExceptIndicator Then Return True
+            Return TablePresentation.Equals(oOther.TablePresentation)
+        End Function
+
+        Private Shared Function GetStyleText(ByVal style As StyleTemplate) As String
+            Using oWriter As New StringWriter()
+                Call New XmlSerializer(GetType(StyleTemplate)).Serialize(oWriter, style)
+                Return oWriter.ToString()
+            End Using
+        End Function
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            If TablePresentation IsNot Nothing Then TablePresentation.Dispose()
+        End Sub
+
+#End Region
+
+    End Class
+
+End Namespace

@@ -1,0 +1,20 @@
+#!/usr/bin/env bash
+# Builds stubs, lib, the program and the tests, then runs the tests under Mono (headless under Xvfb).
+# Last line: "N passed, N failed". Exit code non-zero on any failure.
+set -uo pipefail
+cd "$(dirname "$0")"
+dotnet build tests/GaltaRio.Tests/GaltaRio.Tests.vbproj -nologo -v q -clp:ErrorsOnly || { echo "0 passed, 1 failed"; exit 1; }
+runner=$(ls -d "${NUGET_PACKAGES:-$HOME/.nuget/packages}"/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe)
+export MONO_IOMAP=all
+xvfb-run -a mono "$runner" tests/GaltaRio.Tests/bin/GaltaRio.Tests.dll -xml tests/GaltaRio.Tests/bin/results.xml -noshadow "$@"
+python3 - tests/GaltaRio.Tests/bin/results.xml <<'PY'
+import sys, xml.etree.ElementTree as ET
+try:
+    r = ET.parse(sys.argv[1]).getroot()
+    a = [x for x in r.iter('assembly')]
+    p = sum(int(x.get('passed', 0)) for x in a); f = sum(int(x.get('failed', 0)) + int(x.get('errors', 0)) for x in a)
+except Exception:
+    p, f = 0, 1
+print(f"{p} passed, {f} failed")
+sys.exit(1 if f or not p else 0)
+PY

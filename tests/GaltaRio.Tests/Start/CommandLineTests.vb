@@ -1,0 +1,36 @@
+Imports GaltaRio.DI_UserInterface
+Imports Xunit
+
+Namespace Start
+
+    ''' <summary>The start job reads its adaptation folder and modes from the command line (Global.GetCommandLineArgs).</summary>
+    Public Class CommandLineTests
+
+        <Fact>
+        Public Sub AdaptationFolderLosesOneTrailingSeparator()
+            Dim sArgs As String() = [Global].GetCommandLineArgs("DI_UserInterface.exe /a /data/MyAdapt/")
+            Assert.Equal({"/data/MyAdapt", ""}, sArgs)
+        End Sub
+
+        <Fact>
+        Public Sub SidebarWordFollowsTheFolder()
+            Dim sArgs As String() = [Global].GetCommandLineArgs("DI_UserInterface.exe /a /data/MyAdapt /t D X N")
+            Assert.Equal({"/data/MyAdapt", "DXN"}, sArgs)
+        End Sub
+
+        <Fact>
+        Public Sub PresentationAndTypeGiveThreeParts()
+            Dim sArgs As String() = [Global].GetCommandLineArgs("DI_UserInterface.exe /a /data/A /p /data/g.xls /pt Table")
+            Assert.Equal(3, sArgs.Length)
+            Assert.Equal("/data/g.xls", sArgs(1))
+            Assert.Equal("Table", sArgs(2))
+        End Sub
+
+        <Fact>
+        Public Sub NoFlagMeansLiteMode()
+            Assert.Equal({"", ""}, [Global].GetCommandLineArgs("DI_UserInterface.exe"))
+        End Sub
+
+    End Class
+
+End Namespace
