@@ -174,7 +174,8 @@ Namespace SpreadsheetGear
                     If loPicture.PictureData Is Nothing Then Continue For
                     Dim loShape As Shape = sheet.ShapeList.Add(ShapeKind.Picture, ldLeft, ldTop, ldRight - ldLeft, ldBottom - ldTop)
                     loShape.PictureData = loPicture.PictureData.Data
-                    loShape.Name = If(loPicture.FileName, String.Empty)
+                    ' A picture saved without a name gets the one Excel gives: "Picture" and its number.
+                    loShape.Name = If(String.IsNullOrEmpty(loPicture.FileName), "Picture " & sheet.ShapeList.Count, loPicture.FileName)
                 ElseIf TypeOf loSource Is HSSFSimpleShape AndAlso DirectCast(loSource, HSSFSimpleShape).ShapeType = HSSFSimpleShape.OBJECT_TYPE_RECTANGLE Then
                     Dim loShape As Shape = sheet.ShapeList.Add(ShapeKind.Rectangle, ldLeft, ldTop, ldRight - ldLeft, ldBottom - ldTop)
                     loShape.FillColor.RGB = FromBgr(loSource.FillColor)
