@@ -129,8 +129,6 @@ Partial Public Class frmReports
         ' The Custom Reports tab is always taken out, so only Standard and Advanced are shown.
         Me.RtlTCReports.TabPages.Remove(tpCustom)
         With DI5_ToolBar1
-            ' This replaces the ReportsView type set in the designer.
-            .Type = GaltaRio.UC.DI_UCToolbarControl.ToolBarType.DataView
             .BackColor = ColorTranslator.FromHtml(goAdaptation.Graphics.ToolbarBgColor)
             .LoadToolBarControl()
         End With
