@@ -4,9 +4,8 @@
 set -uo pipefail
 cd "$(dirname "$0")"
 dotnet build tests/GaltaRio.Tests/GaltaRio.Tests.vbproj -nologo -v q -clp:ErrorsOnly || { echo "0 passed, 1 failed"; exit 1; }
-runner=$(ls -d "${NUGET_PACKAGES:-$HOME/.nuget/packages}"/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe)
 export MONO_IOMAP=all
-xvfb-run -a mono "$runner" tests/GaltaRio.Tests/bin/GaltaRio.Tests.dll -xml tests/GaltaRio.Tests/bin/results.xml -noshadow "$@"
+timeout 3600 xvfb-run -a -s "-screen 0 1280x1024x24" mono tests/GaltaRio.Tests/bin/xunit.console.exe tests/GaltaRio.Tests/bin/GaltaRio.Tests.dll -xml tests/GaltaRio.Tests/bin/results.xml -noshadow "$@"
 python3 - tests/GaltaRio.Tests/bin/results.xml <<'PY'
 import sys, xml.etree.ElementTree as ET
 try:

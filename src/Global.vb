@@ -453,7 +453,7 @@ Public Module [Global]
         Dim currentDir As String = String.Empty
         Try
             Dim dirParts(0) As String
-            dirParts = GaltaRio.Lib.DI_LibBAL.Utility.DICommon.SplitString(dirName, "\")
+            dirParts = GaltaRio.Lib.DI_LibBAL.Utility.DICommon.SplitString(dirName, Path.DirectorySeparatorChar)
             If dirParts.Length > 0 Then
                 currentDir = dirParts(dirParts.Length - 1)
             End If

@@ -39,7 +39,7 @@ Public Class frmHome
             pnlClassicView.Visible = True
         Else
             If File.Exists(Path.Combine(gsFldrAdaptaionImages, "DIWizard\wizard_start_normal.png")) Then
-                picWizardStart.Image = Image.FromFile(Path.Combine(gsFldrAdaptaionImages, "DIWizard\wizard_start_normal.png"))
+                picWizardStart.Image = Image.FromFile(Path.Combine(gsFldrAdaptaionImages, "DIWizard/wizard_start_normal.png"))
             End If
         End If
         picWizardStart.Cursor = Cursors.Hand
@@ -175,7 +175,7 @@ Public Class frmHome
         ' The wait cursor covers the whole data wizard call, and the arrow is restored afterwards.
         Me.Cursor = Cursors.WaitCursor
         If File.Exists(Path.Combine(gsFldrAdaptaionImages, "homepage\wizard_start_selected.png")) Then
-            picWizardStart.Image = Image.FromFile(Path.Combine(gsFldrAdaptaionImages, "homepage\wizard_start_selected.png"))
+            picWizardStart.Image = Image.FromFile(Path.Combine(gsFldrAdaptaionImages, "homepage/wizard_start_selected.png"))
         End If
         ShowDataWizard()
         Me.Cursor = Cursors.Arrow
@@ -189,13 +189,13 @@ Public Class frmHome
 
     Private Sub picWizardStart_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles picWizardStart.MouseEnter
         If File.Exists(Path.Combine(gsFldrAdaptaionImages, "homepage\wizard_start_hover.png")) Then
-            picWizardStart.Image = Image.FromFile(Path.Combine(gsFldrAdaptaionImages, "homepage\wizard_start_hover.png"))
+            picWizardStart.Image = Image.FromFile(Path.Combine(gsFldrAdaptaionImages, "homepage/wizard_start_hover.png"))
         End If
     End Sub
 
     Private Sub picWizardStart_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles picWizardStart.MouseLeave
         If File.Exists(Path.Combine(gsFldrAdaptaionImages, "homepage\wizard_start_normal.png")) Then
-            picWizardStart.Image = Image.FromFile(Path.Combine(gsFldrAdaptaionImages, "homepage\wizard_start_normal.png"))
+            picWizardStart.Image = Image.FromFile(Path.Combine(gsFldrAdaptaionImages, "homepage/wizard_start_normal.png"))
         End If
     End Sub
 
@@ -480,12 +480,12 @@ Public Class frmHome
         End If
         ' This load is outside a Try. A missing file throws out of LoadNewImages, and when called
         ' from ApplyLanguageSettings it ends in that method's empty Catch.
-        Me.picBanner_New.Image = Image.FromFile(gsFldrAdaptaionImages & "logos\bannerleft.gif")
+        Me.picBanner_New.Image = Image.FromFile(gsFldrAdaptaionImages & "logos/bannerleft.gif")
 
 
         Try
-            Me.picNewD.Image = Image.FromFile(gsFldrAdaptaionImages & "homepage\top.png")
-            Me.picNewB.Image = Image.FromFile(gsFldrAdaptaionImages & "homepage\bottom.png")
+            Me.picNewD.Image = Image.FromFile(gsFldrAdaptaionImages & "homepage/top.png")
+            Me.picNewB.Image = Image.FromFile(gsFldrAdaptaionImages & "homepage/bottom.png")
         Catch ex As Exception
             ShowErrorMessage(ex)
         End Try
@@ -493,16 +493,16 @@ Public Class frmHome
         ' picNewA is docked Left and picNewC Right, so in right-to-left layouts their images are
         ' swapped to keep the edge art on the correct side.
         If Utility.DILanguage.IsRTL = True Then
-            Me.picNewA.Image = Image.FromFile(gsFldrAdaptaionImages & "homepage\right.png")
-            Me.picNewC.Image = Image.FromFile(gsFldrAdaptaionImages & "homepage\left.png")
+            Me.picNewA.Image = Image.FromFile(gsFldrAdaptaionImages & "homepage/right.png")
+            Me.picNewC.Image = Image.FromFile(gsFldrAdaptaionImages & "homepage/left.png")
         Else
-            Me.picNewA.Image = Image.FromFile(gsFldrAdaptaionImages & "homepage\left.png")
-            Me.picNewC.Image = Image.FromFile(gsFldrAdaptaionImages & "homepage\right.png")
+            Me.picNewA.Image = Image.FromFile(gsFldrAdaptaionImages & "homepage/left.png")
+            Me.picNewC.Image = Image.FromFile(gsFldrAdaptaionImages & "homepage/right.png")
         End If
 
 
         If File.Exists(Path.Combine(gsFldrAdaptaionImages, "homepage\wizard_start_normal.png")) Then
-            picWizardStart.Image = Image.FromFile(Path.Combine(gsFldrAdaptaionImages, "homepage\wizard_start_normal.png"))
+            picWizardStart.Image = Image.FromFile(Path.Combine(gsFldrAdaptaionImages, "homepage/wizard_start_normal.png"))
         End If
 
         Try

@@ -45,7 +45,8 @@ Namespace IWshRuntimeLibrary
         Public Function Item(ByVal Index As Object) As Object Implements IWshCollection.Item
             Dim loFolder As Environment.SpecialFolder
             If [Enum].TryParse(CStr(Index), True, loFolder) Then
-                Return Environment.GetFolderPath(loFolder)
+                ' A Windows shell always has these folders; here the first use makes them.
+                Return Directory.CreateDirectory(Environment.GetFolderPath(loFolder)).FullName
             End If
             Return String.Empty
         End Function
