@@ -917,7 +917,7 @@ Public Module [Global]
         gsFldrFileTemplates = IO.Path.Combine(gsFldrAdaptation, goAdaptation.DirectoryLocation.Template)
         gsFldrData = IO.Path.Combine(gsFldrAdaptation, goAdaptation.DirectoryLocation.Data)
 
-        gsFldrMapImages = IO.Path.Combine(gsFldrAdaptation, IO.Path.Combine(goAdaptation.DirectoryLocation.Common, "Map\"))
+        gsFldrMapImages = IO.Path.Combine(gsFldrAdaptation, IO.Path.Combine(goAdaptation.DirectoryLocation.Common, "Map/"))
         gsFldrContent = IO.Path.Combine(gsFldrAdaptation, goAdaptation.DirectoryLocation.Content) ' Content folder path
         gsFldrMap = IO.Path.Combine(gsFldrAdaptation, goAdaptation.DirectoryLocation.Map)          ' Map folder path
         ' System, Selections and Graph live under Stock, so in Lite mode they follow the temp
@@ -2169,8 +2169,8 @@ Public Module [Global]
 
         Dim bmPhoto As New Bitmap(width, height,
                                   System.Drawing.Imaging.PixelFormat.Format24bppRgb)
-        bmPhoto.SetResolution(imgPhoto.HorizontalResolution,
-                              imgPhoto.VerticalResolution)
+        ' libgdiplus reads a JPEG without a stored density as 0 dpi (GDI+ as 96), which SetResolution refuses.
+        If imgPhoto.HorizontalResolution > 0 Then bmPhoto.SetResolution(imgPhoto.HorizontalResolution, imgPhoto.VerticalResolution)
 
         Dim grPhoto As Graphics = Graphics.FromImage(bmPhoto)
         grPhoto.InterpolationMode =

@@ -314,11 +314,11 @@ Partial Public Class frmData
         moSpreadsheet.Visible = True
 
         ' A bare name has no directory part and is resolved against the generated-table folder, so
-        ' "Table.xls" opens gsFldrStock & "temp\table\Table.xls". A full path is opened as given.
+        ' "Table.xls" opens gsFldrStock & "Temp\Table\Table.xls". A full path is opened as given.
         If Not String.IsNullOrEmpty(GetDirectoryName(excelfilename)) Then
             moSpreadsheet.ActiveWorkbook = SpreadsheetGear.Factory.GetWorkbook(excelfilename)
         Else
-            moSpreadsheet.ActiveWorkbook = SpreadsheetGear.Factory.GetWorkbook(gsFldrStock & "temp\table\" & excelfilename)
+            moSpreadsheet.ActiveWorkbook = SpreadsheetGear.Factory.GetWorkbook(gsFldrStock & "Temp\Table\" & excelfilename)
         End If
 
         ' Tabs, headings and gridlines are hidden so the sheet reads as a table.

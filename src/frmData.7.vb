@@ -141,7 +141,7 @@ Partial Public Class frmData
 				Dim exchangepath As String = System.IO.Path.Combine(dapath, exchangedir)
 				filename = System.IO.Path.Combine(exchangepath, "bin\temp_Notes.xml")
 			Else
-				filename = System.IO.Path.Combine(gsFldrStock, "temp\temp_Notes.xml")
+				filename = System.IO.Path.Combine(gsFldrStock, "Temp\temp_Notes.xml")
 			End If
 			If Not IsNothing(allDataNIds) Then
 				If String.IsNullOrEmpty(allDataNIds.TableName) Then allDataNIds.TableName = "Comments"

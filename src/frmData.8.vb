@@ -133,7 +133,7 @@ Partial Public Class frmData
             strSerializedFilePath = Presentation.GetSerializedPresentationText(xlspresentationPath, presentationType)
             ' The serialized presentation goes to the temp folder under the workbook's base name.
             ' A file with the same name there is overwritten.
-            strPresentationName = Path.Combine(gsFldrStock, "temp\" + Path.GetFileNameWithoutExtension(xlspresentationPath) + ".xml")
+            strPresentationName = Path.Combine(gsFldrStock, "Temp\" + Path.GetFileNameWithoutExtension(xlspresentationPath) + ".xml")
             File.WriteAllText(strPresentationName, strSerializedFilePath)
 
             Select Case presentationType

@@ -46,6 +46,8 @@ Partial Public Class frmDataFilters
     Private Sub frmDataFilters_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
 
         _ChangeRequired = False
+        ' Mono's grids make their columns again when the form first shows, losing the styles.
+        ApplySourceGridStyle() : ApplyUnitGridStyle() : ApplySubgroupGridStyle()
     End Sub
 
 #End Region

@@ -458,9 +458,10 @@ Partial Public Class frmDataFilters
             _ChangeRequired = True
         End If
         [Global].FadeOutForm(Me)
-        ' Hiding keeps the form and its state, including _ChangeRequired, available after it
-        ' disappears.
-        Me.Hide()
+        ' Ending the dialog by its result hides it and keeps the form and its state, including
+        ' _ChangeRequired, available after it disappears (Mono leaves the main window disabled
+        ' after a dialog that is only hidden).
+        Me.DialogResult = DialogResult.OK
     End Sub
 
     Private Sub btnCancel_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCancel.Click
@@ -471,7 +472,7 @@ Partial Public Class frmDataFilters
             UndoChanges()
 
             [Global].FadeOutForm(Me)
-            Me.Hide()
+            Me.DialogResult = DialogResult.Cancel
         Catch ex As Exception
         End Try
     End Sub

@@ -434,7 +434,7 @@ Partial Public Class frmGallery
                 For Each drGallery As DataRow In dtGallery.Rows
                     If drGallery("LastUsed") = True Then
                         'Show the Gallery Which was shown in last application run
-                        cboGallery.SelectedValue = drGallery("GalleryfolderNid").ToString
+                        cboGallery.SelectedValue = drGallery("GalleryfolderNid")
                         ' Cleared once a last-used row is found, so the fallback to ALL below is
                         ' skipped.
                         bIsLastUsedGalleyAvailable = False
@@ -445,7 +445,7 @@ Partial Public Class frmGallery
 
                 'If the last used gallery is not available show ALL gallery
                 If bIsLastUsedGalleyAvailable Then
-                    cboGallery.SelectedValue = "-1"
+                    cboGallery.SelectedValue = -1
                 End If
 
                 'last used gallery

@@ -26,8 +26,8 @@ Partial Public Class frmGraphWizard
 
     Private _PresentationPath As String
 
-    Private _DbConnection As GaltaRio.Lib.DI_LibDAL.Connection.DIConnection
-    Private _DbQuery As GaltaRio.Lib.DI_LibDAL.Queries.DIQueries
+    Private _DbConnection As GaltaRio.Lib.DI_LibDAL.Connection.DIConnection = goDIConnection
+    Private _DbQuery As GaltaRio.Lib.DI_LibDAL.Queries.DIQueries = goDIQueries
 
 #End Region
 

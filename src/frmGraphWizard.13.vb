@@ -29,7 +29,7 @@ Partial Public Class frmGraphWizard
     Public Event PresentationSave As GraphPresentationSaveDelegate
 
     Private IsFileSavedInEditMode As Boolean
-    Dim Thumbnail_Extension As String
+    Dim Thumbnail_Extension As String = ".jpg"
     Private IsPieChart As Boolean
 
     ''' <summary>

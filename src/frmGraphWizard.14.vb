@@ -357,7 +357,7 @@ Partial Public Class frmGraphWizard
                         If Not String.IsNullOrEmpty(Path.GetDirectoryName(_ExcelFileName)) Then
                             ParentRef.moSpreadsheet.ActiveWorkbook = SpreadsheetGear.Factory.GetWorkbook(_ExcelFileName)
                         Else
-                            ParentRef.moSpreadsheet.ActiveWorkbook = SpreadsheetGear.Factory.GetWorkbook([Global].gsFldrStock + "temp\graph\" + _ExcelFileName)
+                            ParentRef.moSpreadsheet.ActiveWorkbook = SpreadsheetGear.Factory.GetWorkbook([Global].gsFldrStock + "Temp\Graph\" + _ExcelFileName)
                         End If
 
                         ParentRef.moSpreadsheet.Visible = True
@@ -399,7 +399,7 @@ Partial Public Class frmGraphWizard
         IsGenerateNewExcelFile = CreateNewExcel(TempGraphPresentation)
         ' Step 3 runs only when a new presentation is being generated. Otherwise only the Excel
         ' flag is updated.
-        If IsGenerateNewPresentation = True Then
+        If IsGenerateNewExcelFile = True Then
             [Global].gbPresentationOpen = True
             InitiateStep3()
         End If

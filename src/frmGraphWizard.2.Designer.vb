@@ -416,6 +416,7 @@ Partial Class frmGraphWizard
         '
         'lstRows
         '
+        Me.lstRows.AllowDrop = True
         Me.lstRows.BorderStyle = System.Windows.Forms.BorderStyle.None
         Me.lstRows.Dock = System.Windows.Forms.DockStyle.Fill
         Me.lstRows.FullRowSelect = True
@@ -614,6 +615,7 @@ Partial Class frmGraphWizard
         '
         'lstColumns
         '
+        Me.lstColumns.AllowDrop = True
         Me.lstColumns.BorderStyle = System.Windows.Forms.BorderStyle.None
         Me.lstColumns.Dock = System.Windows.Forms.DockStyle.Fill
         Me.lstColumns.FullRowSelect = True
@@ -789,6 +791,7 @@ Partial Class frmGraphWizard
         '
         'lstAvl
         '
+        Me.lstAvl.AllowDrop = True
         Me.lstAvl.BorderStyle = System.Windows.Forms.BorderStyle.None
         Me.lstAvl.Dock = System.Windows.Forms.DockStyle.Fill
         Me.lstAvl.FullRowSelect = True

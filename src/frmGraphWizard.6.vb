@@ -23,7 +23,7 @@ Partial Public Class frmGraphWizard
     Private _ReportName As String
     Private _PresentationMode As GraphPresentationMode
     Private _ApplyCustomSize As Boolean
-    Private _DbUserPreference As GaltaRio.Lib.DI_LibBAL.UI.UserPreference.UserPreference
+    Private _DbUserPreference As GaltaRio.Lib.DI_LibBAL.UI.UserPreference.UserPreference = goUserPreference
 
     Public GraphPresentation As GaltaRio.Lib.DI_LibBAL.UI.Presentations.Graph.GraphPresentation
     Public miPgNumber As Integer

@@ -22,7 +22,7 @@ Partial Public Class frmGraphWizard
     Private TempGraphPresentation As GraphPresentation
     Private lstSource As ListView
     Private LoadNewExcel As Boolean
-    Friend msFldrCache As String
+    Friend msFldrCache As String = Path.Combine(gsFldrStock, "Temp\Cache")
 
     Friend Const GRAPH_CACHE As String = "Graph.xls"
     Private AvoidGraphGeneration As Boolean

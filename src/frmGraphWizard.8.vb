@@ -23,7 +23,7 @@ Partial Public Class frmGraphWizard
     Private mxlSheet As Object
 
     Private ImageName As String
-    Private GraphTemplateFolder As String
+    Private GraphTemplateFolder As String = Path.Combine(gsFldrStock, "Format\Graph")
     Dim ApplySavedPrintSettings As Boolean
 
 #Region "Graph Presentation Mode "
@@ -282,7 +282,7 @@ Partial Public Class frmGraphWizard
         If Not String.IsNullOrEmpty(Path.GetDirectoryName(excelfilename)) Then
             moSpreadsheet.ActiveWorkbook = SpreadsheetGear.Factory.GetWorkbook(excelfilename)
         Else
-            moSpreadsheet.ActiveWorkbook = SpreadsheetGear.Factory.GetWorkbook(gsFldrStock + "temp\graph\" + excelfilename)
+            moSpreadsheet.ActiveWorkbook = SpreadsheetGear.Factory.GetWorkbook(gsFldrStock + "Temp\Graph\" + excelfilename)
         End If
         moSpreadsheet.ActiveWorkbook.DisplayDrawingObjects = CType(0, SpreadsheetGear.DisplayDrawingObjects)
         moSpreadsheet.ActiveWorksheetWindowInfo.DisplayHeadings = False

@@ -38,7 +38,7 @@ Partial Public Class frmGraphWizard
 
     Private LanguageFile As String
 
-    Private msMaskFolder As String
+    Private msMaskFolder As String = IO.Path.Combine(gsFldrFileTemplates, "Metadata\Mask")
 
     Private SupressSortByDataValueEvent As Boolean
 

@@ -195,7 +195,7 @@ Partial Public Class frmMap
 
 	Private Sub cmbStep1ChartGroupBy_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbStep1ChartGroupBy.SelectedIndexChanged
 		Dim d As GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map.Theme = mo_Map.Themes(cboTheme.SelectedIndex)
-		If cmbStep1ChartGroupBy.SelectedItem.ToString = System.Enum.GetName(GetType(GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map.ChartSeriesType), GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map.ChartSeriesType.Subgroup) Then
+		If cmbStep1ChartGroupBy.SelectedItem.ToString = System.Enum.GetName(GetType(GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map.ChartSeriesType), GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map.ChartSeriesType.Source) Then
 
 
 			' set subgrops combo 
@@ -219,7 +219,7 @@ Partial Public Class frmMap
 			cmbStep1ChartSubgroups.Focus()
 
 			' Selecting an item raises cmbStep1ChartSubgroups_SelectedIndexChanged, which
-			' rebuilds the chart and sets the series type to Subgroup.
+			' rebuilds the chart and sets the series type to Source.
 			If cmbStep1ChartSubgroups.Items.Count > 0 Then cmbStep1ChartSubgroups.SelectedItem = mo_Map.GetSubgroupNameUsedInChartTheme(d)
 
 		ElseIf cmbStep1ChartGroupBy.SelectedItem.ToString = System.Enum.GetName(GetType(GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map.ChartSeriesType), GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map.ChartSeriesType.Time) Then
@@ -270,7 +270,7 @@ Partial Public Class frmMap
 			mo_Map.UpdateChartForMultipleSource(rows(0).Item("Subgroup_Val_NId").ToString, d)
 			' The series type is set only after the data source is updated, then SetChart
 			' redraws.
-			d.ChartSeriestype = GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map.ChartSeriesType.Subgroup
+			d.ChartSeriestype = GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map.ChartSeriesType.Source
 			SetChart(d)
 		Catch
 		End Try

@@ -480,34 +480,34 @@ Partial Public Class frmMap
 
 		Select Case meMapAction
 			Case MapAction.None
-				DI5_ToolBar1.Buttons(UC.DI_UCToolbarControl.ButtonTypes.ZoomRubber).Checked = True
+				DI5_ToolBar1.Buttons(UC.DI_UCToolbarControl.ButtonTypes.ToolButton_MA_Default).Checked = True
 				picMap.Cursor = System.Windows.Forms.Cursors.Default
 
 			Case MapAction.RubberZoom
-				DI5_ToolBar1.Buttons(UC.DI_UCToolbarControl.ButtonTypes.ZoomIn).Checked = True
+				DI5_ToolBar1.Buttons(UC.DI_UCToolbarControl.ButtonTypes.ZoomRubber).Checked = True
 				' Cursor files are loaded from gsFldrMapImages on each call. A missing file
 				' makes the Cursor constructor throw.
 				picMap.Cursor = New Cursor([Global].gsFldrMapImages + "\" + "Zoom_Rubber.CUR")
 
 			Case MapAction.ZoomIn
-				DI5_ToolBar1.Buttons(UC.DI_UCToolbarControl.ButtonTypes.ZoomOut).Checked = True
+				DI5_ToolBar1.Buttons(UC.DI_UCToolbarControl.ButtonTypes.ZoomIn).Checked = True
 				picMap.Cursor = New Cursor([Global].gsFldrMapImages + "\" + "Zoom_In.CUR")
 
 			Case MapAction.ZoomOut
-				DI5_ToolBar1.Buttons(UC.DI_UCToolbarControl.ButtonTypes.PanMode).Checked = True
+				DI5_ToolBar1.Buttons(UC.DI_UCToolbarControl.ButtonTypes.ZoomOut).Checked = True
 				picMap.Cursor = New Cursor([Global].gsFldrMapImages + "\" + "Zoom_Out.CUR")
 
 			Case MapAction.panmode
-				DI5_ToolBar1.Buttons(UC.DI_UCToolbarControl.ButtonTypes.Actual_Selection).Checked = True
+				DI5_ToolBar1.Buttons(UC.DI_UCToolbarControl.ButtonTypes.PanMode).Checked = True
 				picMap.Cursor = New Cursor([Global].gsFldrMapImages + "\" + "Pan_Up.cur")
 
 			Case MapAction.Information
-				DI5_ToolBar1.Buttons(UC.DI_UCToolbarControl.ButtonTypes.Select_To_Highlight).Checked = True
+				DI5_ToolBar1.Buttons(UC.DI_UCToolbarControl.ButtonTypes.Legend_Nudge).Checked = True
 				picMap.Cursor = New Cursor([Global].gsFldrMapImages + "\" + "Information.CUR")
 				picMap.Cursor = System.Windows.Forms.Cursors.Default
 
 			Case MapAction.SelectLayer
-				DI5_ToolBar1.Buttons(UC.DI_UCToolbarControl.ButtonTypes.Legend_Nudge).Checked = True
+				DI5_ToolBar1.Buttons(UC.DI_UCToolbarControl.ButtonTypes.Select_To_Highlight).Checked = True
 				picMap.Cursor = New Cursor([Global].gsFldrMapImages + "\" + "Select_To_Highlight.CUR")
 
 			Case MapAction.NudgeLabel

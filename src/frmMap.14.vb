@@ -52,6 +52,66 @@ Partial Public Class frmMap
 #End Region
 
 #Region " diMapEX Events "
+    ''' <summary>
+    ''' Starts the drag that MouseMove follows and MouseUp ends: the press point, the rubber band, the
+    ''' pan picture, the label or chart under the cursor to nudge; in buffer mode a left click adds a
+    ''' buffer point and a right click makes the buffer layer of the points.
+    ''' </summary>
+    Private Sub picMap_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picMap.MouseDown
+        If IsNothing(mo_Map) OrElse mo_Map.Insets.SelIndex <> -1 Then Exit Sub
+        mi_MouseX = e.X
+        mi_MouseY = e.Y
+        Select Case meMapAction
+            Case MapAction.ZoomToRectangle
+                lblDrag.Image = Nothing
+                lblDrag.SetBounds(e.X, e.Y, 0, 0)
+                lblDrag.Visible = True
+            Case MapAction.Pan
+                Dim oImage As New Bitmap(picMap.Width, picMap.Height)
+                picMap.DrawToBitmap(oImage, New Rectangle(0, 0, picMap.Width, picMap.Height))
+                lblDrag.Image = oImage
+                lblDrag.BorderStyle = BorderStyle.None
+                lblDrag.SetBounds(0, 0, picMap.Width, picMap.Height)
+                lblDrag.Visible = True
+            Case MapAction.LabelNudging
+                Dim sArea() As String = mo_Map.GetArea(e.X, e.Y)
+                If sArea(1) = "" Then Exit Sub
+                Dim oLayer As Layer = mo_Map.Layers(sArea(0))
+                Dim oTheme As Theme = mo_Map.Themes.GetActiveTheme
+                ms_LableLayerId = sArea(0)
+                ms_LabelAreaId = sArea(1)
+                If Not IsNothing(oTheme) AndAlso oTheme.Type = ThemeType.Chart Then
+                    mb_ChartNudging = True
+                    ms_ThemeId = oTheme.ID
+                    mi_ChartLabelBuffer = 10
+                    lblDrag.AutoSize = False
+                    lblDrag.SetBounds(e.X - 10, e.Y - 20, 20, 20)
+                ElseIf oLayer.LabelVisible Then
+                    mb_LabelNudging = True
+                    lblDrag.AutoSize = True
+                    lblDrag.Font = oLayer.LabelFont
+                    lblDrag.ForeColor = oLayer.LabelColor
+                    lblDrag.Text = mo_Map.GetLabel(oLayer, oLayer.Records(sArea(1)), oTheme)
+                    lblDrag.Location = New Point(e.X - lblDrag.Width \ 2, e.Y - lblDrag.Height \ 2)
+                Else
+                    Exit Sub
+                End If
+                lblDrag.Image = Nothing
+                lblDrag.Visible = True
+            Case MapAction.Buffer
+                If e.Button = MouseButtons.Right AndAlso Not IsNothing(moBufferPts) Then
+                    CreateBufferLayer()
+                    moBufferPts = Nothing
+                    SetLayerLegend()
+                Else
+                    If IsNothing(moBufferPts) Then moBufferPts = New PointF() {}
+                    ReDim Preserve moBufferPts(moBufferPts.Length)
+                    moBufferPts(moBufferPts.Length - 1) = New PointF(e.X, e.Y)
+                End If
+                picMap.Refresh()
+        End Select
+    End Sub
+
     Private Sub picMap_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picMap.MouseMove
         If Not IsNothing(mo_Map) Then
             ' While an inset is selected (SelIndex is not -1), map mouse actions are skipped.

@@ -481,7 +481,7 @@ Partial Public Class frmMap
                 picMap.SizeMode = PictureBoxSizeMode.StretchImage
                 Dim lInset As Inset = mo_Map.Insets(CInt(lrb.Tag))
                 If IsNothing(lInset.InsetImage) Then
-                    Dim lImage = gsFldrStock & "Temp\Inset" & lInset.Name & CInt(lrb.Tag) & ".emf"
+                    Dim lImage = gsFldrStock & "Temp/Inset" & lInset.Name & CInt(lrb.Tag) & ".emf"
                     ' The inset file is rendered only when it does not exist, so an existing file
                     ' is reused as is. Image.FromFile keeps the file locked while the image is in
                     ' use.

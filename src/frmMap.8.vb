@@ -34,7 +34,7 @@ Partial Public Class frmMap
                     pnlStep1ColorSetting.Visible = True
                     pnlStep1DotDensity.Visible = False
                     pnlStep1ChartSetting.Visible = False
-                    lblThemeType.Image = System.Drawing.Image.FromFile(gsFldrMapImages & "Theme\Color.png")
+                    lblThemeType.Image = System.Drawing.Image.FromFile(gsFldrMapImages & "Theme/Color.png")
                     lblBorder.Visible = True
                     lblBorderColor.Visible = True
                     cboBorderStyle.Visible = True
@@ -48,7 +48,7 @@ Partial Public Class frmMap
                     pnlStep1ColorSetting.Visible = True
                     pnlStep1DotDensity.Visible = False
                     pnlStep1ChartSetting.Visible = False
-                    lblThemeType.Image = System.Drawing.Image.FromFile(gsFldrMapImages & "Theme\Hatch.png")
+                    lblThemeType.Image = System.Drawing.Image.FromFile(gsFldrMapImages & "Theme/Hatch.png")
                     lblBorder.Visible = True
                     lblBorderColor.Visible = True
                     cboBorderStyle.Visible = True
@@ -62,7 +62,7 @@ Partial Public Class frmMap
                     pnlStep1ColorSetting.Visible = True
                     pnlStep1DotDensity.Visible = False
                     pnlStep1ChartSetting.Visible = False
-                    lblThemeType.Image = System.Drawing.Image.FromFile(gsFldrMapImages & "Theme\Symbol.png")
+                    lblThemeType.Image = System.Drawing.Image.FromFile(gsFldrMapImages & "Theme/Symbol.png")
                     lblBorder.Visible = False
                     lblBorderColor.Visible = False
                     cboBorderStyle.Visible = False
@@ -76,7 +76,7 @@ Partial Public Class frmMap
                     pnlStep1ColorSetting.Visible = True
                     pnlStep1DotDensity.Visible = False
                     pnlStep1ChartSetting.Visible = False
-                    lblThemeType.Image = System.Drawing.Image.FromFile(gsFldrMapImages & "Theme\Label.png")
+                    lblThemeType.Image = System.Drawing.Image.FromFile(gsFldrMapImages & "Theme/Label.png")
                     lblBorder.Visible = False
                     lblBorderColor.Visible = False
                     cboBorderStyle.Visible = False
@@ -92,13 +92,13 @@ Partial Public Class frmMap
                     pnlStep1ColorSetting.Visible = False
                     pnlStep1DotDensity.Visible = True
                     pnlStep1ChartSetting.Visible = False
-                    lblThemeType.Image = System.Drawing.Image.FromFile(gsFldrMapImages & "Theme\DotDensity.png")
+                    lblThemeType.Image = System.Drawing.Image.FromFile(gsFldrMapImages & "Theme/DotDensity.png")
                     btnLoadLegend.Visible = True
                     btnSaveLegend.Visible = True
                     btnResetLegend.Visible = True
                 Case GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map.ThemeType.ChartTheme
                     SetChart(th)
-                    lblThemeType.Image = System.Drawing.Image.FromFile(gsFldrMapImages & "Theme\Chart.png")
+                    lblThemeType.Image = System.Drawing.Image.FromFile(gsFldrMapImages & "Theme/Chart.png")
                     pnlStep1ColorSetting.Visible = False
                     pnlStep1DotDensity.Visible = False
                     pnlStep1ChartSetting.Visible = True

@@ -30,12 +30,6 @@ Partial Public Class frmMap
     'Required by the Windows Form Designer
     Private components As System.ComponentModel.IContainer
 
-    ' No file holds this form's designer code: the controls declared in the designer parts are
-    ' created and laid out by the map window's job (JOBS.md E, "open the map window").
-    Private Sub InitializeComponent()
-        Throw New NotImplementedException("frmMap.InitializeComponent")
-    End Sub
-
     ''' <summary>
     ''' Fields declared WithEvents let methods bind with Handles. Assigning a different control to
     ''' one of these fields detaches those handlers from the old instance and attaches them to the

@@ -669,20 +669,20 @@ Public Class frmMapLayerSetting
         If mi_Mode = 0 Then
             Select Case CInt(mo_CurrentLayer.LayerType)
                 Case 1
-                    lblLayerType.BackgroundImage = System.Drawing.Image.FromFile([Global].gsFldrMapImages + "layer\point.gif")
+                    lblLayerType.BackgroundImage = System.Drawing.Image.FromFile([Global].gsFldrMapImages + "layer/point.gif")
                 Case 0, 6
-                    lblLayerType.BackgroundImage = System.Drawing.Image.FromFile([Global].gsFldrMapImages + "layer\point_custom.gif")
+                    lblLayerType.BackgroundImage = System.Drawing.Image.FromFile([Global].gsFldrMapImages + "layer/point_custom.gif")
                 Case 3
-                    lblLayerType.BackgroundImage = System.Drawing.Image.FromFile([Global].gsFldrMapImages + "layer\line.gif")
+                    lblLayerType.BackgroundImage = System.Drawing.Image.FromFile([Global].gsFldrMapImages + "layer/line.gif")
                 Case 2, 7
-                    lblLayerType.BackgroundImage = System.Drawing.Image.FromFile([Global].gsFldrMapImages + "layer\line_custom.gif")
+                    lblLayerType.BackgroundImage = System.Drawing.Image.FromFile([Global].gsFldrMapImages + "layer/line_custom.gif")
                 Case 5
-                    lblLayerType.BackgroundImage = System.Drawing.Image.FromFile([Global].gsFldrMapImages + "layer\polygon.gif")
+                    lblLayerType.BackgroundImage = System.Drawing.Image.FromFile([Global].gsFldrMapImages + "layer/polygon.gif")
                 Case 4, 8, 9
-                    lblLayerType.BackgroundImage = System.Drawing.Image.FromFile([Global].gsFldrMapImages + "layer\polygon_custom.gif")
+                    lblLayerType.BackgroundImage = System.Drawing.Image.FromFile([Global].gsFldrMapImages + "layer/polygon_custom.gif")
             End Select
         ElseIf mi_Mode = 1 Then
-            lblLayerType.BackgroundImage = System.Drawing.Image.FromFile([Global].gsFldrMapImages + "layer\polygon_custom.gif")
+            lblLayerType.BackgroundImage = System.Drawing.Image.FromFile([Global].gsFldrMapImages + "layer/polygon_custom.gif")
         End If
 
         lblMarkerStyle.Text = [Global].GetLngStringValue(oLangDoc, "MARKERSTYLE")

@@ -383,11 +383,11 @@ Partial Public Class frmTable1
         moSpreadsheet.Visible = True
 
         ' A name with a directory part is opened as given. A bare name such as "Table.xls"
-        ' resolves to gsFldrStock & "temp\table\Table.xls".
+        ' resolves to gsFldrStock & "Temp\Table\Table.xls".
         If Not String.IsNullOrEmpty(Path.GetDirectoryName(excelfilename)) Then
             moSpreadsheet.ActiveWorkbook = SpreadsheetGear.Factory.GetWorkbook(excelfilename)
         Else
-            moSpreadsheet.ActiveWorkbook = SpreadsheetGear.Factory.GetWorkbook(gsFldrStock & "temp\table\" & excelfilename)
+            moSpreadsheet.ActiveWorkbook = SpreadsheetGear.Factory.GetWorkbook(gsFldrStock & "Temp\Table\" & excelfilename)
         End If
         ' A failed unprotect is ignored, so sheets without protection, or protected differently,
         ' still load.

@@ -449,7 +449,7 @@ Partial Public Class frmTable1
             If Not String.IsNullOrEmpty(System.IO.Path.GetDirectoryName(_ExcelFileName)) Then
                 Me.ParentRef.moSpreadsheet.ActiveWorkbook = SpreadsheetGear.Factory.GetWorkbook(_ExcelFileName)
             Else
-                Me.ParentRef.moSpreadsheet.ActiveWorkbook = SpreadsheetGear.Factory.GetWorkbook(gsFldrStock & "temp\table\" & _ExcelFileName)
+                Me.ParentRef.moSpreadsheet.ActiveWorkbook = SpreadsheetGear.Factory.GetWorkbook(gsFldrStock & "Temp\Table\" & _ExcelFileName)
             End If
             Me.ParentRef.moSpreadsheet.ActiveWorkbook.DisplayDrawingObjects = SpreadsheetGear.DisplayDrawingObjects.All
 

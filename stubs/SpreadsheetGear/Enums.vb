@@ -26,7 +26,7 @@ Namespace SpreadsheetGear
         Letter = 1
     End Enum
 
-    Friend Enum LineStyle
+    Public Enum LineStyle
         None = 0
         Continuous = 1
         Dash = 2
@@ -34,7 +34,7 @@ Namespace SpreadsheetGear
         [Double] = 4
     End Enum
 
-    Friend Enum BorderWeight
+    Public Enum BorderWeight
         Hairline = 0
         Thin = 1
         Medium = 2

@@ -4,20 +4,20 @@ Imports System.Globalization
 
 Namespace SpreadsheetGear
 
-    Friend Enum HAlign
+    Public Enum HAlign
         General = 0
         Left = 1
         Center = 2
         Right = 3
     End Enum
 
-    Friend Enum VAlign
+    Public Enum VAlign
         Top = 0
         Center = 1
         Bottom = 2
     End Enum
 
-    Public Interface IRange
+    Partial Public Interface IRange
         Default ReadOnly Property Item(ByVal row As Integer, ByVal column As Integer) As IRange
         Default ReadOnly Property Item(ByVal address As String) As IRange
         ReadOnly Property Address As String
@@ -29,7 +29,7 @@ Namespace SpreadsheetGear
         Sub [Select]()
     End Interface
 
-    Friend Class Range
+    Partial Friend Class Range
         Implements IRange
 
         Private ReadOnly moSheet As Worksheet

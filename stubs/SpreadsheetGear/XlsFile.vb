@@ -113,7 +113,7 @@ Namespace SpreadsheetGear
         Private Shared Function ReadStyle(ByVal file As HSSFWorkbook, ByVal source As ICellStyle, ByVal color As Func(Of Short, Color)) As CellStyle
             Dim loStyle As New CellStyle()
             loStyle.NumberFormat = source.GetDataFormatString()
-            Dim loFont As IFont = source.GetFont(file)
+            Dim loFont As NPOI.SS.UserModel.IFont = source.GetFont(file)
             loStyle.FontName = loFont.FontName
             loStyle.FontSize = loFont.FontHeightInPoints
             loStyle.Bold = loFont.IsBold
@@ -209,7 +209,7 @@ Namespace SpreadsheetGear
             Dim loFile As New HSSFWorkbook()
             Dim loColors As New ColorIndexes(loFile.GetCustomPalette(), book)
             Dim loStyles As New Dictionary(Of String, ICellStyle)()
-            Dim loFonts As New Dictionary(Of String, IFont)()
+            Dim loFonts As New Dictionary(Of String, NPOI.SS.UserModel.IFont)()
             Dim loFormat As IDataFormat = loFile.CreateDataFormat()
             Dim loCharts As New List(Of Object())()
 
@@ -293,14 +293,14 @@ Namespace SpreadsheetGear
             End Using
         End Sub
 
-        Private Shared Function WriteStyle(ByVal file As HSSFWorkbook, ByVal style As CellStyle, ByVal styles As Dictionary(Of String, ICellStyle), ByVal fonts As Dictionary(Of String, IFont), ByVal format As IDataFormat, ByVal colors As ColorIndexes) As ICellStyle
+        Private Shared Function WriteStyle(ByVal file As HSSFWorkbook, ByVal style As CellStyle, ByVal styles As Dictionary(Of String, ICellStyle), ByVal fonts As Dictionary(Of String, NPOI.SS.UserModel.IFont), ByVal format As IDataFormat, ByVal colors As ColorIndexes) As ICellStyle
             Dim lsFontKey As String = String.Join("|", style.FontName, style.FontSize, style.Bold, style.Italic, style.Underline, style.FontColor.ToArgb())
             Dim lsKey As String = String.Join("|", lsFontKey, style.NumberFormat, style.FillColor.ToArgb(), style.FillColor.IsEmpty, style.HorizontalAlignment, style.VerticalAlignment, style.WrapText, style.Locked,
                 String.Join("|", Array.ConvertAll(style.Borders, Function(b) b.LineStyle & "," & b.Weight & "," & b.Color.ToArgb())))
             Dim loStyle As ICellStyle = Nothing
             If styles.TryGetValue(lsKey, loStyle) Then Return loStyle
 
-            Dim loFont As IFont = Nothing
+            Dim loFont As NPOI.SS.UserModel.IFont = Nothing
             If Not fonts.TryGetValue(lsFontKey, loFont) Then
                 loFont = file.CreateFont()
                 loFont.FontName = style.FontName

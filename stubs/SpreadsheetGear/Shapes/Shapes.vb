@@ -29,6 +29,8 @@ Namespace SpreadsheetGear.Shapes
         ''' <summary>The shape's chart; Nothing for a shape that is not a chart.</summary>
         ReadOnly Property Chart As SpreadsheetGear.Charts.IChart
         Sub Delete()
+        ''' <summary>A picture of the shape alone, width by height pixels at 96 dots to the inch.</summary>
+        Function GetImage(ByVal width As Integer, ByVal height As Integer) As Image
     End Interface
 
     Public Interface IFillFormat
@@ -207,6 +209,11 @@ Namespace SpreadsheetGear.Shapes
         Public Sub Delete() Implements IShape.Delete
             moOwner.List.Remove(Me)
         End Sub
+
+        Public Function GetImage(ByVal width As Integer, ByVal height As Integer) As Image Implements IShape.GetImage
+            Dim loArea As New RectangleF(0, 0, width * 72.0F / 96, height * 72.0F / 96)
+            Return SheetRenderer.DrawToImage(loArea, Sub(g As Graphics) Draw(g, loArea))
+        End Function
 
         ''' <summary>Draws the shape into a rectangle, on a Graphics whose world unit is the point.</summary>
         Friend Sub Draw(ByVal g As Graphics, ByVal bounds As RectangleF)

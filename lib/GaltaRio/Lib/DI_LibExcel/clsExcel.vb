@@ -195,14 +195,37 @@ Namespace GaltaRio.Lib.DI_LibExcel
         End Function
 
         ''' <summary>
-        ''' Picture of a saved presentation workbook for gallery thumbnails.
+        ''' Picture of a saved presentation workbook for gallery thumbnails, imageSize big and
+        ''' encoded in imageFormat (so that saving it without a format writes that format): the
+        ''' table sheet of a table, the chart of a graph, the first picture of a map.
         ''' </summary>
         Public Shared Function GetPresentationImage(ByVal workbookPath As String, ByVal presentationType As PresentationType, ByVal imageFormat As System.Drawing.Imaging.ImageFormat, ByVal imageSize As Size) As Image
-            Throw New NotImplementedException("Presentation pictures are drawn by the gallery job.")
+            Dim oImage As Image
+            Select Case presentationType
+                Case PresentationType.Table
+                    oImage = GaltaRio.Lib.DI_LibBAL.UI.Presentations.Table.TablePresentation.GetTableImage(workbookPath, imageSize)
+                Case PresentationType.Graph
+                    Dim oGraph As New GaltaRio.Lib.DI_LibBAL.UI.Presentations.Graph.GraphPresentation()
+                    oGraph.Width = imageSize.Width
+                    oGraph.Height = imageSize.Height
+                    oImage = oGraph.GenerateGraphImage(workbookPath)
+                Case Else
+                    Dim oWorkbook As SpreadsheetGear.IWorkbook = SpreadsheetGear.Factory.GetWorkbook(workbookPath)
+                    Try
+                        oImage = oWorkbook.Worksheets(0).Shapes(0).GetImage(imageSize.Width, imageSize.Height)
+                    Finally
+                        oWorkbook.Close()
+                    End Try
+            End Select
+            Dim oStream As New IO.MemoryStream()
+            Using oImage
+                oImage.Save(oStream, imageFormat)
+            End Using
+            Return Image.FromStream(oStream)
         End Function
 
         Public Shared Function GetPresentationImage(ByVal excel As clsExcel, ByVal workbookPath As String, ByVal presentationType As GaltaRio.Lib.DI_LibBAL.UI.Presentations.Presentation.PresentationType, ByVal imageFormat As System.Drawing.Imaging.ImageFormat, ByVal imageSize As Size) As Image
-            Throw New NotImplementedException("Presentation pictures are drawn by the gallery job.")
+            Return GetPresentationImage(workbookPath, CType(presentationType, PresentationType), imageFormat, imageSize)
         End Function
 
         Public Shared Sub DefineChartRange(ByVal excel As clsExcel, ByVal workbookPath As String, ByVal chartType As Integer, ByVal title As String, ByVal subtitle As String, ByVal firstRow As Integer, ByVal rowCount As Integer, ByVal chartSheetName As String, ByVal sourcePath As String)

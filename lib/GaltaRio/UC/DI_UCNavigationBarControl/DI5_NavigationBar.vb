@@ -8,7 +8,11 @@ Namespace GaltaRio.UC.DI_UCNavigationBarControl
     Public Class DI5_NavigationBar
         Inherits UserControl
 
-        ''' <summary>The buttons of the bar. Callers name one button in several ways: those names share a value.</summary>
+        ''' <summary>
+        ''' The buttons of the bar. Callers name one button in several ways: those names share a value.
+        ''' The table wizard says Back, Close and Forward for Previous, Next and Finish (on its last step
+        ''' it enables Forward and disables Close, as it enables Finish and disables Next).
+        ''' </summary>
         Public Enum ButtonType
             Back = 0
             Previous = 0
@@ -16,19 +20,20 @@ Namespace GaltaRio.UC.DI_UCNavigationBarControl
             cmdPrevious = 0
             diBk = 0
             [Next] = 1
-            Forward = 1
             NextButton = 1
             cmdNext = 1
             btnNext = 1
             diNxt = 1
+            Close = 1
             Finish = 2
             Save = 2
             btnFinish = 2
             cmdFinish = 2
             diFin = 2
             ViewReportButton = 2
+            Forward = 2
             [Goto] = 3
-            Close = 4
+            Cancel = 4
         End Enum
 
         Public Event DINav_FormSelection_Changed(ByVal sFormName As String)
@@ -54,7 +59,7 @@ Namespace GaltaRio.UC.DI_UCNavigationBarControl
             pnlSteps.WrapContents = False
             Me.Controls.Add(pnlSteps)
             Me.Controls.Add(pnlButtons)
-            For Each eType As ButtonType In New ButtonType() {ButtonType.Back, ButtonType.Next, ButtonType.Finish, ButtonType.Close}
+            For Each eType As ButtonType In New ButtonType() {ButtonType.Back, ButtonType.Next, ButtonType.Finish, ButtonType.Cancel}
                 Dim btn As New Button
                 btn.Tag = eType
                 btn.AutoSize = True
@@ -100,10 +105,10 @@ Namespace GaltaRio.UC.DI_UCNavigationBarControl
 
         Public Property diprop_CancelText() As String
             Get
-                Return moButtons(ButtonType.Close).Text
+                Return moButtons(ButtonType.Cancel).Text
             End Get
             Set(ByVal value As String)
-                moButtons(ButtonType.Close).Text = value
+                moButtons(ButtonType.Cancel).Text = value
             End Set
         End Property
 
@@ -224,7 +229,7 @@ Namespace GaltaRio.UC.DI_UCNavigationBarControl
                 Case ButtonType.Back : RaiseEvent DINav_Previous_Clicked()
                 Case ButtonType.Next : RaiseEvent DINav_Next_Clicked()
                 Case ButtonType.Finish : RaiseEvent DINav_Finish_Clicked()
-                Case ButtonType.Close : RaiseEvent DINav_Cancel_Clicked()
+                Case ButtonType.Cancel : RaiseEvent DINav_Cancel_Clicked()
             End Select
         End Sub
 

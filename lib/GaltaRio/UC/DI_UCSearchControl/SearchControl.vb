@@ -29,32 +29,32 @@ Namespace GaltaRio.UC.DI_UCSearchControl
         Private mbIsForGallery As Boolean
         Private mbShowAdvanceOption As Boolean
 
+        ''' <summary>One row: the title, the text box, the search, cancel and type buttons, the advanced link.</summary>
         Public Sub New()
-            lblTitle.Dock = DockStyle.Top
-            lblTitle.Height = 18
-            Dim pnlBox As New Panel
-            pnlBox.Dock = DockStyle.Top
-            pnlBox.Height = txtSearch.PreferredHeight
+            lblTitle.Dock = DockStyle.Left
+            lblTitle.AutoSize = True
+            lblTitle.TextAlign = ContentAlignment.MiddleLeft
+            lblTitle.Padding = New Padding(0, 4, 4, 0)
+            lnkAdvance.Dock = DockStyle.Right
+            lnkAdvance.AutoSize = True
+            lnkAdvance.Padding = New Padding(4, 4, 0, 0)
             txtSearch.Dock = DockStyle.Fill
             txtSearch.AutoCompleteMode = AutoCompleteMode.SuggestAppend
             txtSearch.AutoCompleteSource = AutoCompleteSource.CustomSource
-            For Each btn As Button In New Button() {btnOptions, btnCancel, btnSearch}
-                btn.Dock = DockStyle.Right
-                btn.Width = 26
-                pnlBox.Controls.Add(btn)
-            Next
             btnSearch.Text = "?"
             btnCancel.Text = "x"
             btnOptions.Text = "v"
-            pnlBox.Controls.Add(txtSearch)
-            txtSearch.BringToFront()
-            lnkAdvance.Dock = DockStyle.Top
             For Each sOption As String In New String() {"all", "table", "graph", "map"}
                 mnuOptions.Items.Add(sOption).Tag = sOption
             Next
             AddHandler mnuOptions.ItemClicked, AddressOf mnuOptions_ItemClicked
+            Me.Controls.Add(txtSearch)
+            For Each btn As Button In New Button() {btnSearch, btnCancel, btnOptions}
+                btn.Dock = DockStyle.Right
+                btn.Width = 24
+                Me.Controls.Add(btn)
+            Next
             Me.Controls.Add(lnkAdvance)
-            Me.Controls.Add(pnlBox)
             Me.Controls.Add(lblTitle)
             ShowParts()
         End Sub

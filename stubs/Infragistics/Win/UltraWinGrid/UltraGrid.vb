@@ -157,7 +157,7 @@ Namespace Infragistics.Win.UltraWinGrid
                 If moView.CurrentCell Is Nothing Then Return Nothing
                 Dim row As UltraGridRow = DisplayRow(moView.CurrentCell.RowIndex)
                 If row Is Nothing OrElse row.Cells Is Nothing Then Return Nothing
-                Return row.Cells(moView.CurrentCell.ColumnIndex)
+                Return row.Cells(ModelColumn(moView.CurrentCell.ColumnIndex).Index)
             End Get
         End Property
 
@@ -296,7 +296,7 @@ Namespace Infragistics.Win.UltraWinGrid
         Friend Sub ActivateCell(ByVal cell As UltraGridCell)
             EnsureSynced()
             Dim index As Integer = moDisplay.IndexOf(cell.Row)
-            If index >= 0 AndAlso moView.Columns(cell.Column.Index).Visible Then SetCurrentCell(index, cell.Column.Index)
+            If index >= 0 AndAlso GetViewColumn(cell.Column).Visible Then SetCurrentCell(index, GetViewColumn(cell.Column).Index)
         End Sub
 
         Friend Shared Function ConvertValue(ByVal value As Object, ByVal type As Type) As Object
@@ -383,10 +383,15 @@ Namespace Infragistics.Win.UltraWinGrid
             End Try
         End Sub
 
+        ''' <summary>
+        ''' The view's columns, made in the order of the columns on screen (the view's own
+        ''' DisplayIndex does not reorder reliably under Mono); each one's Tag is its column.
+        ''' </summary>
         Private Sub BuildViewColumns()
             mbColumnsDirty = False
+            mbDisplayDirty = True
             moView.Columns.Clear()
-            For Each column As UltraGridColumn In moLayout.Bands(0).Columns
+            For Each column As UltraGridColumn In moLayout.Bands(0).Columns.Positions
                 Dim viewColumn As DataGridViewColumn
                 If column.DataType Is GetType(Boolean) Then
                     viewColumn = New DataGridViewCheckBoxColumn()
@@ -405,8 +410,9 @@ Namespace Infragistics.Win.UltraWinGrid
         Private Sub SyncColumns()
             Dim band As UltraGridBand = moLayout.Bands(0)
             Dim lastVisible As DataGridViewColumn = Nothing
+            If Not band.Columns.Positions.SequenceEqual(moView.Columns.Cast(Of DataGridViewColumn)().Select(Function(c) CType(c.Tag, UltraGridColumn))) Then BuildViewColumns()
             For Each column As UltraGridColumn In band.Columns.Positions
-                Dim viewColumn As DataGridViewColumn = moView.Columns(column.Index)
+                Dim viewColumn As DataGridViewColumn = GetViewColumn(column)
                 viewColumn.AutoSizeMode = DataGridViewAutoSizeColumnMode.None
                 viewColumn.HeaderText = column.Header.Caption
                 viewColumn.Visible = Not column.Hidden
@@ -422,7 +428,6 @@ Namespace Infragistics.Win.UltraWinGrid
                     Case Else
                         viewColumn.HeaderCell.SortGlyphDirection = SortOrder.None
                 End Select
-                viewColumn.DisplayIndex = band.Columns.Positions.IndexOf(column)
                 If viewColumn.Visible Then lastVisible = viewColumn
             Next
             If lastVisible IsNot Nothing AndAlso moLayout.AutoFitStyle = AutoFitStyle.ExtendLastColumn Then
@@ -479,7 +484,15 @@ Namespace Infragistics.Win.UltraWinGrid
         End Sub
 
         Private Function FirstVisibleColumn() As DataGridViewColumn
-            Return moView.Columns.Cast(Of DataGridViewColumn)().Where(Function(c) c.Visible).OrderBy(Function(c) c.DisplayIndex).FirstOrDefault()
+            Return moView.Columns.Cast(Of DataGridViewColumn)().FirstOrDefault(Function(c) c.Visible)
+        End Function
+
+        Private Function GetViewColumn(ByVal column As UltraGridColumn) As DataGridViewColumn
+            Return moView.Columns(column.Key)
+        End Function
+
+        Private Function ModelColumn(ByVal viewIndex As Integer) As UltraGridColumn
+            Return CType(moView.Columns(viewIndex).Tag, UltraGridColumn)
         End Function
 
         ''' <summary>Shows the selected rows of the model in the view.</summary>
@@ -706,9 +719,9 @@ Namespace Infragistics.Win.UltraWinGrid
                 oGroup.Expanded = Not oGroup.Expanded
                 mbDisplayDirty = True
                 RequestSync()
-            ElseIf DisplayRow(e.RowIndex).Cells(e.ColumnIndex).Column.DataType Is GetType(Color) Then
+            ElseIf ModelColumn(e.ColumnIndex).DataType Is GetType(Color) Then
                 ' A click that did not just activate the cell opens its colour list.
-                Dim cell As UltraGridCell = DisplayRow(e.RowIndex).Cells(e.ColumnIndex)
+                Dim cell As UltraGridCell = DisplayRow(e.RowIndex).Cells(ModelColumn(e.ColumnIndex).Index)
                 If cell IsNot moEnteredCell Then RaiseEvent BeforeCellListDropDown(Me, New CancelableCellEventArgs(cell))
             ElseIf Not moView.ReadOnly AndAlso Not moView.Columns(e.ColumnIndex).ReadOnly Then
                 moView.BeginEdit(True)
@@ -788,7 +801,7 @@ Namespace Infragistics.Win.UltraWinGrid
             If mbSyncing Then Return
             Dim row As UltraGridRow = DisplayRow(e.RowIndex)
             If row Is Nothing OrElse row.Cells Is Nothing Then Return
-            Dim cell As UltraGridCell = row.Cells(e.ColumnIndex)
+            Dim cell As UltraGridCell = row.Cells(ModelColumn(e.ColumnIndex).Index)
             moEnteredCell = cell
             ' Raised after the view has moved its current cell, so a handler may open a dialog.
             If IsHandleCreated Then BeginInvoke(New MethodInvoker(Sub() OnBeforeCellActivate(cell)))
@@ -809,7 +822,7 @@ Namespace Infragistics.Win.UltraWinGrid
             If mbSyncing OrElse Not moView.IsCurrentCellInEditMode Then Return
             Dim row As UltraGridRow = DisplayRow(e.RowIndex)
             If row Is Nothing OrElse row.Cells Is Nothing Then Return
-            Dim cell As UltraGridCell = row.Cells(e.ColumnIndex)
+            Dim cell As UltraGridCell = row.Cells(ModelColumn(e.ColumnIndex).Index)
             Dim sTyped As String = Convert.ToString(e.FormattedValue)
             If TypeOf e.FormattedValue Is String AndAlso sTyped = cell.Text Then Return
             If TypeOf e.FormattedValue Is Boolean AndAlso e.FormattedValue.Equals(cell.Value) Then Return

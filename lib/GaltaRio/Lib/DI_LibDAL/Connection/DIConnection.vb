@@ -1,12 +1,19 @@
+Imports System.Data.Common
 Imports System.IO
+Imports System.Text.RegularExpressions
+Imports GaltaRio.Lib.DI_LibDAL.Queries
 Imports Mono.Data.Sqlite
+Imports Npgsql
+Imports NpgsqlTypes
 
 Namespace GaltaRio.Lib.DI_LibDAL.Connection
 
     ''' <summary>
     ''' An open database of the program's schema. An MS Access database (.mdb) is here an SQLite
-    ''' file, opened through Mono.Data.Sqlite. INTEGER columns come back as Int32, as the program
-    ''' reads them, unless a value needs 64 bits.
+    ''' file, opened through Mono.Data.Sqlite; a server database (the SQL Server types) is here a
+    ''' PostgreSQL database of the same schema, opened through Npgsql. INTEGER columns come back as
+    ''' Int32, as the program reads them, unless a value needs 64 bits. The placeholders that the
+    ''' query builders put into SQL text are bound as command parameters.
     ''' </summary>
     Public Class DIConnection
         Implements IDisposable
@@ -17,7 +24,7 @@ Namespace GaltaRio.Lib.DI_LibDAL.Connection
         Private Const LANGUAGE_TABLE As String = "Language"
 
         Private moConnectionDetails As DIConnectionDetails
-        Private moSqlite As SqliteConnection
+        Private moDatabase As DbConnection
         ' One command at a time: the data view reads in the background on the same connection.
         Private ReadOnly moLock As New Object
 
@@ -40,8 +47,7 @@ Namespace GaltaRio.Lib.DI_LibDAL.Connection
                 Case DIServerType.MSAccess
                     OpenSqlite(moConnectionDetails.DbName)
                 Case Else
-                    ' Server connections go to PostgreSQL in a later round.
-                    Throw New NotImplementedException()
+                    OpenServer(moConnectionDetails)
             End Select
         End Sub
 
@@ -54,15 +60,29 @@ Namespace GaltaRio.Lib.DI_LibDAL.Connection
             oBuilder.DataSource = sPath
             oBuilder.Version = 3
             oBuilder.Add("FailIfMissing", True)
-            moSqlite = New SqliteConnection(oBuilder.ConnectionString)
-            moSqlite.Open()
+            moDatabase = New SqliteConnection(oBuilder.ConnectionString)
+            moDatabase.Open()
+        End Sub
+
+        ''' <summary>
+        ''' Server name, port (the default one when empty), database name, user and password.
+        ''' </summary>
+        Private Sub OpenServer(ByVal connectionDetails As DIConnectionDetails)
+            Dim oBuilder As New NpgsqlConnectionStringBuilder()
+            oBuilder.Host = connectionDetails.ServerName
+            If Not String.IsNullOrEmpty(connectionDetails.PortNo) Then oBuilder.Port = CInt(connectionDetails.PortNo)
+            oBuilder.Database = connectionDetails.DbName
+            oBuilder.Username = connectionDetails.UserName
+            If Not String.IsNullOrEmpty(connectionDetails.Password) Then oBuilder.Password = connectionDetails.Password
+            moDatabase = New NpgsqlConnection(oBuilder.ConnectionString)
+            moDatabase.Open()
         End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose
             SyncLock moLock
-                If moSqlite IsNot Nothing Then
-                    moSqlite.Dispose()
-                    moSqlite = Nothing
+                If moDatabase IsNot Nothing Then
+                    moDatabase.Dispose()
+                    moDatabase = Nothing
                 End If
             End SyncLock
         End Sub
@@ -85,9 +105,9 @@ Namespace GaltaRio.Lib.DI_LibDAL.Connection
             Return ExecuteDataTable(sql).CreateDataReader()
         End Function
 
-        Private Function ExecuteNonQuery(ByVal sql As String, ByVal parameters As Dictionary(Of String, Object)) As Integer
+        Public Function ExecuteNonQuery(ByVal sql As String) As Integer
             SyncLock moLock
-                Using oCommand As SqliteCommand = CreateCommand(sql, parameters)
+                Using oCommand As DbCommand = CreateCommand(sql)
                     Return oCommand.ExecuteNonQuery()
                 End Using
             End SyncLock
@@ -96,7 +116,8 @@ Namespace GaltaRio.Lib.DI_LibDAL.Connection
         ''' <summary>
         ''' Reads the whole result. Column types follow the values: Int64 becomes Int32 when every
         ''' value fits, mixed numbers become Double, other mixtures Object. Repeated column names
-        ''' get a number, as a data adapter names them.
+        ''' get a number, as a data adapter names them. Column names are spelled as in the SQL text
+        ''' (PostgreSQL gives them in lower case).
         ''' </summary>
         Public Function ExecuteDataTable(ByVal sql As String) As DataTable
             Dim dtResult As New DataTable()
@@ -104,14 +125,19 @@ Namespace GaltaRio.Lib.DI_LibDAL.Connection
             Dim oTypes() As Type
 
             SyncLock moLock
-                Using oCommand As SqliteCommand = CreateCommand(sql, Nothing)
-                    Using oReader As SqliteDataReader = oCommand.ExecuteReader()
+                Using oCommand As DbCommand = CreateCommand(sql)
+                    Using oReader As DbDataReader = oCommand.ExecuteReader()
                         ReDim oTypes(oReader.FieldCount - 1)
                         For i As Integer = 0 To oReader.FieldCount - 1
-                            Dim sName As String = oReader.GetName(i)
+                            Dim sColumn As String = oReader.GetName(i)
+                            If TypeOf oReader Is NpgsqlDataReader Then
+                                Dim oSpelling As Match = Regex.Match(sql, "\b" & Regex.Escape(sColumn) & "\b", RegexOptions.IgnoreCase)
+                                If oSpelling.Success Then sColumn = oSpelling.Value
+                            End If
+                            Dim sName As String = sColumn
                             Dim iNo As Integer = 1
                             While dtResult.Columns.Contains(sName)
-                                sName = oReader.GetName(i) & iNo.ToString()
+                                sName = sColumn & iNo.ToString()
                                 iNo += 1
                             End While
                             dtResult.Columns.Add(sName)
@@ -170,15 +196,29 @@ Namespace GaltaRio.Lib.DI_LibDAL.Connection
             Return valueType Is GetType(Long) OrElse valueType Is GetType(Integer) OrElse valueType Is GetType(Short) OrElse valueType Is GetType(Double) OrElse valueType Is GetType(Single) OrElse valueType Is GetType(Decimal)
         End Function
 
-        Private Function CreateCommand(ByVal sql As String, ByVal parameters As Dictionary(Of String, Object)) As SqliteCommand
-            If moSqlite Is Nothing Then Throw New ObjectDisposedException(Me.GetType().Name)
-            Dim oCommand As SqliteCommand = moSqlite.CreateCommand()
+        ''' <summary>
+        ''' A command for the text with its placeholders bound. On PostgreSQL a text value is sent
+        ''' untyped, so that the server types it from its place as it types a quoted literal, and
+        ''' "LIKE @dal1" with the program's wildcards becomes the matching regular expression.
+        ''' </summary>
+        Private Function CreateCommand(ByVal sql As String) As DbCommand
+            If moDatabase Is Nothing Then Throw New ObjectDisposedException(Me.GetType().Name)
+            Dim oCommand As DbCommand = moDatabase.CreateCommand()
+            For Each oValue As KeyValuePair(Of String, Object) In SqlText.Parameters(sql)
+                Dim oParameter As DbParameter = oCommand.CreateParameter()
+                oParameter.ParameterName = oValue.Key
+                oParameter.Value = oValue.Value
+                If TypeOf oParameter Is NpgsqlParameter AndAlso TypeOf oValue.Value Is String Then
+                    CType(oParameter, NpgsqlParameter).NpgsqlDbType = NpgsqlDbType.Unknown
+                    Dim sLike As String = Regex.Replace(sql, "\bLIKE(\s+" & oValue.Key & "\b)", "~*$1", RegexOptions.IgnoreCase)
+                    If sLike <> sql Then
+                        sql = sLike
+                        oParameter.Value = LikeFunction.ToRegexPattern(CStr(oValue.Value))
+                    End If
+                End If
+                oCommand.Parameters.Add(oParameter)
+            Next
             oCommand.CommandText = sql
-            If parameters IsNot Nothing Then
-                For Each oParameter As KeyValuePair(Of String, Object) In parameters
-                    oCommand.Parameters.AddWithValue(oParameter.Key, oParameter.Value)
-                Next
-            End If
             Return oCommand
         End Function
 
@@ -229,10 +269,7 @@ Namespace GaltaRio.Lib.DI_LibDAL.Connection
         ''' Names the dataset after the database file it now lives in.
         ''' </summary>
         Public Sub InsertNewDBFileName(ByVal datasetPrefix As String, ByVal fileName As String)
-            Dim oParameters As New Dictionary(Of String, Object)
-            oParameters.Add("@name", fileName)
-            oParameters.Add("@prefix", GetTablePrefix(datasetPrefix).TrimEnd("_"c))
-            ExecuteNonQuery("UPDATE " & DATASETS_TABLE & " SET AvlDB_Name = @name WHERE AvlDB_Prefix = @prefix", oParameters)
+            ExecuteNonQuery("UPDATE " & DATASETS_TABLE & " SET AvlDB_Name = " & SqlText.Value(fileName) & " WHERE AvlDB_Prefix = " & SqlText.Value(GetTablePrefix(datasetPrefix).TrimEnd("_"c)))
         End Sub
 
         ''' <summary>

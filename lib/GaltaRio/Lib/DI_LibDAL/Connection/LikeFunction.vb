@@ -31,7 +31,7 @@ Namespace GaltaRio.Lib.DI_LibDAL.Connection
             End SyncLock
         End Function
 
-        Private Shared Function ToRegexPattern(ByVal pattern As String) As String
+        Friend Shared Function ToRegexPattern(ByVal pattern As String) As String
             Dim sResult As New Text.StringBuilder("^")
             Dim i As Integer = 0
             While i < pattern.Length

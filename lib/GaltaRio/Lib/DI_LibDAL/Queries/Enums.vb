@@ -23,8 +23,9 @@ Namespace GaltaRio.Lib.DI_LibDAL.Queries
     End Enum
 
     ''' <summary>
-    ''' Which column the filter text of a query applies to; None (or NotSet) means no filter.
-    ''' The callers pass 0 and All with a list of NIds, so they share the value of NId.
+    ''' Which column the filter text of a query applies to; None (or NotSet) with no text means no
+    ''' filter. The callers pass 0 and All with a list of NIds, so they share the value of NId;
+    ''' the calculations pass None with a list of NIds to GetArea and GetSubgroupVals.
     ''' </summary>
     Public Enum FilterFieldType
         None = -1

@@ -55,6 +55,20 @@ Namespace GaltaRio.Lib.DI_LibDAL.Queries
         End Function
 
         ''' <summary>
+        ''' The links of the classifications of one kind (of all kinds for All ...) to their IUS:
+        ''' IC_NId, IUSNId, Indicator_NId, Unit_NId, Subgroup_Val_NId, Indicator_Name, Unit_Name,
+        ''' Subgroup_Val, Indicator_Global.
+        ''' </summary>
+        Public Function GetIUSOfICType(ByVal icType As ICType) As String
+            Return "SELECT C.IC_NId, IUS.IUSNId, IUS.Indicator_NId, IUS.Unit_NId, IUS.Subgroup_Val_NId, I.Indicator_Name, U.Unit_Name, S.Subgroup_Val, I.Indicator_Global" _
+                & " FROM ((" & IUSFrom().Substring(" FROM ".Length) & ")" _
+                & " INNER JOIN " & moQueries.TableName("Indicator_Classifications_IUS") & " CI ON CI.IUSNId = IUS.IUSNId)" _
+                & " INNER JOIN " & moQueries.LanguageTableName("Indicator_Classifications") & " C ON C.IC_NId = CI.IC_NId" _
+                & " WHERE 1 = 1" & IndicatorClassificationQueries.TypeFilter(icType) _
+                & " ORDER BY I.Indicator_Name, U.Unit_Name, S.Subgroup_Val_Order"
+        End Function
+
+        ''' <summary>
         ''' The IUS of indicators, IUSNId first, with the columns of GetIUS Heavy.
         ''' </summary>
         Public Function GetIUSFromIndicator(ByVal indicatorNIds As String) As String

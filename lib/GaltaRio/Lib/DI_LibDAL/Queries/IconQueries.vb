@@ -16,7 +16,7 @@ Namespace GaltaRio.Lib.DI_LibDAL.Queries
         ''' Element_Type, Element_Icon (image bytes).
         ''' </summary>
         Public Function GetIcon(ByVal elementNIds As String, ByVal elementType As IconElementType) As String
-            Return "SELECT Icon_NId, Icon_Type, Icon_Dimension, Element_NId, Element_Type, Element_Icon FROM " & moQueries.TableName("Icons") & " WHERE " & SqlText.InFilter("Element_NId", elementNIds) & " AND Element_Type = " & CInt(elementType).ToString() & " ORDER BY Icon_NId"
+            Return "SELECT Icon_NId, Icon_Type, Icon_Dimension, Element_NId, Element_Type, Element_Icon FROM " & moQueries.TableName("Icons") & " WHERE " & SqlText.InFilter("Element_NId", elementNIds) & " AND Element_Type = " & SqlText.Value(CInt(elementType)) & " ORDER BY Icon_NId"
         End Function
 
         ''' <summary>

@@ -26,9 +26,9 @@ Namespace GaltaRio.Lib.DI_LibDAL.Queries
         ''' <summary>
         ''' "AND C.IC_Type = n" for the seven stored kinds; nothing for the others (All ...).
         ''' </summary>
-        Private Shared Function TypeFilter(ByVal icType As ICType) As String
+        Friend Shared Function TypeFilter(ByVal icType As ICType) As String
             If icType >= ICType.Sector AndAlso icType <= ICType.Convention Then
-                Return " AND C.IC_Type = " & CInt(icType).ToString()
+                Return " AND C.IC_Type = " & SqlText.Value(CInt(icType))
             End If
             Return String.Empty
         End Function
@@ -53,7 +53,7 @@ Namespace GaltaRio.Lib.DI_LibDAL.Queries
         ''' The children of one classification (-1 for the roots) of one kind.
         ''' </summary>
         Public Function GetICForParentNIdAndICType(ByVal icType As ICType, ByVal parentNId As Integer) As String
-            Return "SELECT " & ICColumns(FieldSelection.Minimum) & " FROM " & moQueries.LanguageTableName("Indicator_Classifications") & " C WHERE C.IC_Parent_NId = " & parentNId.ToString() & TypeFilter(icType) & " ORDER BY C.IC_Order, C.IC_Name"
+            Return "SELECT " & ICColumns(FieldSelection.Minimum) & " FROM " & moQueries.LanguageTableName("Indicator_Classifications") & " C WHERE C.IC_Parent_NId = " & SqlText.Value(parentNId) & TypeFilter(icType) & " ORDER BY C.IC_Order, C.IC_Name"
         End Function
 
         ''' <summary>

@@ -27,7 +27,7 @@ Namespace GaltaRio.Lib.DI_LibDAL.Queries
             If SqlText.SplitList(dataNIds).Count > 0 Then sSQL &= " AND " & SqlText.InFilter("ND.Data_NId", dataNIds)
             If SqlText.SplitList(profileNIds).Count > 0 Then sSQL &= " AND " & SqlText.InFilter("N.Profile_NId", profileNIds)
             If SqlText.SplitList(classificationNIds).Count > 0 Then sSQL &= " AND " & SqlText.InFilter("N.Classification_NId", classificationNIds)
-            If status = CheckedStatus.Checked Then sSQL &= " AND N.Notes_Approved <> 0"
+            If status = CheckedStatus.Checked Then sSQL &= " AND N.Notes_Approved <> " & SqlText.Value(False)
             Return sSQL & " ORDER BY ND.Data_NId, ND.Notes_NId"
         End Function
 

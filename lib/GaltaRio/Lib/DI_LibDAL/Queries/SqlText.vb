@@ -1,13 +1,44 @@
+Imports System.Collections.Concurrent
+Imports System.Text.RegularExpressions
+
 Namespace GaltaRio.Lib.DI_LibDAL.Queries
 
     ''' <summary>
-    ''' Puts the values that the callers hand to the query builders into SQL text: numbers stay
-    ''' numbers, everything else becomes a quoted literal.
+    ''' Puts the values that the callers hand to the query builders into SQL text as placeholders
+    ''' (@dal1, @dal2 ...), unique in the process; DIConnection binds the recorded values as
+    ''' command parameters wherever the text is run. The builders still return plain SQL text, which
+    ''' callers may extend.
     ''' </summary>
     Friend NotInheritable Class SqlText
 
+        Private Shared mlLastPlaceholder As Long
+        Private Shared ReadOnly moValues As New ConcurrentDictionary(Of String, Object)
+        Private Shared ReadOnly moPlaceholder As New Regex("@dal[0-9]+\b", RegexOptions.CultureInvariant)
+
         Private Sub New()
         End Sub
+
+        ''' <summary>
+        ''' A new placeholder for one value.
+        ''' </summary>
+        Public Shared Function Value(ByVal data As Object) As String
+            Dim sName As String = "@dal" & Threading.Interlocked.Increment(mlLastPlaceholder).ToString(Globalization.CultureInfo.InvariantCulture)
+            moValues(sName) = data
+            Return sName
+        End Function
+
+        ''' <summary>
+        ''' The placeholders in the text with their values; text without placeholders (the
+        ''' program's own SQL) gives none.
+        ''' </summary>
+        Public Shared Function Parameters(ByVal sql As String) As Dictionary(Of String, Object)
+            Dim oParameters As New Dictionary(Of String, Object)
+            For Each oMatch As Match In moPlaceholder.Matches(sql)
+                Dim oValue As Object = Nothing
+                If Not oParameters.ContainsKey(oMatch.Value) AndAlso moValues.TryGetValue(oMatch.Value, oValue) Then oParameters.Add(oMatch.Value, oValue)
+            Next
+            Return oParameters
+        End Function
 
         ''' <summary>
         ''' Letters, digits and underscores only, for prefixes and suffixes of table names.
@@ -18,10 +49,6 @@ Namespace GaltaRio.Lib.DI_LibDAL.Queries
                 If Char.IsLetterOrDigit(chValue) OrElse chValue = "_"c Then sResult.Append(chValue)
             Next
             Return sResult.ToString()
-        End Function
-
-        Public Shared Function Literal(ByVal value As String) As String
-            Return "'" & CStr(value).Replace("'", "''") & "'"
         End Function
 
         ''' <summary>
@@ -70,18 +97,13 @@ Namespace GaltaRio.Lib.DI_LibDAL.Queries
         End Function
 
         ''' <summary>
-        ''' A list for IN (...): whole numbers as they are, other items quoted. An empty list
-        ''' gives NULL, which matches nothing.
+        ''' A list for IN (...): one placeholder per item. An empty list gives NULL, which matches
+        ''' nothing.
         ''' </summary>
         Public Shared Function InList(ByVal list As String) As String
             Dim oValues As New List(Of String)
             For Each sItem As String In SplitList(list)
-                Dim lNumber As Long
-                If Long.TryParse(sItem, Globalization.NumberStyles.AllowLeadingSign, Globalization.CultureInfo.InvariantCulture, lNumber) Then
-                    oValues.Add(lNumber.ToString(Globalization.CultureInfo.InvariantCulture))
-                Else
-                    oValues.Add(Literal(sItem))
-                End If
+                oValues.Add(Value(sItem))
             Next
             If oValues.Count = 0 Then Return "NULL"
             Return String.Join(",", oValues.ToArray())
@@ -101,7 +123,7 @@ Namespace GaltaRio.Lib.DI_LibDAL.Queries
         Public Shared Function LikeFilter(ByVal column As String, ByVal list As String) As String
             Dim oTerms As New List(Of String)
             For Each sItem As String In SplitList(list)
-                oTerms.Add(column & " LIKE " & Literal(sItem))
+                oTerms.Add(column & " LIKE " & Value(sItem))
             Next
             If oTerms.Count = 0 Then Return "1 = 0"
             Return "(" & String.Join(" OR ", oTerms.ToArray()) & ")"

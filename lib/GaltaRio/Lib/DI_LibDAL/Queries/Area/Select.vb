@@ -12,6 +12,7 @@ Namespace GaltaRio.Lib.DI_LibDAL.Queries.Area
 
         Public Enum MapFilterFieldType
             Area_Level
+            Area_NId
         End Enum
 
         Private moQueries As DIQueries
@@ -26,13 +27,16 @@ Namespace GaltaRio.Lib.DI_LibDAL.Queries.Area
 
         ''' <summary>
         ''' Areas: Area_NId, Area_Parent_NId, Area_ID, Area_Name, Area_GId, Area_Level,
-        ''' Area_Global. NId filters on Area_NId, Name on Area_Name (patterns), AreaId on Area_ID.
+        ''' Area_Global. NId (and None with a list) filters on Area_NId, Name on Area_Name
+        ''' (patterns), AreaId on Area_ID.
         ''' </summary>
         Public Function GetArea(ByVal filterType As FilterFieldType, ByVal filterText As String, Optional ByVal orderType As OrderBy = OrderBy.AreaName) As String
             Dim sSQL As String = "SELECT " & AreaColumns() & " FROM " & moQueries.LanguageTableName("Area") & " A"
             Select Case filterType
                 Case FilterFieldType.NId
                     sSQL &= " WHERE " & SqlText.InFilter("A.Area_NId", filterText)
+                Case FilterFieldType.None
+                    If SqlText.SplitList(filterText).Count > 0 Then sSQL &= " WHERE " & SqlText.InFilter("A.Area_NId", filterText)
                 Case FilterFieldType.Name
                     sSQL &= " WHERE " & SqlText.LikeFilter("A.Area_Name", filterText)
                 Case FilterFieldType.AreaId
@@ -66,7 +70,7 @@ Namespace GaltaRio.Lib.DI_LibDAL.Queries.Area
         End Function
 
         ''' <summary>
-        ''' Map layers holding areas of the given levels: Layer_NId, Layer_Name, Layer_Type,
+        ''' Map layers holding areas of the given levels (Area_Level) or the given areas (Area_NId): Layer_NId, Layer_Name, Layer_Type,
         ''' Start_Date, End_Date, MinX, MinY, MaxX, MaxY; Heavy adds Layer_Size, Layer_Shp,
         ''' Layer_Shx, Layer_Dbf and Metadata_Text.
         ''' </summary>
@@ -77,7 +81,7 @@ Namespace GaltaRio.Lib.DI_LibDAL.Queries.Area
             End If
             sSQL &= " FROM " & moQueries.TableName("Area_Map_Layer") & " L LEFT JOIN " & moQueries.LanguageTableName("Area_Map_Metadata") & " M ON M.Layer_NId = L.Layer_NId"
             sSQL &= " WHERE L.Layer_NId IN (SELECT AM.Layer_NId FROM " & moQueries.TableName("Area_Map") & " AM INNER JOIN " & moQueries.LanguageTableName("Area") & " A ON A.Area_NId = AM.Area_NId"
-            sSQL &= " WHERE " & SqlText.InFilter("A.Area_Level", filterText) & ")"
+            sSQL &= " WHERE " & SqlText.InFilter(If(mapFilterType = MapFilterFieldType.Area_NId, "AM.Area_NId", "A.Area_Level"), filterText) & ")"
             Return sSQL & " ORDER BY M.Layer_Name"
         End Function
 

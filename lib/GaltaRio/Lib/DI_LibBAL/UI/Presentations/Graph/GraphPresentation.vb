@@ -5,7 +5,10 @@ Imports GaltaRio.Lib.DI_LibBAL.UI.Presentations.Common
 Imports GaltaRio.Lib.DI_LibBAL.UI.Presentations.Table
 Imports GaltaRio.Lib.DI_LibDAL.Connection
 Imports GaltaRio.Lib.DI_LibDAL.Queries
+Imports SpreadsheetGear
 Imports SpreadsheetGear.Charts
+Imports SpreadsheetGear.Shapes
+Imports System.Drawing.Imaging
 
 Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Graph
 
@@ -98,39 +101,164 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Graph
 
 #Region "Generation"
 
-        ''' <summary>Writes the chart workbook into the folder under the file name and returns that name ("" on failure).</summary>
+        ''' <summary>The chart stands on the first sheet; the table on TablePresentation.XLSSheetIndex.</summary>
+        Private Const CHART_SHEET_INDEX As Integer = 0
+
+        ''' <summary>
+        ''' Writes the table into the workbook folder\fileName (a copy of the graph template), adds
+        ''' the chart over it, applies GraphAppearence and returns the workbook's file name ("" when
+        ''' no table was written).
+        ''' </summary>
         Public Function GenerateGraph(ByVal folder As String, ByVal fileName As String) As String
-            Throw New NotImplementedException()
+            Dim sFileName As String = TablePresentation.GeneratePresentation(folder, fileName)
+            If String.IsNullOrEmpty(sFileName) Then Return String.Empty
+            CreateChartAndSetDataRange(Path.Combine(folder, sFileName))
+            ApplyTemplate(Path.Combine(folder, sFileName))
+            Return sFileName
         End Function
 
-        ''' <summary>Writes the chart picture into the folder and returns the picture's file name.</summary>
+        ''' <summary>Writes the chart picture (PNG, Width by Height) into the folder and returns the picture's file name.</summary>
         Public Function GenerateGraph(ByVal folder As String, ByVal asImage As Boolean) As String
-            Throw New NotImplementedException()
+            ' The chart is built in a workbook of its own, which is dropped once it is drawn.
+            Dim oWorkbook As IWorkbook = Factory.GetWorkbook()
+            Do While oWorkbook.Worksheets.Count <= TablePresentation.XLSSheetIndex
+                oWorkbook.Worksheets.Add()
+            Loop
+            Dim sWorkbook As String = Path.Combine(folder, Path.GetRandomFileName() & ".xls")
+            oWorkbook.SaveAs(sWorkbook, FileFormat.Excel8)
+            oWorkbook.Close()
+            sWorkbook = Path.Combine(folder, GenerateGraph(folder, Path.GetFileName(sWorkbook)))
+            Dim sImage As String = Path.ChangeExtension(sWorkbook, ".png")
+            Using oImage As Image = GenerateGraphImage(sWorkbook)
+                oImage.Save(sImage, ImageFormat.Png)
+            End Using
+            File.Delete(sWorkbook)
+            Return Path.GetFileName(sImage)
         End Function
 
-        ''' <summary>Applies GraphAppearence to the chart of a saved workbook.</summary>
+        ''' <summary>Applies GraphAppearence and the title to the chart of a saved workbook.</summary>
         Public Sub ApplyTemplate(ByVal workbookFileNameWPath As String)
-            Throw New NotImplementedException()
+            EditChart(workbookFileNameWPath, AddressOf FormatChart)
         End Sub
 
-        ''' <summary>Adds the chart over the data of a saved workbook.</summary>
+        ''' <summary>Puts a new chart of SpreadsheetGearChartType, Width by Height, over the table of a saved workbook.</summary>
         Public Sub CreateChartAndSetDataRange(ByVal workbookFileNameWPath As String)
-            Throw New NotImplementedException()
+            Dim oWorkbook As IWorkbook = Factory.GetWorkbook(workbookFileNameWPath)
+            Try
+                Dim oSheet As IWorksheet = oWorkbook.Worksheets(CHART_SHEET_INDEX)
+                For Each oShape As IShape In oSheet.Shapes
+                    oShape.Delete()
+                Next
+                Dim oChart As IChart = oSheet.Shapes.AddChart(10, 10, Width * 0.75, Height * 0.75).Chart
+                oChart.SetSourceData(oWorkbook.Worksheets(TablePresentation.XLSSheetIndex).UsedRange, RowCol.Columns)
+                oChart.ChartType = SpreadsheetGearChartType
+                oSheet.Select()
+                oWorkbook.Save()
+            Finally
+                oWorkbook.Close()
+            End Try
         End Sub
 
         ''' <summary>Writes the title and subtitle into the chart of a saved workbook.</summary>
         Public Sub UpdateTitle(ByVal workbookFileNameWPath As String)
-            Throw New NotImplementedException()
+            EditChart(workbookFileNameWPath, AddressOf SetTitle)
         End Sub
 
         ''' <summary>Picture of the chart of a saved workbook, Width by Height.</summary>
         Public Function GenerateGraphImage(ByVal workbookFileNameWPath As String) As Image
-            Throw New NotImplementedException()
+            Dim oWorkbook As IWorkbook = Factory.GetWorkbook(workbookFileNameWPath)
+            Try
+                Return FirstChart(oWorkbook).GetImage(Width, Height)
+            Finally
+                oWorkbook.Close()
+            End Try
         End Function
 
-        ''' <summary>Writes a JPEG picture of the chart of a saved workbook (Excel path).</summary>
+        ''' <summary>Writes a JPEG picture of the chart of a saved workbook.</summary>
         Public Sub GenerateGraphImageFromExcel(ByVal workbookFileNameWPath As String, ByVal imageFileNameWPath As String)
-            Throw New NotImplementedException()
+            Using oImage As Image = GenerateGraphImage(workbookFileNameWPath)
+                oImage.Save(imageFileNameWPath, ImageFormat.Jpeg)
+            End Using
+        End Sub
+
+        Private Shared Function FirstChart(ByVal workbook As IWorkbook) As IShape
+            For i As Integer = 0 To workbook.Worksheets.Count - 1
+                For Each oShape As IShape In workbook.Worksheets(i).Shapes
+                    If oShape.Chart IsNot Nothing Then Return oShape
+                Next
+            Next
+            Return Nothing
+        End Function
+
+        Private Shared Sub EditChart(ByVal workbookFileNameWPath As String, ByVal edit As Action(Of IChart))
+            Dim oWorkbook As IWorkbook = Factory.GetWorkbook(workbookFileNameWPath)
+            Try
+                edit(FirstChart(oWorkbook).Chart)
+                oWorkbook.Save()
+            Finally
+                oWorkbook.Close()
+            End Try
+        End Sub
+
+        ''' <summary>The title (first line) and the subtitle (second line), shown when the template shows the title.</summary>
+        Private Sub SetTitle(ByVal chart As IChart)
+            Dim sText As String = TablePresentation.Title
+            If Not String.IsNullOrEmpty(TablePresentation.Subtitle) Then sText = If(String.IsNullOrEmpty(sText), TablePresentation.Subtitle, sText & vbLf & TablePresentation.Subtitle)
+            chart.ChartTitle.Text = If(sText, String.Empty)
+            chart.HasTitle = GraphAppearence.TitleSetting.Show AndAlso Not String.IsNullOrEmpty(sText)
+        End Sub
+
+        Private Sub FormatChart(ByVal chart As IChart)
+            SetTitle(chart)
+            SetElement(chart.ChartTitle, GraphAppearence.TitleSetting.FontTemplate, Color.Empty)
+            chart.ChartTitle.Alignment = GraphAppearence.TitleSetting.ElementAlignment
+
+            chart.HasLegend = GraphAppearence.Legends.Show
+            chart.Legend.Position = GraphAppearence.Legends.ElementPosition
+            SetElement(chart.Legend, GraphAppearence.Legends.FontTemplate, Color.Empty)
+
+            SetAxis(chart.Axes(AxisType.Category), GraphAppearence.XAxis)
+            SetAxis(chart.Axes(AxisType.Value), GraphAppearence.YAxis)
+            With chart.Axes(AxisType.Value)
+                .HasMajorGridlines = GraphAppearence.Grid.Show
+                .MajorGridlines.Color = ColorTranslator.FromHtml(GraphAppearence.Grid.LineColor)
+                .MajorGridlines.Weight = GraphAppearence.Grid.LineWidth
+                ' LineDrawStyle numbers its members as DashStyle does (Solid, Dash, Dot, DashDot, DashDotDot).
+                .MajorGridlines.DashStyle = CType(GraphAppearence.Grid.LineStyle, Drawing2D.DashStyle)
+            End With
+
+            SetElement(chart.ChartArea, GraphAppearence.ChartArea.FontTemplate, Color.White)
+            SetElement(chart.PlotArea, GraphAppearence.PlotArea.FontTemplate, Color.Empty)
+
+            ' The "data labels" of the graph toolbar are the values written beside the points.
+            chart.HasDataLabels = GraphAppearence.Footnotes.Show
+            SetFont(chart.DataLabelFont, GraphAppearence.Footnotes.FontTemplate)
+        End Sub
+
+        Private Shared Sub SetFont(ByVal font As IChartFont, ByVal setting As FontSetting)
+            font.Name = setting.FontName
+            font.Size = setting.FontSize
+            font.Bold = (setting.FontStyle And FontStyle.Bold) = FontStyle.Bold
+            font.Italic = (setting.FontStyle And FontStyle.Italic) = FontStyle.Italic
+            font.Color = setting.ForeColor
+        End Sub
+
+        ''' <summary>Font, fill (the back colour when shown, else defaultFill) and border (none for CellBorderStyle.None).</summary>
+        Private Shared Sub SetElement(ByVal element As IChartElement, ByVal setting As FontSetting, ByVal defaultFill As Color)
+            SetFont(element.Font, setting)
+            element.FillColor = If(setting.ShowBackColor, setting.BackColor, defaultFill)
+            element.BorderColor = If(setting.BorderStyle = FontSetting.CellBorderStyle.None, Color.Empty, ColorTranslator.FromHtml(setting.BorderColor))
+        End Sub
+
+        Private Shared Sub SetAxis(ByVal axis As IAxis, ByVal setting As AxisSetting)
+            axis.Visible = setting.Show
+            SetFont(axis.TickLabelFont, setting.FontTemplate)
+            Select Case setting.Orientation
+                Case TextOrientation.VerticalLeftFacing : axis.TickLabelOrientation = 90
+                Case TextOrientation.VerticalRightFacing : axis.TickLabelOrientation = -90
+                Case TextOrientation.CustomOrientation : axis.TickLabelOrientation = setting.OrientationAngle
+                Case Else : axis.TickLabelOrientation = 0
+            End Select
         End Sub
 
 #End Region

@@ -44,13 +44,15 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map
         MultibarChart = 2
     End Enum
 
-    ''' <summary>What the series of a chart theme stand for.</summary>
+    ''' <summary>What the series of a chart theme stand for: its subgroups, or the sources of one subgroup.
+    ''' The "series by" list offers cht_Series_Times and cht_Series_Areas; "Time" switches back to the
+    ''' subgroups. The order makes Enum.GetName give Subgroup and Source, the names the list shows.</summary>
     Public Enum ChartSeriesType
+        Time = 0
+        cht_Series_Times = 0
         Subgroup = 0
-        cht_Series_Areas = 0
-        Time = 1
-        cht_Series_Times = 1
-        Source = 2
+        Source = 1
+        cht_Series_Areas = 1
     End Enum
 
     ''' <summary>Layer and shape kinds. 1, 3 and 5 are the shapefile codes of point, polyline and polygon

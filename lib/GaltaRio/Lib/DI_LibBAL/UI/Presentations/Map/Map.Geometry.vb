@@ -82,9 +82,10 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map
             If Not bFirst Then moCurrentExtent = ToMapExtent(oBox)
         End Sub
 
-        ''' <summary>Zooms about the centre; a factor below 1 zooms in (0.8 shows 80 % of the width).</summary>
+        ''' <summary>Zooms about the centre by a magnification: above 1 zooms in (1.2 shows 1/1.2 of the
+        ''' width), below 1 zooms out.</summary>
         Public Sub zoom(ByVal factor As Single)
-            Dim fWidth As Single = moCurrentExtent.Width * factor, fHeight As Single = moCurrentExtent.Height * factor
+            Dim fWidth As Single = moCurrentExtent.Width / factor, fHeight As Single = moCurrentExtent.Height / factor
             moCurrentExtent = New RectangleF(moCurrentExtent.X + (moCurrentExtent.Width - fWidth) / 2, _
                                              moCurrentExtent.Y - (moCurrentExtent.Height - fHeight) / 2, fWidth, fHeight)
         End Sub
@@ -205,10 +206,11 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map
             Return CSng(2 * EARTH_RADIUS_KM * Math.Asin(Math.Min(1, Math.Sqrt(dH))))
         End Function
 
-        ''' <summary>A circle of the given radius in km around a map point, as a closed ring of map points.</summary>
+        ''' <summary>A circle of the given size in km (its diameter: the map window passes twice the radius
+        ''' typed) around a map point, as a closed ring of map points.</summary>
         Public Function GetPointBuffer(ByVal point As PointF, ByVal radius As Single) As PointF()
             Dim oRing(BUFFER_POINTS) As PointF
-            Dim dLatRadius As Double = radius / EARTH_RADIUS_KM * 180 / Math.PI
+            Dim dLatRadius As Double = radius / 2 / EARTH_RADIUS_KM * 180 / Math.PI
             Dim dLonRadius As Double = dLatRadius / Math.Max(0.01, Math.Cos(point.Y * Math.PI / 180))
             For i As Integer = 0 To BUFFER_POINTS
                 Dim dAngle As Double = 2 * Math.PI * i / BUFFER_POINTS
@@ -217,21 +219,37 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map
             Return oRing
         End Function
 
-        ''' <summary>A buffer layer of circles of the given radius (km) around the points clicked on the map.</summary>
+        ''' <summary>A buffer layer around the points clicked on the drawn map (pixels): a circle of the size
+        ''' (km, as GetPointBuffer) around each point, or with a line style circles along the line through them.</summary>
         Public Function CreateBufferLayer(ByVal points() As PointF, ByVal radius As Single, ByVal style As BufferStyle, ByVal name As String) As Layer
             Dim oLayer As Layer = NewBufferLayer(name)
+            Dim oCentres As New List(Of PointF)
             For i As Integer = 0 To points.Length - 1
-                AddBuffer(oLayer, (i + 1).ToString(), "", points(i), radius)
+                oCentres.Add(PointToClient(points(i).X, points(i).Y))
+                If style <> BufferStyle.Buffers AndAlso i > 0 Then
+                    Dim oFrom As PointF = PointToClient(points(i - 1).X, points(i - 1).Y), oTo As PointF = oCentres(oCentres.Count - 1)
+                    Dim iSteps As Integer = CInt(Math.Ceiling(4 * GetDistance(oFrom.X, oFrom.Y, oTo.X, oTo.Y) / Math.Max(0.001, radius)))
+                    For j As Integer = 1 To iSteps - 1
+                        oCentres.Insert(oCentres.Count - 1, New PointF(oFrom.X + (oTo.X - oFrom.X) * j / iSteps, oFrom.Y + (oTo.Y - oFrom.Y) * j / iSteps))
+                    Next
+                End If
             Next
+            If style = BufferStyle.Buffers Then
+                For i As Integer = 0 To oCentres.Count - 1
+                    AddBuffer(oLayer, (i + 1).ToString(), name, New PointF() {oCentres(i)}, radius)
+                Next
+            Else
+                AddBuffer(oLayer, "1", name, oCentres.ToArray(), radius)
+            End If
             FinishBufferLayer(oLayer)
             Return oLayer
         End Function
 
-        ''' <summary>A buffer layer of circles of the given radius (km) around each area of the reference layer.</summary>
+        ''' <summary>A buffer layer of circles of the given size (km, as GetPointBuffer) around each area of the reference layer.</summary>
         Public Function CreateBufferLayer(ByVal referenceLayer As Layer, ByVal radius As Single) As Layer
             Dim oLayer As Layer = NewBufferLayer(referenceLayer.LayerName)
             For Each oShape As Shape In referenceLayer.Records.Values
-                AddBuffer(oLayer, oShape.AreaId, oShape.AreaName, oShape.Centroid, radius)
+                AddBuffer(oLayer, oShape.AreaId, oShape.AreaName, New PointF() {oShape.Centroid}, radius)
             Next
             FinishBufferLayer(oLayer)
             Return oLayer
@@ -246,11 +264,13 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map
             Return oLayer
         End Function
 
-        Private Sub AddBuffer(ByVal layer As Layer, ByVal areaId As String, ByVal areaName As String, ByVal centre As PointF, ByVal radius As Single)
+        Private Sub AddBuffer(ByVal layer As Layer, ByVal areaId As String, ByVal areaName As String, ByVal centres() As PointF, ByVal radius As Single)
             Dim oShape As New Shape
             oShape.AreaId = areaId
             oShape.AreaName = areaName
-            oShape.Parts.Add(GetPointBuffer(centre, radius))
+            For Each oCentre As PointF In centres
+                oShape.Parts.Add(GetPointBuffer(oCentre, radius))
+            Next
             ShapeFileReader.SetShapeBounds(oShape)
             layer.Records(areaId) = oShape
         End Sub

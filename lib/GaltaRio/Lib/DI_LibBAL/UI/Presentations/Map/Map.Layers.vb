@@ -30,14 +30,17 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map
             Next
         End Sub
 
-        ''' <summary>The map layers of every area level, with their shapefile bytes.</summary>
-        Private Shared Function GetMapLayers(ByVal dbConnection As DIConnection, ByVal dbQueries As DIQueries) As DataTable
-            Dim oLevels As New List(Of String)
-            For Each oRow As DataRow In dbConnection.ExecuteDataTable(dbQueries.Area.GetAreaLevel(FilterFieldType.None, String.Empty)).Rows
-                oLevels.Add(oRow("Area_Level").ToString())
-            Next
-            If oLevels.Count = 0 Then Return New DataTable()
-            Return dbConnection.ExecuteDataTable(dbQueries.Area.GetAreaMapLayer(Global.GaltaRio.Lib.DI_LibDAL.Queries.Area.Select.MapFilterFieldType.Area_Level, String.Join(",", oLevels.ToArray()), FieldSelection.Heavy))
+        ''' <summary>The map layers of the area levels (a comma list; every level when empty), with their shapefile bytes.</summary>
+        Private Shared Function GetMapLayers(ByVal dbConnection As DIConnection, ByVal dbQueries As DIQueries, Optional ByVal areaLevels As String = "") As DataTable
+            If areaLevels = "" Then
+                Dim oLevels As New List(Of String)
+                For Each oRow As DataRow In dbConnection.ExecuteDataTable(dbQueries.Area.GetAreaLevel(FilterFieldType.None, String.Empty)).Rows
+                    oLevels.Add(oRow("Area_Level").ToString())
+                Next
+                If oLevels.Count = 0 Then Return New DataTable()
+                areaLevels = String.Join(",", oLevels.ToArray())
+            End If
+            Return dbConnection.ExecuteDataTable(dbQueries.Area.GetAreaMapLayer(Global.GaltaRio.Lib.DI_LibDAL.Queries.Area.Select.MapFilterFieldType.Area_Level, areaLevels, FieldSelection.Heavy))
         End Function
 
         ''' <summary>Writes the three files of one layer row; a file already there with the same size is kept,
@@ -82,9 +85,60 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map
             SetFullExtent()
         End Sub
 
-        ''' <summary>Adds the layer of the sub-areas of an area (drill down).</summary>
+        ''' <summary>Drills down into an area: adds, over its layer, a layer of the shapes of its sub-areas
+        ''' taken from the database map layers of the next area level.</summary>
         Public Sub AddSubAreasByParentAreaID(ByVal areaId As String, ByVal layerId As String)
-            Throw New NotImplementedException()
+            Dim oParentLayer As Layer = moLayers(layerId)
+            Dim sLayerId As String = layerId & "_" & areaId
+            If oParentLayer Is Nothing OrElse moLayers(sLayerId) IsNot Nothing Then Exit Sub
+            Dim oAreas As DataTable = moDIConnection.ExecuteDataTable(moDIQueries.Area.GetArea(FilterFieldType.None, String.Empty))
+            Dim oParent As DataRow = Nothing
+            For Each oRow As DataRow In oAreas.Rows
+                If oRow("Area_ID").ToString() = areaId Then oParent = oRow
+            Next
+            If oParent Is Nothing Then Exit Sub
+            Dim oChildren As New List(Of String)
+            For Each oRow As DataRow In oAreas.Rows
+                If oRow("Area_Parent_NId").ToString() = oParent("Area_NId").ToString() Then oChildren.Add(oRow("Area_ID").ToString())
+            Next
+            Dim oSubLayer As New Layer
+            oSubLayer.ID = sLayerId
+            oSubLayer.LayerName = oParent("Area_Name").ToString()
+            oSubLayer.LayerPath = msSpatialMapFolder
+            oSubLayer.LayerType = oParentLayer.LayerType
+            oSubLayer.IsDrilledDown = True
+            oSubLayer.FillColor = oParentLayer.FillColor
+            oSubLayer.BorderColor = oParentLayer.BorderColor
+            For Each oRow As DataRow In GetMapLayers(moDIConnection, moDIQueries, (CInt(oParent("Area_Level")) + 1).ToString()).Rows
+                WriteShapeFile(oRow, msSpatialMapFolder)
+                Dim oLevelLayer As Layer = ShapeFileReader.ReadShapefile(msSpatialMapFolder, oRow("Layer_Name").ToString())
+                For Each oShape As Shape In oLevelLayer.Records.Values
+                    If oChildren.Contains(oShape.AreaId) AndAlso Not oSubLayer.Records.ContainsKey(oShape.AreaId) Then
+                        oSubLayer.Records.Add(oShape.AreaId, oShape)
+                        oSubLayer.Extent = If(oSubLayer.Records.Count = 1, oShape.Extent, RectangleF.Union(oSubLayer.Extent, oShape.Extent))
+                    End If
+                Next
+            Next
+            If oSubLayer.Records.Count = 0 Then Exit Sub
+            moLayers.Insert(moLayers.IndexOf(oParentLayer) + 1, oSubLayer)
+            oParentLayer.DrilledDownLayers.Add(sLayerId)
+        End Sub
+
+        ''' <summary>Adds, coarsest level first, the database map layers of the area levels of the data view.</summary>
+        Private Sub AddDataViewLayers()
+            Dim oLevels As New List(Of Integer)
+            For Each oRow As DataRow In GetData().Rows
+                Dim iLevel As Integer = CInt(oRow("Area_Level"))
+                If Not oLevels.Contains(iLevel) Then oLevels.Add(iLevel)
+            Next
+            oLevels.Sort()
+            For Each iLevel As Integer In oLevels
+                For Each oRow As DataRow In GetMapLayers(moDIConnection, moDIQueries, iLevel.ToString()).Rows
+                    If IsDBNull(oRow("Layer_Name")) OrElse moLayers(oRow("Layer_Name").ToString()) IsNot Nothing Then Continue For
+                    WriteShapeFile(oRow, msSpatialMapFolder)
+                    moLayers.AddSpatialLayer(msSpatialMapFolder, oRow("Layer_Name").ToString())
+                Next
+            Next
         End Sub
 
 #End Region
@@ -145,10 +199,16 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map
         ''' <summary>The label of an area after the layer's label fields: area ID, area name, and with a
         ''' theme its data value, unit, subgroup and time period, in the layer's letter case; one row each when multi-row.</summary>
         Public Function GetLabel(ByVal layer As Layer, ByVal shape As Shape, Optional ByVal theme As Theme = Nothing) As String
+            Return BuildLabel(layer.LabelField, layer.LabelMultirow, layer.LabelIndented, layer.LabelCase, shape, theme)
+        End Function
+
+        ''' <summary>A label of the fields (digits 0 to 5: area ID, area name, data value, unit, subgroup,
+        ''' time period) of an area; the last four come from the theme.</summary>
+        Private Shared Function BuildLabel(ByVal fields As String, ByVal multiRow As Boolean, ByVal indented As Boolean, ByVal letterCase As LabelCase, ByVal shape As Shape, ByVal theme As Theme) As String
             Dim oInfo As AreaInfo = Nothing
             If theme IsNot Nothing Then theme.AreaIndexes.TryGetValue(shape.AreaId, oInfo)
             Dim oParts As New List(Of String)
-            For Each cField As Char In layer.LabelField.Replace(",", "")
+            For Each cField As Char In fields.Replace(",", "")
                 Select Case cField
                     Case "0"c : oParts.Add(shape.AreaId)
                     Case "1"c : oParts.Add(shape.AreaName)
@@ -159,14 +219,14 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map
                 End Select
             Next
             For i As Integer = 0 To oParts.Count - 1
-                Select Case layer.LabelCase
+                Select Case letterCase
                     Case LabelCase.Upper : oParts(i) = oParts(i).ToUpper()
                     Case LabelCase.Lower : oParts(i) = oParts(i).ToLower()
                     Case LabelCase.Proper : oParts(i) = StrConv(oParts(i), VbStrConv.ProperCase)
                 End Select
-                If layer.LabelMultirow AndAlso layer.LabelIndented Then oParts(i) = New String(" "c, 2 * i) & oParts(i)
+                If multiRow AndAlso indented Then oParts(i) = New String(" "c, 2 * i) & oParts(i)
             Next
-            Return String.Join(If(layer.LabelMultirow, Environment.NewLine, " "), oParts.ToArray())
+            Return String.Join(If(multiRow, Environment.NewLine, " "), oParts.ToArray())
         End Function
 
 #End Region

@@ -1,21 +1,54 @@
 Imports System.Drawing.Imaging
+Imports System.Globalization
 Imports System.IO
+Imports System.Runtime.Serialization.Formatters.Binary
+Imports System.Security
+Imports System.Text
+Imports ICSharpCode.SharpZipLib.Zip
+Imports SpreadsheetGear
+Imports GaltaRio.Lib.DI_LibBAL.UI.Presentations.Common
 
 Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map
 
-    ' Start-up of a map, drawing, images, the presentation workbook and Google Earth files.
+    ' Start-up of a map, images, the presentation workbook and Google Earth files.
     Partial Public Class Map
 
-        ''' <summary>Reads the layers for the data view's areas from the spatial folder, the disputed
-        ''' boundaries and the custom feature layers, builds the default themes and sets the extents.</summary>
+        ''' <summary>Sets up a map: for a new map (showWizard False) it reads the database map layers of the
+        ''' data view's area levels into the spatial folder and the map, makes the colour theme of the data
+        ''' view's first indicator, unit and subgroup, takes its names as title and sets the extents; for
+        ''' any map it adds the disputed-boundary layers and the custom feature layers (.dif) of cflFolder.</summary>
         Public Sub Initialize(ByVal tempFolder As String, ByVal spatialMapFolder As String, ByVal cflFolder As String, Optional ByVal showWizard As Boolean = False)
-            Throw New NotImplementedException()
-        End Sub
-
-        ''' <summary>Draws layers, themes, custom features, selection and decorations at Width x Height for
-        ''' the current extent.</summary>
-        Public Sub DrawMap(ByVal fileName As String, ByVal g As Graphics)
-            Throw New NotImplementedException()
+            msImagePath = tempFolder
+            msCFLPath = cflFolder
+            If spatialMapFolder <> "" Then msSpatialMapFolder = spatialMapFolder
+            If Not Directory.Exists(tempFolder) Then Directory.CreateDirectory(tempFolder)
+            If moTemplateStyle Is Nothing Then moTemplateStyle = New StyleTemplate(Presentation.PresentationType.Map, False)
+            If Not showWizard Then
+                AddDataViewLayers()
+                Dim oData As DataTable = GetData()
+                If oData.Rows.Count > 0 Then
+                    Dim oRow As DataRow = oData.Rows(0)
+                    Dim oTheme As Theme = CreateTheme(oRow("Indicator_NId").ToString(), oRow("Unit_NId").ToString(), oRow("Subgroup_Val_NId").ToString(), ThemeType.Color)
+                    msTitle = oTheme.IndicatorName(0)
+                    msSubtitle = oTheme.SubgroupName(0) & " (" & oTheme.UnitName & ")"
+                End If
+                SetFullExtent()
+            End If
+            If msDIBFolderPath <> "" AndAlso Directory.Exists(msDIBFolderPath) AndAlso Not ContainsDIBLayers Then
+                For Each sFile As String In Directory.GetFiles(msDIBFolderPath, "*.shp")
+                    Dim oLayer As Layer = moLayers.AddShapeFile(msDIBFolderPath, Path.GetFileNameWithoutExtension(sFile))
+                    If oLayer IsNot Nothing Then oLayer.IsDIB = True
+                Next
+                ApplyDIBSettings(Path.Combine(msDIBFolderPath, DIBSettings.DIBSettingFileName))
+            End If
+            If cflFolder <> "" AndAlso Directory.Exists(cflFolder) Then
+                For Each sFile As String In Directory.GetFiles(cflFolder, "*.dif")
+                    If moCFL.Exists(Function(oCFL) String.Compare(oCFL.Name, Path.GetFileName(sFile), True) = 0) Then Continue For
+                    Using oStream As FileStream = File.OpenRead(sFile)
+                        moCFL.Add(CType(New BinaryFormatter().Deserialize(oStream), CustomFeature))
+                    End Using
+                Next
+            End If
         End Sub
 
         ''' <summary>Draws the map into &lt;folder&gt;\&lt;name&gt;.&lt;ext&gt; (png, jpg, gif or bmp), with the north
@@ -78,20 +111,58 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map
             End Select
         End Function
 
-        ''' <summary>Writes &lt;folder&gt;\&lt;name&gt;.&lt;ext&gt;: the map with its legends and title as chosen, and the caption.</summary>
+
+        ''' <summary>Writes &lt;folder&gt;\&lt;name&gt;.&lt;ext&gt;: the map (with the north symbol and scale as set,
+        ''' or without them), its legends and title as asked, and the caption below.</summary>
         Public Sub GetCompositeMapImage(ByVal folder As String, ByVal name As String, ByVal extension As String, ByVal tempFolder As String, ByVal withDecorations As Boolean, ByVal caption As String, ByVal includeLegends As Boolean, ByVal includeTitle As Boolean)
-            Throw New NotImplementedException()
+            If Not Directory.Exists(folder) Then Directory.CreateDirectory(folder)
+            Using oImage As Bitmap = GetCompositeImage(withDecorations, caption, includeLegends, includeTitle)
+                oImage.Save(Path.Combine(folder, name & "." & extension), GetImageFormat(extension))
+            End Using
         End Sub
 
-        ''' <summary>The map, legends and title of a saved map presentation workbook, drawn at the given size.</summary>
+        ''' <summary>The map, legends and title of a saved map presentation workbook, drawn into an image of
+        ''' the given size (the picture fitted and centred).</summary>
         Public Shared Function GetCompositeMapImage(ByVal presentationFile As String, ByVal tempFolder As String, ByVal extension As String, ByVal includeLegends As Boolean, ByVal includeTitle As Boolean, ByVal width As Integer, ByVal height As Integer) As Image
-            Throw New NotImplementedException()
+            Dim oMap As Map = LoadFromSerializeText(Presentation.GetSerializedPresentationText(presentationFile, Presentation.PresentationType.Map))
+            Dim oImage As New Bitmap(width, height)
+            Using oComposite As Bitmap = oMap.GetCompositeImage(True, String.Empty, includeLegends, includeTitle), g As Graphics = Graphics.FromImage(oImage)
+                Dim fScale As Single = Math.Min(CSng(width / oComposite.Width), CSng(height / oComposite.Height))
+                g.Clear(Color.White)
+                g.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
+                g.DrawImage(oComposite, (width - oComposite.Width * fScale) / 2, (height - oComposite.Height * fScale) / 2, oComposite.Width * fScale, oComposite.Height * fScale)
+            End Using
+            Return oImage
         End Function
 
-        ''' <summary>Writes the map presentation workbook (map image, legends, title) into the folder and
-        ''' returns its path; "" when it could not be written.</summary>
+        ''' <summary>Writes the map presentation workbook into the folder and returns its path ("" when it
+        ''' could not be written): a "Map" sheet with the title and subtitle, the picture of the map and its
+        ''' legends, and the disclaimer below it.</summary>
         Public Function GeneratePresentation(ByVal folder As String) As String
-            Throw New NotImplementedException()
+            Try
+                If Not Directory.Exists(folder) Then Directory.CreateDirectory(folder)
+                Dim sImage As String = Path.Combine(folder, "MapPresentation.png")
+                Dim iWidth As Integer, iHeight As Integer
+                Using oImage As Bitmap = GetCompositeImage(True, String.Empty, True, False)
+                    oImage.Save(sImage, ImageFormat.Png)
+                    iWidth = oImage.Width : iHeight = oImage.Height
+                End Using
+                Dim oBook As IWorkbook = Factory.GetWorkbook()
+                Dim oSheet As IWorksheet = oBook.Worksheets(0)
+                oSheet.Name = "Map"
+                oSheet.Cells(0, 0).Value = msTitle
+                oSheet.Cells(1, 0).Value = msSubtitle
+                Dim oPicture As SpreadsheetGear.Shapes.IShape = oSheet.Shapes.AddPicture(sImage, 0, 2 * oSheet.Cells(0, 0).Height + 6, iWidth * 0.75, iHeight * 0.75)
+                oSheet.Cells(oPicture.BottomRightCell.Row + 1, 0).Value = msDisclaimer
+                Dim sFile As String = Path.Combine(folder, "Map.xls")
+                If File.Exists(sFile) Then File.Delete(sFile)
+                oBook.SaveAs(sFile, FileFormat.Excel8)
+                oBook.Close()
+                Return sFile
+            Catch ex As Exception
+                Trace.WriteLine("Map presentation not written: " & ex.Message)
+                Return String.Empty
+            End Try
         End Function
 
         ''' <summary>Saves a copy of a map presentation workbook whose map picture is a bitmap of the given format.</summary>
@@ -99,9 +170,61 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map
             Throw New NotImplementedException()
         End Function
 
-        ''' <summary>Writes the map as a Google Earth file (KML, or KMZ with its images), with or without the legends.</summary>
+        ''' <summary>Writes the map as a Google Earth file: a KML ground overlay of the map image (written
+        ''' beside it as &lt;name&gt;.png) over the extent shown, or a KMZ holding the KML, the image and,
+        ''' with withLegend, the legends as a screen overlay.</summary>
         Public Sub Save(ByVal fileName As String, ByVal fileType As GoogleMapFileType, ByVal withLegend As Boolean, ByVal tempFolder As String)
-            Throw New NotImplementedException()
+            Dim oNorthWest As PointF = PointToClient(0, 0), oSouthEast As PointF = PointToClient(miWidth, miHeight)
+            Dim sName As String = Path.GetFileNameWithoutExtension(fileName)
+            Dim sImage As String = If(fileType = GoogleMapFileType.KML, sName & ".png", "map.png")
+            Dim sTitle As String = SecurityElement.Escape(If(msTitle = "", sName, msTitle))
+            Dim oKml As New StringBuilder()
+            oKml.AppendLine("<?xml version=""1.0"" encoding=""UTF-8""?>")
+            oKml.AppendLine("<kml xmlns=""http://www.opengis.net/kml/2.2""><Document><name>" & sTitle & "</name>")
+            oKml.AppendLine("<GroundOverlay><name>" & sTitle & "</name><color>c8ffffff</color><Icon><href>" & sImage & "</href></Icon>")
+            oKml.AppendLine(String.Format(CultureInfo.InvariantCulture, "<LatLonBox><north>{0}</north><south>{1}</south><east>{2}</east><west>{3}</west></LatLonBox></GroundOverlay>", _
+                                          Math.Min(90.0F, oNorthWest.Y), Math.Max(-90.0F, oSouthEast.Y), oSouthEast.X, oNorthWest.X))
+            If withLegend Then
+                oKml.AppendLine("<ScreenOverlay><name>Legend</name><Icon><href>legend.png</href></Icon>")
+                oKml.AppendLine("<overlayXY x=""0"" y=""1"" xunits=""fraction"" yunits=""fraction""/><screenXY x=""0"" y=""1"" xunits=""fraction"" yunits=""fraction""/></ScreenOverlay>")
+            End If
+            oKml.AppendLine("</Document></kml>")
+            Dim bMap() As Byte, bLegend() As Byte = Nothing
+            Dim bTitle As Boolean = mbDisplayMapTitle
+            mbDisplayMapTitle = False
+            Try
+                Using oImage As Bitmap = DrawImage(miWidth, miHeight, moCurrentExtent), oStream As New MemoryStream()
+                    oImage.MakeTransparent(Color.White)
+                    oImage.Save(oStream, ImageFormat.Png)
+                    bMap = oStream.ToArray()
+                End Using
+            Finally
+                mbDisplayMapTitle = bTitle
+            End Try
+            If withLegend Then
+                Using oImage As Bitmap = GetLegendImage(), oStream As New MemoryStream()
+                    oImage.Save(oStream, ImageFormat.Png)
+                    bLegend = oStream.ToArray()
+                End Using
+            End If
+            If fileType = GoogleMapFileType.KML Then
+                Dim sFolder As String = Path.GetDirectoryName(Path.GetFullPath(fileName))
+                File.WriteAllText(fileName, oKml.ToString(), Encoding.UTF8)
+                File.WriteAllBytes(Path.Combine(sFolder, sImage), bMap)
+                If withLegend Then File.WriteAllBytes(Path.Combine(sFolder, "legend.png"), bLegend)
+            Else
+                Using oZip As New ZipOutputStream(File.Create(fileName))
+                    AddZipEntry(oZip, "doc.kml", Encoding.UTF8.GetBytes(oKml.ToString()))
+                    AddZipEntry(oZip, sImage, bMap)
+                    If withLegend Then AddZipEntry(oZip, "legend.png", bLegend)
+                End Using
+            End If
+        End Sub
+
+        Private Shared Sub AddZipEntry(ByVal zip As ZipOutputStream, ByVal name As String, ByVal data() As Byte)
+            zip.PutNextEntry(New ZipEntry(name))
+            zip.Write(data, 0, data.Length)
+            zip.CloseEntry()
         End Sub
 
     End Class

@@ -126,6 +126,7 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map
             End Get
             Set(ByVal value As DIDataView)
                 moDIDataView = value
+                moData = Nothing
             End Set
         End Property
 

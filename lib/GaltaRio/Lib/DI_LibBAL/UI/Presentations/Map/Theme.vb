@@ -37,6 +37,8 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map
         Public Property SubgroupSelectAll As Boolean
         ''' <summary>Area ID to the value the theme shows for it.</summary>
         Public Property AreaIndexes As Dictionary(Of String, AreaInfo) = New Dictionary(Of String, AreaInfo)
+        ''' <summary>Areas of the data view (at the area level shown) that have no value in this theme: drawn in the missing-value class.</summary>
+        Public Property MissingAreaIDs As List(Of String) = New List(Of String)
 
         ''' <summary>Sets the legend title from the chosen indicator, unit and subgroup; when every subgroup
         ''' is shown, the subgroup text is the whole title.</summary>
@@ -88,7 +90,7 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map
             Return CInt(first + (last - first) * index / lastIndex)
         End Function
 
-        ''' <summary>Recounts the areas whose value falls in each range class.</summary>
+        ''' <summary>Recounts the areas whose value falls in each range class, and those with no value.</summary>
         Public Sub UpdateLegendBreakCount()
             For i As Integer = 0 To Legends.Count - 2
                 Legends(i).ShapeCount = 0
@@ -98,7 +100,16 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map
                     End If
                 Next
             Next
+            If Legends.Count > 0 Then Legends(Legends.Count - 1).ShapeCount = MissingAreaIDs.Count
         End Sub
+
+        ''' <summary>The range class of a value; the missing-value class when no range holds it.</summary>
+        Friend Function GetLegend(ByVal value As Decimal) As Legend
+            For i As Integer = 0 To Legends.Count - 2
+                If value >= Legends(i).RangeFrom AndAlso value <= Legends(i).RangeTo Then Return Legends(i)
+            Next
+            Return Legends(Legends.Count - 1)
+        End Function
 
         ''' <summary>Ends range class legendIndex at value and starts the next one just above it, so the
         ''' ranges stay continuous.</summary>

@@ -15,7 +15,7 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Table
     ''' fields, with aggregates, colour themes and a style template. The settings are saved as
     ''' XML; the data is fetched again from the database when a saved table is opened.
     ''' </summary>
-    Public Class TablePresentation
+    Partial Public Class TablePresentation
         Implements IDisposable
 
 #Region "Constants"
@@ -29,6 +29,10 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Table
         Private Const KEY_COLUMN As String = "ID"
         Private Const METADATA_PREFIX As String = "MD_"
         Private Const CLASSIFICATION_PREFIX As String = "CLS_"
+        Private Const IC_NID As String = "IC_NId"
+        Private Const IC_PARENT_NID As String = "IC_Parent_NId"
+        Private Const IC_NAME As String = "IC_Name"
+        Private Const IC_LEVEL As String = "IC_Level"
 
         ''' <summary>Field ids of the data view and the language keys of their captions.</summary>
         Private Shared ReadOnly FieldIds() As String = {"Indicator_Name", "Unit_Name", "Subgroup_Val", "Area_ID", "Area_Name", "TimePeriod", "IC_Name", "Data_Value"}
@@ -400,9 +404,28 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Table
 
 #Region "Classification"
 
-        ''' <summary>Loads ClassificationValuesTable with the classification values of the type for the table's indicators.</summary>
+        ''' <summary>
+        ''' Loads ClassificationValuesTable with the classifications of the type that hold the
+        ''' table's indicators, with their parents: one row per indicator and classification
+        ''' (Indicator_NId, IC_NId, IC_Parent_NId, IC_Name, IC_Level from 1 for the roots), roots first.
+        ''' </summary>
         Public Sub GetIndicatorClassification(ByVal classificationType As ICType)
-            Throw New NotImplementedException()
+            Dim dtValues As New DataTable("ClassificationValues")
+            dtValues.Columns.Add(INDICATOR_NID, GetType(Integer))
+            dtValues.Columns.Add(IC_NID, GetType(Integer))
+            dtValues.Columns.Add(IC_PARENT_NID, GetType(Integer))
+            dtValues.Columns.Add(IC_NAME, GetType(String))
+            dtValues.Columns.Add(IC_LEVEL, GetType(Integer))
+            For Each oIndicator As DataRow In DistinctIndicator.Rows
+                Dim oLevels As New Dictionary(Of Integer, Integer)
+                For Each oIC As DataRow In moDBConnection.ExecuteDataTable(moDBQueries.IndicatorClassification.GetICForIndicators(classificationType, oIndicator(INDICATOR_NID).ToString(), FieldSelection.Light)).Rows
+                    Dim iParent As Integer = CInt(oIC(IC_PARENT_NID))
+                    Dim iLevel As Integer = If(oLevels.ContainsKey(iParent), oLevels(iParent) + 1, 1)
+                    oLevels(CInt(oIC(IC_NID))) = iLevel
+                    dtValues.Rows.Add(oIndicator(INDICATOR_NID), oIC(IC_NID), iParent, oIC(IC_NAME), iLevel)
+                Next
+            Next
+            ClassificationValuesTable = dtValues
         End Sub
 
 #End Region
@@ -464,29 +487,6 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Table
             Next
             Return dtLegends
         End Function
-
-#End Region
-
-#Region "Generation"
-
-        ''' <summary>Writes the table workbook into the folder and returns its file name ("" when nothing was written).</summary>
-        Public Function GeneratePresentation(ByVal folder As String) As String
-            Throw New NotImplementedException()
-        End Function
-
-        ''' <summary>Writes the table workbook into the folder under the given file name and returns that name.</summary>
-        Public Function GeneratePresentation(ByVal folder As String, ByVal fileName As String) As String
-            Throw New NotImplementedException()
-        End Function
-
-        ''' <summary>Picture of the table sheet of a saved workbook.</summary>
-        Public Shared Function GetTableImage(ByVal xlsFileNameWPath As String, ByVal imageSize As Size) As Image
-            Throw New NotImplementedException()
-        End Function
-
-        Public Shared Sub SaveTableImage(ByVal xlsFileNameWPath As String, ByVal imageFileNameWPath As String, ByVal imageSize As Size)
-            Throw New NotImplementedException()
-        End Sub
 
 #End Region
 

@@ -3,16 +3,17 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Gallery.Search.Search
     ''' <summary>A DI video in a gallery.</summary>
     Public Class DIVideoSource
 
+        Private Shared ReadOnly VideoExtensions() As String = {".avi", ".wmv", ".mpg", ".mpeg", ".mp4", ".mov", ".flv"}
         Private ReadOnly msVideoFile As String
 
         Public Sub New(ByVal videoFileNameWPath As String)
             msVideoFile = videoFileNameWPath
         End Sub
 
-        ''' <summary>Whether the file is a video the gallery can show.</summary>
+        ''' <summary>Whether the file is a video the gallery can show: an existing file of a video format.</summary>
         Public ReadOnly Property ValiddiVideo As Boolean
             Get
-                Throw New NotImplementedException()
+                Return IO.File.Exists(msVideoFile) AndAlso Array.IndexOf(VideoExtensions, IO.Path.GetExtension(msVideoFile).ToLowerInvariant()) >= 0
             End Get
         End Property
 

@@ -1,0 +1,162 @@
+Imports System.IO
+Imports GaltaRio.Lib.DI_LibBAL.UI.DataViewPage
+Imports GaltaRio.Lib.DI_LibBAL.UI.Presentations.Table
+Imports GaltaRio.Lib.DI_LibBAL.UI.UserPreference
+Imports GaltaRio.Lib.DI_LibDAL.Connection
+Imports GaltaRio.Lib.DI_LibDAL.Queries
+Imports SpreadsheetGear
+Imports Xunit
+
+Namespace Table
+
+    ''' <summary>
+    ''' The table engine as the table window calls it (frmTable1: New TablePresentation from the
+    ''' data view, GeneratePresentation into Stock\Temp\Table, GetTableImage for the clipboard and
+    ''' thumbnails) on the sample database: Population (total and female, IUS 1 and 2) and female infant mortality (IUS 5) for
+    ''' Galtaria and its three regions, 2000 to 2010.
+    ''' </summary>
+    Public Class TablePresentationTests
+
+        Private Shared ReadOnly Adaptation As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "bin", "Adaptation"))
+        Private ReadOnly msFolder As String = Path.Combine(Path.GetTempPath(), "TableTests" & Guid.NewGuid().ToString("N"))
+
+        ''' <summary>Rows: indicator, unit, subgroup, area; columns: time period (the default layout).</summary>
+        Private Function NewTable() As TablePresentation
+            Directory.CreateDirectory(msFolder)
+            Dim oPreference As New UserPreference(Path.Combine(Adaptation, "Language"))
+            oPreference.UserSelection.ShowIUS = True
+            oPreference.UserSelection.IndicatorNIds = "1,2,5"
+            oPreference.UserSelection.AreaNIds = "1,2,3,4"
+            oPreference.UserSelection.TimePeriodNIds = "1,2,3"
+            Dim oConnection As New DIConnection(DIServerType.MSAccess, "", "", Path.Combine(Adaptation, "Data", "Sample.mdb"), "", "")
+            Dim oQueries As New DIQueries("UT_", "_en")
+            Return New TablePresentation(New DIDataView(oPreference, oConnection, oQueries, "", ""), oConnection, oQueries, oPreference, String.Empty)
+        End Function
+
+        ''' <summary>Generates the table and reads its sheet back: the cells as text, row by row.</summary>
+        Private Function Generate(ByVal table As TablePresentation) As List(Of String())
+            Dim oBook As IWorkbook = Factory.GetWorkbook(Path.Combine(msFolder, table.GeneratePresentation(msFolder)))
+            Dim oSheet As IWorksheet = oBook.Worksheets(table.XLSSheetIndex)
+            Dim oRows As New List(Of String())
+            For iRow As Integer = 0 To 40
+                Dim sCells(7) As String
+                For iColumn As Integer = 0 To 7
+                    sCells(iColumn) = Convert.ToString(oSheet.Cells(iRow, iColumn).Value, Globalization.CultureInfo.InvariantCulture)
+                Next
+                oRows.Add(sCells)
+            Next
+            Return oRows
+        End Function
+
+        Private Shared Function FindRow(ByVal rows As List(Of String()), ByVal ParamArray values As String()) As String()
+            Return rows.Find(Function(r) r(0) = values(0) AndAlso r(2) = values(1) AndAlso r(3) = values(2))
+        End Function
+
+        <Fact>
+        Public Sub TablePivotsTheDataByRowsAndTimePeriods()
+            Dim oTable As TablePresentation = NewTable()
+            Dim oRows As List(Of String()) = Generate(oTable)
+            Assert.Equal("Infant mortality rate, Population", oRows(0)(0))
+            Assert.Equal({"2000", "2010"}, {oRows(3)(4), oRows(3)(5)})
+            Assert.Equal({"3000000", "3479999"}, FindRow(oRows, "Population", "Total", "Galtaria").Skip(4).Take(2).ToArray())
+            Assert.Equal("", FindRow(oRows, "Infant mortality rate", "Female", "East")(4))
+            Assert.Equal(12, oTable.TableXLS.Rows.Count - 1)
+        End Sub
+
+        <Fact>
+        Public Sub GroupByAddsOneRowPerFunctionAfterEachGroup()
+            Dim oTable As TablePresentation = NewTable()
+            oTable.AggregateOn = True
+            oTable.AggregateFieldID = "Subgroup_Val"
+            oTable.LstAggregateFunction.Add(AggregateType.AS_SUM)
+            oTable.LstAggregateFunction.Add(AggregateType.AS_COUNT)
+            Dim oRows As List(Of String()) = Generate(oTable)
+            Dim iLast As Integer = oRows.FindLastIndex(Function(r) r(2) = "Total")
+            ' The last "Total" row is the Count row: Sum above it, the four Total areas before that.
+            Assert.Equal({"6000000", "6959997"}, {oRows(iLast - 1)(4), oRows(iLast - 1)(5)})
+            Assert.Equal({"4", "4"}, {oRows(iLast)(4), oRows(iLast)(5)})
+            Assert.Equal("South", oRows(iLast - 2)(3))
+        End Sub
+
+        <Fact>
+        Public Sub SuppressedRowsRepeatNoLabel()
+            Dim oTable As TablePresentation = NewTable()
+            oTable.IsSuppressDuplicateRows = True
+            Dim oRows As List(Of String()) = Generate(oTable)
+            Assert.Equal({"Infant mortality rate", "Deaths per 1,000 live births", "Female", "East"}, oRows(4).Take(4).ToArray())
+            Assert.Equal({"", "", "", "Galtaria"}, oRows(5).Take(4).ToArray())
+        End Sub
+
+        <Fact>
+        Public Sub ColumnArrangementOrdersTheTimePeriods()
+            Dim oTable As TablePresentation = NewTable()
+            For Each oRow As DataRow In oTable.ColumnArrangementTable.Rows
+                oRow("Order") = If(oRow("TimePeriod").ToString() = "2010", 0, 1)
+            Next
+            Assert.Equal("2000", Generate(oTable)(3)(4))
+            oTable.SelectedColumnArrangement = True
+            Assert.Equal({"2010", "2000"}, Generate(oTable)(3).Skip(4).Take(2).ToArray())
+        End Sub
+
+        <Fact>
+        Public Sub ClassificationGroupsRowsUnderTheirSector()
+            Dim oTable As TablePresentation = NewTable()
+            oTable.GetIndicatorClassification(ICType.Sector)
+            oTable.SelectedIndicatorClassification = True
+            oTable.IndicatorClassificationLevel = 1
+            Dim oRows As List(Of String()) = Generate(oTable)
+            Dim iHealth As Integer = oRows.FindIndex(Function(r) r(0) = "Health")
+            Dim iPopulation As Integer = oRows.FindIndex(Function(r) r(0) = "Population" AndAlso r(1) = "")
+            Assert.Equal("Infant mortality rate", oRows(iHealth + 1)(0))
+            Assert.Equal("Population", oRows(iPopulation + 1)(0))
+            Assert.Equal("Number", oRows(iPopulation + 1)(1))
+        End Sub
+
+        <Fact>
+        Public Sub GraphSheetIsWrittenIntoTheExistingWorkbook()
+            Dim oTable As TablePresentation = NewTable()
+            Dim oBook As IWorkbook = Factory.GetWorkbook()
+            oBook.Worksheets(0).Name = "Graph"
+            oBook.SaveAs(Path.Combine(msFolder, "Graph.xls"), FileFormat.Excel8)
+            oTable.HideTitleSubtitleRows = True
+            oTable.XLSSheetIndex = 1
+            Assert.Equal("Graph.xls", oTable.GeneratePresentation(msFolder, "Graph.xls"))
+            oBook = Factory.GetWorkbook(Path.Combine(msFolder, "Graph.xls"))
+            Assert.Equal("Graph", oBook.Worksheets(0).Name)
+            Assert.Equal("2000", oBook.Worksheets(1).Cells(0, 4).Value)
+            Assert.Equal(408000.0, oBook.Worksheets(1).Cells(5, 4).Value)
+        End Sub
+
+        <Fact>
+        Public Sub TableImageFitsTheRequestedSize()
+            Dim oTable As TablePresentation = NewTable()
+            Dim sFile As String = Path.Combine(msFolder, oTable.GeneratePresentation(msFolder))
+            Using oImage As Image = TablePresentation.GetTableImage(sFile, New Size(160, 120))
+                Assert.Equal(New Size(160, 120), oImage.Size)
+                Dim oBitmap As Bitmap = DirectCast(oImage, Bitmap)
+                Dim iInk As Integer = 0
+                For x As Integer = 0 To 159
+                    For y As Integer = 0 To 119
+                        If oBitmap.GetPixel(x, y).ToArgb() <> Color.White.ToArgb() Then iInk += 1
+                    Next
+                Next
+                Assert.True(iInk > 500, "the table is drawn")
+            End Using
+        End Sub
+
+        <Fact>
+        Public Sub AutoFitReadsOnlyTheTableRows()
+            Dim oTable As TablePresentation = NewTable()
+            Dim sFile As String = Path.Combine(msFolder, oTable.GeneratePresentation(msFolder))
+            ' The toolbar's AutoFit (frmTable1.17.vb) fits from row 3, below the title, to the table's end.
+            Dim oExcel As New Global.GaltaRio.UC.DI_UCExcelControl.DIExcel(sFile)
+            oExcel.AutoFitColumns(0, 3, 0, oTable.TableXLS.Rows.Count, oTable.TableXLS.Columns.Count - oTable.ExtraColumnCount)
+            oExcel.Save()
+            Dim oSheet As IWorksheet = Factory.GetWorkbook(sFile).Worksheets(0)
+            ' Column A holds "Infant mortality rate" in the table and the longer source line under it.
+            Assert.InRange(oSheet.Cells(0, 0).ColumnWidth, 15, 35)
+        End Sub
+
+    End Class
+
+End Namespace
