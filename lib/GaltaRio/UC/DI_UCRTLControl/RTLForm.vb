@@ -5,6 +5,7 @@ Namespace GaltaRio.UC.DI_UCRTLControl
         Inherits Form
 
         Private mbMirrored As Boolean
+        Private mbCreatingHandle As Boolean
 
         Public Property Mirrored() As Boolean
             Get
@@ -20,6 +21,28 @@ Namespace GaltaRio.UC.DI_UCRTLControl
                 Me.RightToLeftLayout = value
             End Set
         End Property
+
+        ''' <summary>
+        ''' A designer sets the client size, then ControlBox = False, then the caption. Mono works
+        ''' out the outer size from the styles of the moment, and a form without control box and
+        ''' caption has no title bar, so the title bar that the caption brings later would come out
+        ''' of the client area. Until the window is made, the title bar is counted.
+        ''' </summary>
+        Protected Overrides ReadOnly Property CreateParams() As CreateParams
+            Get
+                Dim oParams As CreateParams = MyBase.CreateParams
+                If Not ControlBox AndAlso String.IsNullOrEmpty(Text) AndAlso Not mbCreatingHandle AndAlso FormBorderStyle <> FormBorderStyle.None Then
+                    oParams.Style = oParams.Style Or &H400000
+                End If
+                Return oParams
+            End Get
+        End Property
+
+        Protected Overrides Sub CreateHandle()
+            mbCreatingHandle = True
+            MyBase.CreateHandle()
+            mbCreatingHandle = False
+        End Sub
 
     End Class
 
