@@ -21,9 +21,11 @@ Partial Public Class frmCalculates
 
 #Region " Spreadsheet functions "
     ' Writes the data-entry sheet's indicator, unit, subgroup, classification and data rows into
-    ' the output database; written with the calculations' finish job (JOBS.md H-J12).
+    ' the output database.
     Private Sub InsertNewRecords(ByVal desFile As String, ByVal databaseFile As String, ByVal password As String)
-        Throw New NotImplementedException("frmCalculates.InsertNewRecords")
+        Using oDatabase As New DIConnection(DIServerType.MSAccess, "", "", databaseFile, "", password)
+            Calculate.InsertNewRecords(desFile, oDatabase)
+        End Using
     End Sub
 
     <Obsolete()> _

@@ -32,10 +32,10 @@ Partial Public Class frmCalculates
         Dim strSelId As String = ""
         Dim oExcelListview As ListView
         Select Case meWizardType
-            Case WizardType.HundredMinus : oExcelListview = lv1_1_Selected
-            Case WizardType.TransformUnit : oExcelListview = lv2_1_Selected
-            Case WizardType.SubTotal : oExcelListview = lv3_1_Selected
-            Case WizardType.Percent : oExcelListview = lv4_1_Selected
+            Case WizardType.Percent : oExcelListview = lv1_1_Selected
+            Case WizardType.HundredMinus : oExcelListview = lv2_1_Selected
+            Case WizardType.CompositeIndex : oExcelListview = lv3_1_Selected
+            Case WizardType.SubTotal : oExcelListview = lv4_1_Selected
             Case WizardType.MultiFactor : oExcelListview = lv5_1_Selected
         End Select
         For i As Integer = 0 To oExcelListview.Items.Count - 1
@@ -251,7 +251,7 @@ Partial Public Class frmCalculates
         Dim oXMLDoc As XmlDocument = GetLanguageFile()
         Dim pstrSelectString As String
         Select Case meWizardType
-            Case WizardType.HundredMinus
+            Case WizardType.Percent
                 If miWizardCurrentStep = 1 Then
                     oAvailableLV = lv1_1_Available
                     oSelectedLV = lv1_1_Selected
@@ -259,17 +259,17 @@ Partial Public Class frmCalculates
                     oAvailableLV = lv1_2_Available
                     oSelectedLV = lv1_2_Selected
                 End If
-            Case WizardType.TransformUnit
+            Case WizardType.HundredMinus
                 oAvailableLV = lv2_1_Available
                 oSelectedLV = lv2_1_Selected
-            Case WizardType.SubTotal
+            Case WizardType.CompositeIndex
                 oAvailableLV = lv3_1_Available
                 oSelectedLV = lv3_1_Selected
-            Case WizardType.Percent
+            Case WizardType.SubTotal
                 oAvailableLV = lv4_1_Available
                 oSelectedLV = lv4_1_Selected
 
-                ' Percent also rebuilds the level list with check boxes, which uses the same
+                ' Subtotal also builds its level list with check boxes, which uses the same
                 ' two-column half-width layout.
                 lv4_2_Level.View = View.Details  ' Change to Details View
                 lv4_2_Level.FullRowSelect = True ' Select entire row and not only first column
@@ -391,7 +391,7 @@ Partial Public Class frmCalculates
 
         Select Case meWizardType
 
-            Case WizardType.HundredMinus
+            Case WizardType.Percent
                 If miWizardCurrentStep = 1 Then
                     oAvailableLV = lv1_1_Available
                     oSelectedLV = lv1_1_Selected
@@ -399,13 +399,13 @@ Partial Public Class frmCalculates
                     oAvailableLV = lv1_2_Available
                     oSelectedLV = lv1_2_Selected
                 End If
-            Case WizardType.TransformUnit
+            Case WizardType.HundredMinus
                 oAvailableLV = lv2_1_Available
                 oSelectedLV = lv2_1_Selected
-            Case WizardType.SubTotal
+            Case WizardType.CompositeIndex
                 oAvailableLV = lv3_1_Available
                 oSelectedLV = lv3_1_Selected
-            Case WizardType.Percent
+            Case WizardType.SubTotal
                 oAvailableLV = lv4_1_Available
                 oSelectedLV = lv4_1_Selected
             Case WizardType.MultiFactor
@@ -448,16 +448,16 @@ Partial Public Class frmCalculates
         Dim oItem As ListViewItem
 
         Select Case meWizardType
-            Case WizardType.HundredMinus
+            Case WizardType.Percent
                 If miWizardCurrentStep = 1 Then
                     oSelectedLV = lv1_1_Selected
                 ElseIf miWizardCurrentStep = 2 Then
                     oSelectedLV = lv1_2_Selected
                 End If
 
-            Case WizardType.TransformUnit : oSelectedLV = lv2_1_Selected
-            Case WizardType.SubTotal : oSelectedLV = lv3_1_Selected
-            Case WizardType.Percent : oSelectedLV = lv4_1_Selected
+            Case WizardType.HundredMinus : oSelectedLV = lv2_1_Selected
+            Case WizardType.CompositeIndex : oSelectedLV = lv3_1_Selected
+            Case WizardType.SubTotal : oSelectedLV = lv4_1_Selected
             Case WizardType.MultiFactor : oSelectedLV = lv5_1_Selected
         End Select
 
@@ -480,7 +480,7 @@ Partial Public Class frmCalculates
         Dim oAvailableLV As ListView, oLabelPanel As UC.DI_UCLabelPanelControl.DI5_LabelPanel
 
         Select Case meWizardType
-            Case WizardType.HundredMinus
+            Case WizardType.Percent
                 If miWizardCurrentStep = 1 Then
                     oAvailableLV = lv1_1_Available
                     oLabelPanel = lbl1_1_AvailableCount
@@ -488,9 +488,9 @@ Partial Public Class frmCalculates
                     oAvailableLV = lv1_2_Available
                     oLabelPanel = lbl1_2_AvailableCount
                 End If
-            Case WizardType.TransformUnit : oAvailableLV = lv2_1_Available : oLabelPanel = lbl2_1_AvailableCount
-            Case WizardType.SubTotal : oAvailableLV = lv3_1_Available : oLabelPanel = lbl3_1_AvailableCount
-            Case WizardType.Percent : oAvailableLV = lv4_1_Available : oLabelPanel = lbl4_1_AvailableCount
+            Case WizardType.HundredMinus : oAvailableLV = lv2_1_Available : oLabelPanel = lbl2_1_AvailableCount
+            Case WizardType.CompositeIndex : oAvailableLV = lv3_1_Available : oLabelPanel = lbl3_1_AvailableCount
+            Case WizardType.SubTotal : oAvailableLV = lv4_1_Available : oLabelPanel = lbl4_1_AvailableCount
             Case WizardType.MultiFactor : oAvailableLV = lv5_1_Available : oLabelPanel = lbl5_1_AvailableCount
             Case WizardType.QuadCalculations : oAvailableLV = lv6_1_Available : oLabelPanel = lbl6_1_AvailableCount
         End Select
@@ -507,7 +507,7 @@ Partial Public Class frmCalculates
         Dim oSelectedLV As ListView, oLabelPanel As UC.DI_UCLabelPanelControl.DI5_LabelPanel
 
         Select Case meWizardType
-            Case WizardType.HundredMinus
+            Case WizardType.Percent
                 If miWizardCurrentStep = 1 Then
                     oSelectedLV = lv1_1_Selected
                     oLabelPanel = lbl1_1_SelectedCount
@@ -515,9 +515,9 @@ Partial Public Class frmCalculates
                     oSelectedLV = lv1_2_Selected
                     oLabelPanel = lbl1_2_SelectedCount
                 End If
-            Case WizardType.TransformUnit : oSelectedLV = lv2_1_Selected : oLabelPanel = lbl2_1_SelectedCount
-            Case WizardType.SubTotal : oSelectedLV = lv3_1_Selected : oLabelPanel = lbl3_1_SelectedCount
-            Case WizardType.Percent : oSelectedLV = lv4_1_Selected : oLabelPanel = lbl4_1_SelectedCount
+            Case WizardType.HundredMinus : oSelectedLV = lv2_1_Selected : oLabelPanel = lbl2_1_SelectedCount
+            Case WizardType.CompositeIndex : oSelectedLV = lv3_1_Selected : oLabelPanel = lbl3_1_SelectedCount
+            Case WizardType.SubTotal : oSelectedLV = lv4_1_Selected : oLabelPanel = lbl4_1_SelectedCount
             Case WizardType.MultiFactor : oSelectedLV = lv5_1_Selected : oLabelPanel = lbl5_1_SelectedCount
         End Select
 
@@ -554,7 +554,7 @@ Partial Public Class frmCalculates
         Dim oItem As ListViewItem
 
         Select Case meWizardType
-            Case WizardType.HundredMinus
+            Case WizardType.Percent
                 If miWizardCurrentStep = 1 Then
                     oAvailableLV = lv1_1_Available
                     oSelectedLV = lv1_1_Selected
@@ -562,13 +562,13 @@ Partial Public Class frmCalculates
                     oAvailableLV = lv1_2_Available
                     oSelectedLV = lv1_2_Selected
                 End If
-            Case WizardType.TransformUnit
+            Case WizardType.HundredMinus
                 oAvailableLV = lv2_1_Available
                 oSelectedLV = lv2_1_Selected
-            Case WizardType.SubTotal
+            Case WizardType.CompositeIndex
                 oAvailableLV = lv3_1_Available
                 oSelectedLV = lv3_1_Selected
-            Case WizardType.Percent
+            Case WizardType.SubTotal
                 oAvailableLV = lv4_1_Available
                 oSelectedLV = lv4_1_Selected
             Case WizardType.MultiFactor
@@ -610,15 +610,15 @@ Partial Public Class frmCalculates
         End If
 
         Select Case meWizardType
-            Case WizardType.HundredMinus
+            Case WizardType.Percent
                 If miWizardCurrentStep = 1 Then
                     lv1_1_Selected.Items.Clear()
                 ElseIf miWizardCurrentStep = 2 Then
                     lv1_2_Selected.Items.Clear()
                 End If
-            Case WizardType.TransformUnit : lv2_1_Selected.Items.Clear()
-            Case WizardType.SubTotal : lv3_1_Selected.Items.Clear()
-            Case WizardType.Percent : lv4_1_Selected.Items.Clear()
+            Case WizardType.HundredMinus : lv2_1_Selected.Items.Clear()
+            Case WizardType.CompositeIndex : lv3_1_Selected.Items.Clear()
+            Case WizardType.SubTotal : lv4_1_Selected.Items.Clear()
 
             Case WizardType.MultiFactor : lv5_1_Selected.Items.Clear()
 

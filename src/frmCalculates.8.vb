@@ -26,7 +26,7 @@ Partial Public Class frmCalculates
         Dim lvwToSet As ListView
 
         Select Case meWizardType
-            Case WizardType.TransformUnit
+            Case WizardType.Percent
                 clsIndicator = cbo1_3_Indicator
                 clsSubgroup = cbo1_3_Subgroup
                 lvwToSet = lv1_1_Available
@@ -138,7 +138,7 @@ Partial Public Class frmCalculates
         iICNID = 0
 
         Select Case meWizardType
-            Case WizardType.TransformUnit
+            Case WizardType.Percent
                 clsSubgroup = cbo1_3_Subgroup
                 lvwToSet = lv1_1_Selected
                 ' The first selected item supplies the indicator, so at least one item must be
@@ -214,16 +214,14 @@ Partial Public Class frmCalculates
             End If
 
         ElseIf meWizardType = WizardType.SubTotal Then
-            'Selected indicator id of available list
-            strSelectedIndicatorId = lv4_1_Available.Items(0).Tag.ToString.Split("_"c)(0)
+            'Selected indicator id of selected list
+            strSelectedIndicatorId = lv4_1_Selected.Items(0).Tag.ToString.Split("_"c)(0)
             'This code is used to fill unit
             Dim drcollection As DataView
             Dim stringSQLString As String = String.Empty
 
             'Get Unit
             stringSQLString = goDIQueries.Calculates.GetUnitList(goUserPreference.UserSelection)
-            ' SubTotal takes its indicator from the first available item, not from the
-            ' selected list.
             drcollection = goDIConnection.ExecuteDataTable(stringSQLString).DefaultView
             drcollection.RowFilter = "Indicator_NId=" & strSelectedIndicatorId
             If drcollection.Count > 0 Then
@@ -393,7 +391,7 @@ Partial Public Class frmCalculates
         Dim comIC As ComboBox
 
         Select Case meWizardType
-            Case WizardType.TransformUnit
+            Case WizardType.Percent
                 tvNode = Me.tv1_3_IC
             Case WizardType.HundredMinus
                 tvNode = Me.tv2_2_IC

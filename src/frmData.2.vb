@@ -423,7 +423,7 @@ Partial Public Class frmData
                     End If
                 End If
                 ' The toolbar check state follows whichever panel is now visible.
-                DI5_ToolBar1.Buttons(UC.DI_UCToolbarControl.ButtonTypes.TopAdvanceView).Checked = pnlDataViewAdvance.Visible
+                DI5_ToolBar1.Buttons(UC.DI_UCToolbarControl.ButtonTypes.AdvancedView).Checked = pnlDataViewAdvance.Visible
             Case UC.DI_UCToolbarControl.ButtonTypes.Sort
                 Dim frm As New frmDataSort
                 frm.ShowDialog()
@@ -510,7 +510,7 @@ Partial Public Class frmData
                     Me.SplitContainerDataAndPreview.IsSplitterFixed = False
                     Me.SplitContainerDataAndPreview.SplitterDistance = Me.DataSplitterDistance
                     Me.DI5_ToolBar1.Buttons(UC.DI_UCToolbarControl.ButtonTypes.dataView).Checked = True
-                    Me.DI5_ToolBar1.Buttons(UC.DI_UCToolbarControl.ButtonTypes.TopAdvanceView).Enabled = True
+                    Me.DI5_ToolBar1.Buttons(UC.DI_UCToolbarControl.ButtonTypes.AdvancedView).Enabled = True
                 Else
                     Me.pnlClassification.Visible = False
                     Me.SplitContainerDataAndPreview.Panel1.Hide()
@@ -520,7 +520,7 @@ Partial Public Class frmData
                     ' inside the range the SplitContainer accepts.
                     Me.SplitContainerDataAndPreview.Panel1MinSize = 0
                     Me.SplitContainerDataAndPreview.SplitterDistance = 0
-                    Me.DI5_ToolBar1.Buttons(UC.DI_UCToolbarControl.ButtonTypes.TopAdvanceView).Enabled = False
+                    Me.DI5_ToolBar1.Buttons(UC.DI_UCToolbarControl.ButtonTypes.AdvancedView).Enabled = False
                 End If
                 Me.MesureResizeDataGrid = True
         End Select

@@ -435,6 +435,9 @@ Partial Public Class frmData
             ' lists are refilled before the data is reloaded.
             goUserPreference.UserSelection = GaltaRio.Lib.DI_LibDAL.UserSelection.UserSelection.Load(Combine(gsFldrStock, OriginalUserSelection))
             [Global].RefillIndicatorAreaTimeSource(True, True, True, True)
+            ' The file keeps the selection as it was shown (unchanged), and ChangeView reloads
+            ' only a changed selection.
+            goUserPreference.UserSelection.UserSelectionChanged = True
             ChangeView(GetDataAction.NewData)
         End If
     End Sub

@@ -117,7 +117,7 @@ Partial Public Class frmGallery
                         End If
                         ' Reads the image written by GenerateGraph into the stock Temp folder. It
                         ' is placed at left 30, top 40, with size 500 by 300.
-                        _Spreadsheet.ActiveWorkbook.Worksheets(0).Shapes.AddPicture(Path.Combine(gsFldrStock & "temp\", graphImageName), 30, 40, 500, 300)
+                        _Spreadsheet.ActiveWorkbook.Worksheets(0).Shapes.AddPicture(Path.Combine(gsFldrStock & "Temp\", graphImageName), 30, 40, 500, 300)
                         _Spreadsheet.ActiveWorkbook.Save()
                         _Spreadsheet.ReleaseLock()
                     End If

@@ -508,16 +508,9 @@ Partial Public Class frmGallery
             Directory.CreateDirectory(destFolder)
         End If
 
-        System.IO.File.Copy(Path.Combine(srcFolder, "Aspose.Flash.dll"), Path.Combine(destFolder, "Aspose.Flash.dll"), True)
-        System.IO.File.Copy(Path.Combine(srcFolder, "DI_LibBAL.dll"), Path.Combine(destFolder, "DI_LibBAL.dll"), True)
-        System.IO.File.Copy(Path.Combine(srcFolder, "DI_LibDAL.dll"), Path.Combine(destFolder, "DI_LibDAL.dll"), True)
-        System.IO.File.Copy(Path.Combine(srcFolder, "MySql.Data.dll"), Path.Combine(destFolder, "MySql.Data.dll"), True)
-        System.IO.File.Copy(Path.Combine(srcFolder, "DI5_INIFile.dll"), Path.Combine(destFolder, "DI5_INIFile.dll"), True)
-        System.IO.File.Copy(Path.Combine(srcFolder, "DI_LibDataCapture.dll"), Path.Combine(destFolder, "DI_LibDataCapture.dll"), True)
-        System.IO.File.Copy(Path.Combine(srcFolder, "Interop.JRO.dll"), Path.Combine(destFolder, "Interop.JRO.dll"), True)
-        System.IO.File.Copy(Path.Combine(srcFolder, "itextsharp.dll"), Path.Combine(destFolder, "itextsharp.dll"), True)
-        System.IO.File.Copy(Path.Combine(srcFolder, "SpreadsheetGear.dll"), Path.Combine(destFolder, "SpreadsheetGear.dll"), True)
-        System.IO.File.Copy(Path.Combine(srcFolder, "stdole.dll"), Path.Combine(destFolder, "stdole.dll"), True)
+        ' The search site's libraries (DI_LibBAL, DI_LibDAL, DI5_INIFile, DI_LibDataCapture, SpreadsheetGear) are built into GaltaRio.dll and Stubs.dll here.
+        System.IO.File.Copy(Path.Combine(srcFolder, "GaltaRio.dll"), Path.Combine(destFolder, "GaltaRio.dll"), True)
+        System.IO.File.Copy(Path.Combine(srcFolder, "Stubs.dll"), Path.Combine(destFolder, "Stubs.dll"), True)
 
     End Sub
 

@@ -441,7 +441,7 @@ Partial Public Class frmGallery
             sPresentationText = Presentation.GetSerializedPresentationText(presentationPath, pType, goUserPreference.General.ShowExcel)
             ' The editor reads the serialized presentation from temp\<name>.xml. An earlier file
             ' with the same name is overwritten.
-            sPresentation = System.IO.Path.Combine(gsFldrStock, "temp\" & IO.Path.GetFileNameWithoutExtension(presentationPath) & ".xml")
+            sPresentation = System.IO.Path.Combine(gsFldrStock, "Temp\" & IO.Path.GetFileNameWithoutExtension(presentationPath) & ".xml")
 
             If Not String.IsNullOrEmpty(sPresentationText) Then
                 System.IO.File.WriteAllText(sPresentation, sPresentationText)

@@ -147,7 +147,7 @@ Partial Public Class frmMap
             btnThemeNew.Enabled = False
             If mi_CurrentStep = 1 Then
                 If Not MainfrmMap.mi_ActiveTheme = -1 Then
-                    cboTheme.SelectedIndex = MainfrmMap.mi_ActiveTheme
+                    mi_ActiveTheme = MainfrmMap.mi_ActiveTheme
                 End If
             End If
         Else
@@ -279,10 +279,10 @@ Partial Public Class frmMap
                     Me.pnlStep1.Visible = True
                     Dim iSelIndex As Integer
                     iSelIndex = cboTheme.SelectedIndex
+                    ' A stored active theme (index above -1) is reselected; a popup has the main form's.
                     If PopupMode = True Then
-                        iSavedTheme = 0
+                        iSavedTheme = IIf(mi_ActiveTheme > -1, 1, 0)
                     Else
-                        ' Outside popup mode a stored active theme (index above -1) is reselected.
                         iSavedTheme = IIf(mi_ActiveTheme > -1, 1, 0)
                     End If
                     If iSavedTheme = 1 Then iSelIndex = mi_ActiveTheme

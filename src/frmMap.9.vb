@@ -81,6 +81,7 @@ Partial Public Class frmMap
                         .Cells.Item("To").Value = ""
                     End If
                     .Cells.Item("Count").Value = lo_LegendCol.ShapeCount
+                    .Cells.Item("Color").Style.BackColor = lo_LegendCol.Color
 
                     If dgvColorLegend.Columns.Contains("Size") Then
                         .Cells.Item("Size").Value = lo_LegendCol.MarkerSize

@@ -521,7 +521,6 @@ Partial Public Class frmMap
         Me.tbLayers1.Divider = False
         Me.tbLayers1.Dock = System.Windows.Forms.DockStyle.Bottom
         Me.tbLayers1.DropDownArrows = True
-        Me.tbLayers1.ImageList = Me.ilLayer
         Me.tbLayers1.Name = "tbLayers1"
         Me.tbLayers1.ShowToolTips = True
         Me.tbLayers1.Size = New System.Drawing.Size(240, 26)
@@ -786,11 +785,6 @@ Partial Public Class frmMap
         Me.pnlLegend.Size = New System.Drawing.Size(260, 624)
         Me.pnlLegend.TabIndex = 1
         '
-        'pnlLegendLeft
-        '
-        Me.pnlLegendLeft.Name = "pnlLegendLeft"
-        Me.pnlLegendLeft.Size = New System.Drawing.Size(0, 0)
-        Me.pnlLegendLeft.TabIndex = 0
         '
         'Splitter1
         '
@@ -1046,7 +1040,7 @@ Partial Public Class frmMap
         '
         'nudBreakCount
         '
-        Me.nudBreakCount.Location = New System.Drawing.Point(255, 5)
+        Me.nudBreakCount.Location = New System.Drawing.Point(250, 5)
         Me.nudBreakCount.Maximum = New Decimal(New Integer() {20, 0, 0, 0})
         Me.nudBreakCount.Minimum = New Decimal(New Integer() {1, 0, 0, 0})
         Me.nudBreakCount.Name = "nudBreakCount"
@@ -1057,13 +1051,13 @@ Partial Public Class frmMap
         'lblMin
         '
         Me.lblMin.AutoSize = True
-        Me.lblMin.Location = New System.Drawing.Point(310, 9)
+        Me.lblMin.Location = New System.Drawing.Point(305, 9)
         Me.lblMin.Name = "lblMin"
         Me.lblMin.Text = "Min"
         '
         'txtMin
         '
-        Me.txtMin.Location = New System.Drawing.Point(345, 5)
+        Me.txtMin.Location = New System.Drawing.Point(370, 5)
         Me.txtMin.Name = "txtMin"
         Me.txtMin.Size = New System.Drawing.Size(70, 20)
         Me.txtMin.TabIndex = 2
@@ -1071,13 +1065,13 @@ Partial Public Class frmMap
         'lblMax
         '
         Me.lblMax.AutoSize = True
-        Me.lblMax.Location = New System.Drawing.Point(425, 9)
+        Me.lblMax.Location = New System.Drawing.Point(450, 9)
         Me.lblMax.Name = "lblMax"
         Me.lblMax.Text = "Max"
         '
         'txtMax
         '
-        Me.txtMax.Location = New System.Drawing.Point(460, 5)
+        Me.txtMax.Location = New System.Drawing.Point(515, 5)
         Me.txtMax.Name = "txtMax"
         Me.txtMax.Size = New System.Drawing.Size(70, 20)
         Me.txtMax.TabIndex = 3
@@ -1085,13 +1079,13 @@ Partial Public Class frmMap
         'lblPrecision
         '
         Me.lblPrecision.AutoSize = True
-        Me.lblPrecision.Location = New System.Drawing.Point(540, 9)
+        Me.lblPrecision.Location = New System.Drawing.Point(5, 39)
         Me.lblPrecision.Name = "lblPrecision"
         Me.lblPrecision.Text = "Decimals"
         '
         'nudDecimalPrecision
         '
-        Me.nudDecimalPrecision.Location = New System.Drawing.Point(630, 5)
+        Me.nudDecimalPrecision.Location = New System.Drawing.Point(100, 35)
         Me.nudDecimalPrecision.Maximum = New Decimal(New Integer() {5, 0, 0, 0})
         Me.nudDecimalPrecision.Name = "nudDecimalPrecision"
         Me.nudDecimalPrecision.Size = New System.Drawing.Size(45, 20)
@@ -1099,7 +1093,7 @@ Partial Public Class frmMap
         '
         'btnBreakApply
         '
-        Me.btnBreakApply.Location = New System.Drawing.Point(685, 3)
+        Me.btnBreakApply.Location = New System.Drawing.Point(155, 33)
         Me.btnBreakApply.Name = "btnBreakApply"
         Me.btnBreakApply.Size = New System.Drawing.Size(60, 24)
         Me.btnBreakApply.TabIndex = 5
@@ -1108,7 +1102,7 @@ Partial Public Class frmMap
         'lblBorder
         '
         Me.lblBorder.AutoSize = True
-        Me.lblBorder.Location = New System.Drawing.Point(5, 38)
+        Me.lblBorder.Location = New System.Drawing.Point(305, 39)
         Me.lblBorder.Name = "lblBorder"
         Me.lblBorder.Text = "Border"
         '
@@ -1116,7 +1110,7 @@ Partial Public Class frmMap
         '
         Me.lblBorderColor.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.lblBorderColor.Cursor = System.Windows.Forms.Cursors.Hand
-        Me.lblBorderColor.Location = New System.Drawing.Point(60, 35)
+        Me.lblBorderColor.Location = New System.Drawing.Point(355, 35)
         Me.lblBorderColor.Name = "lblBorderColor"
         Me.lblBorderColor.Size = New System.Drawing.Size(20, 20)
         '
@@ -1124,7 +1118,7 @@ Partial Public Class frmMap
         '
         Me.cboBorderStyle.DrawMode = System.Windows.Forms.DrawMode.OwnerDrawFixed
         Me.cboBorderStyle.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        Me.cboBorderStyle.Location = New System.Drawing.Point(85, 35)
+        Me.cboBorderStyle.Location = New System.Drawing.Point(380, 35)
         Me.cboBorderStyle.Name = "cboBorderStyle"
         Me.cboBorderStyle.Size = New System.Drawing.Size(80, 21)
         Me.cboBorderStyle.TabIndex = 6
@@ -1132,7 +1126,7 @@ Partial Public Class frmMap
         'nudBorderSize
         '
         Me.nudBorderSize.DecimalPlaces = 1
-        Me.nudBorderSize.Location = New System.Drawing.Point(170, 35)
+        Me.nudBorderSize.Location = New System.Drawing.Point(465, 35)
         Me.nudBorderSize.Maximum = New Decimal(New Integer() {10, 0, 0, 0})
         Me.nudBorderSize.Name = "nudBorderSize"
         Me.nudBorderSize.Size = New System.Drawing.Size(50, 20)
@@ -1140,7 +1134,7 @@ Partial Public Class frmMap
         '
         'btnSmooth
         '
-        Me.btnSmooth.Location = New System.Drawing.Point(230, 33)
+        Me.btnSmooth.Location = New System.Drawing.Point(220, 33)
         Me.btnSmooth.Name = "btnSmooth"
         Me.btnSmooth.Size = New System.Drawing.Size(70, 24)
         Me.btnSmooth.TabIndex = 8
@@ -2176,13 +2170,21 @@ Partial Public Class frmMap
         Me.pnlStep5.TabIndex = 6
         Me.pnlStep5.Visible = False
         '
+        'pnlLegendLeft (holds the step panels, so bringing one to the front leaves the toolbar in place)
+        '
+        Me.pnlLegendLeft.Controls.Add(Me.pnlStep5)
+        Me.pnlLegendLeft.Controls.Add(Me.pnlStep4)
+        Me.pnlLegendLeft.Controls.Add(Me.pnlStep3)
+        Me.pnlLegendLeft.Controls.Add(Me.pnlStep2)
+        Me.pnlLegendLeft.Controls.Add(Me.pnlStep1)
+        Me.pnlLegendLeft.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.pnlLegendLeft.Name = "pnlLegendLeft"
+        Me.pnlLegendLeft.Size = New System.Drawing.Size(728, 592)
+        Me.pnlLegendLeft.TabIndex = 2
+        '
         'pnlMap
         '
-        Me.pnlMap.Controls.Add(Me.pnlStep5)
-        Me.pnlMap.Controls.Add(Me.pnlStep4)
-        Me.pnlMap.Controls.Add(Me.pnlStep3)
-        Me.pnlMap.Controls.Add(Me.pnlStep2)
-        Me.pnlMap.Controls.Add(Me.pnlStep1)
+        Me.pnlMap.Controls.Add(Me.pnlLegendLeft)
         Me.pnlMap.Controls.Add(Me.pnlTimeArea)
         Me.pnlMap.Controls.Add(Me.pnlToolBar)
         Me.pnlMap.Dock = System.Windows.Forms.DockStyle.Fill

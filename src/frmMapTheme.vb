@@ -509,7 +509,7 @@ Public Class frmMapTheme
 
         ' The theme is rebuilt only if indicator, unit, subgroup, type or chart type changed.
         ' Otherwise the existing theme is edited in place below.
-        If (mi_ThemeIndex = -1) Or (mi_ThemeIndex > -1 And (ms_Indicator.Item(cboIndicator.SelectedIndex) <> mo_Theme.IndicatorNId.Item(0) Or _
+        If (mi_ThemeIndex = -1) OrElse (mi_ThemeIndex > -1 And (ms_Indicator.Item(cboIndicator.SelectedIndex) <> mo_Theme.IndicatorNId.Item(0) Or _
            ms_Unit.Item(cboUnit.SelectedIndex) <> mo_Theme.UnitNId Or ms_Subgroup.Item(cboSubgroup.SelectedIndex) <> mo_Theme.SubgroupNId.Item(0) Or _
            ThemeType <> mo_Theme.Type Or mo_Theme.ChartType <> [Enum].Parse(GetType(ChartType), cboChartType.SelectedItem))) Then
 

@@ -1395,7 +1395,7 @@ Public Class frmPresentationRefresh
                             ' The map image goes to the stock temp folder under ImageFileName.
                             ' GetPresentationThumbnail later reads it back from there when
                             ' ShowExcel is off.
-                            CurrentMap.GetMapImage(gsFldrStock & "temp\", System.IO.Path.GetFileNameWithoutExtension(ImageFileName), "jpg")
+                            CurrentMap.GetMapImage(gsFldrStock & "Temp\", System.IO.Path.GetFileNameWithoutExtension(ImageFileName), "jpg")
                         End If
                     Else
                         ReplacePresentation = False
@@ -2021,7 +2021,7 @@ Public Class frmPresentationRefresh
                         ' A map thumbnail is scaled from the image GetMapImage wrote under
                         ' ImageFileName in RefreshPresentation, so it must follow the map
                         ' refresh that set that name.
-                        Dim filePath As String = Path.Combine(gsFldrStock & "temp\", Me.ImageFileName)
+                        Dim filePath As String = Path.Combine(gsFldrStock & "Temp\", Me.ImageFileName)
                         image = System.Drawing.Image.FromFile(filePath)
 
                         ThumbnailImageFromSerializeText = ScaleByPixels(image, ThumbnailImageSize.Width, ThumbnailImageSize.Height)

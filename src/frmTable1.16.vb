@@ -230,7 +230,7 @@ Partial Public Class frmTable1
       dlgSaveAs.Filter = "XML Files(*.xml)|*.xml"
 
       If dlgSaveAs.ShowDialog() = Windows.Forms.DialogResult.OK Then
-         TablePresentation.TemplateStyle.SaveStyleTemplate(IO.Path.GetFileName(dlgSaveAs.FileName), TablePresentation.TemplateStyle)
+         TablePresentation.TemplateStyle.SaveStyleTemplate(dlgSaveAs.FileName, TablePresentation.TemplateStyle)
       End If
    End Sub
 

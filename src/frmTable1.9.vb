@@ -428,7 +428,7 @@ Partial Public Class frmTable1
     Private Sub FillLevels()
         Dim lTable As New DataTable
         Dim lRow As DataRow
-        lTable.Columns.Add("LevelId")
+        lTable.Columns.Add("LevelId", GetType(Integer))
         lTable.Columns.Add("LevelName")
 
         ' Levels 1 to 10 come first, so index 0 is level 1. "ALL" is added last with id -1.

@@ -623,11 +623,25 @@ Namespace SpreadsheetGear.Charts
                              CSng(Math.Abs(size.Width * Math.Sin(ldAngle)) + Math.Abs(size.Height * Math.Cos(ldAngle))))
         End Function
 
+        ''' <summary>The box of a label below the axis that is not turned: wrapped to the slot, three lines at most.</summary>
+        Private Shared Function WrappedSize(ByVal g As Graphics, ByVal text As String, ByVal font As Font, ByVal width As Single) As SizeF
+            Dim loSize As SizeF = g.MeasureString(text, font, CInt(Math.Max(1, width)))
+            Return New SizeF(width, Math.Min(loSize.Height, font.GetHeight(g) * 3))
+        End Function
+
         ''' <summary>
-        ''' Draws an axis label turned by an angle: below the anchor (centred, or ending at it when
-        ''' turned) or left of it (ending at it, centred on it vertically).
+        ''' Draws an axis label turned by an angle: below the anchor (centred and wrapped to
+        ''' slotWidth when not turned, else ending at it) or left of it (ending at it, centred on it
+        ''' vertically).
         ''' </summary>
-        Private Shared Sub DrawLabel(ByVal g As Graphics, ByVal text As String, ByVal font As Font, ByVal brush As Brush, ByVal anchor As PointF, ByVal below As Boolean, ByVal angle As Integer)
+        Private Shared Sub DrawLabel(ByVal g As Graphics, ByVal text As String, ByVal font As Font, ByVal brush As Brush, ByVal anchor As PointF, ByVal below As Boolean, ByVal angle As Integer, Optional ByVal slotWidth As Single = 0)
+            If below AndAlso angle = 0 AndAlso slotWidth > 0 Then
+                Dim loBox As SizeF = WrappedSize(g, text, font, slotWidth)
+                Using loFormat As New StringFormat() With {.Alignment = StringAlignment.Center, .Trimming = StringTrimming.EllipsisWord}
+                    g.DrawString(text, font, brush, New RectangleF(anchor.X - loBox.Width / 2, anchor.Y, loBox.Width, loBox.Height), loFormat)
+                End Using
+                Return
+            End If
             Dim loSize As SizeF = g.MeasureString(text, font)
             Dim loTurned As SizeF = TurnedSize(loSize, angle)
             Dim loCentre As PointF
@@ -707,17 +721,19 @@ Namespace SpreadsheetGear.Charts
                   loLabelFont As Font = moDataLabelFont.CreateFont(), loLabelBrush As New SolidBrush(moDataLabelFont.Color)
                 ' Room for the value labels and the category labels: across for the axis at the
                 ' left, down for the axis at the bottom.
-                Dim lfRoom = Function(texts As IEnumerable(Of String), font As Font, angle As Integer, below As Boolean) As Single
+                Dim lfRoom = Function(texts As IEnumerable(Of String), font As Font, angle As Integer, below As Boolean, slotWidth As Single) As Single
                                  Dim lfMost As Single = 0
                                  For Each lsText As String In texts
-                                     Dim loSize As SizeF = TurnedSize(g.MeasureString(lsText, font), angle)
+                                     Dim loSize As SizeF = If(below AndAlso angle = 0 AndAlso slotWidth > 0, WrappedSize(g, lsText, font, slotWidth), TurnedSize(g.MeasureString(lsText, font), angle))
                                      lfMost = Math.Max(lfMost, If(below, loSize.Height, loSize.Width))
                                  Next
                                  Return lfMost + 3
                              End Function
                 Dim loTickTexts As List(Of String) = loTicks.ConvertAll(Function(t) ValueText(t))
-                Dim lfValueRoom As Single = If(moValueAxis.Visible, lfRoom(loTickTexts, loValueFont, moValueAxis.TickLabelOrientation, lbHorizontal), 0)
-                Dim lfCategoryRoom As Single = If(moCategoryAxis.Visible, lfRoom(categories, loCategoryFont, moCategoryAxis.TickLabelOrientation, Not lbHorizontal), 0)
+                Dim lfValueRoom As Single = If(moValueAxis.Visible, lfRoom(loTickTexts, loValueFont, moValueAxis.TickLabelOrientation, lbHorizontal, 0), 0)
+                ' Labels under a column chart wrap within their slot.
+                Dim lfSlotWidth As Single = If(lbHorizontal, 0, (plot.Width - lfValueRoom) / categories.Count)
+                Dim lfCategoryRoom As Single = If(moCategoryAxis.Visible, lfRoom(categories, loCategoryFont, moCategoryAxis.TickLabelOrientation, Not lbHorizontal, lfSlotWidth), 0)
                 Dim loArea As RectangleF
                 If lbHorizontal Then
                     lfCategoryRoom = Math.Min(lfCategoryRoom, plot.Width / 3)
@@ -761,7 +777,7 @@ Namespace SpreadsheetGear.Charts
                         If lbHorizontal Then
                             DrawLabel(g, categories(i), loCategoryFont, loCategoryBrush, New PointF(loArea.Left - 3, lfSlotStart + lfSlot / 2), False, moCategoryAxis.TickLabelOrientation)
                         Else
-                            DrawLabel(g, categories(i), loCategoryFont, loCategoryBrush, New PointF(lfSlotStart + lfSlot / 2, loArea.Bottom + 3), True, moCategoryAxis.TickLabelOrientation)
+                            DrawLabel(g, categories(i), loCategoryFont, loCategoryBrush, New PointF(lfSlotStart + lfSlot / 2, loArea.Bottom + 3), True, moCategoryAxis.TickLabelOrientation, lfSlot)
                         End If
                     End If
                     If meChartType = ChartType.Line Then Continue For

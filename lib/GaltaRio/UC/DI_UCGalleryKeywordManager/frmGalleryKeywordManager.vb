@@ -32,6 +32,7 @@ Namespace GaltaRio.UC.DI_UCGalleryKeywordManager
             Me.ClientSize = New Size(360, 300)
             lblPresentations.SetBounds(10, 10, 340, 40)
             txtKeywords.Multiline = True
+            txtKeywords.AcceptsReturn = True
             txtKeywords.ScrollBars = ScrollBars.Vertical
             txtKeywords.SetBounds(10, 55, 340, 195)
             btnOK.Text = CommonUtility.LanguageText("OK", "OK")

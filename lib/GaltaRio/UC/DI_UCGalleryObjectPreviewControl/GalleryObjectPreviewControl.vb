@@ -29,7 +29,9 @@ Namespace GaltaRio.UC.DI_UCGalleryObjectPreviewControl
         Private btnBack As Button
         Private btnNext As Button
         Private msPresentationPath As String = String.Empty
+        Private miPresentationNId As Integer
         Private miIndex As Integer
+        Private miCount As Integer
 
         ''' <summary>The window that owns the preview window.</summary>
         Public OwnerForm As Form
@@ -56,7 +58,9 @@ Namespace GaltaRio.UC.DI_UCGalleryObjectPreviewControl
             Else
                 msPresentationPath = Path.Combine(sFolder, sName & ".xls")
             End If
+            miPresentationNId = presentationNId
             miIndex = index
+            miCount = count
 
             If moPreviewForm Is Nothing OrElse moPreviewForm.IsDisposed Then CreatePreviewForm()
             If picPreview.Image IsNot Nothing Then picPreview.Image.Dispose()
@@ -177,8 +181,10 @@ Namespace GaltaRio.UC.DI_UCGalleryObjectPreviewControl
             lblName.Font = New Font(lblName.Font, FontStyle.Bold)
         End Sub
 
+        ''' <summary>Hands the action to the gallery; a preview still shown afterwards shows the presentation again (e.g. its new keywords).</summary>
         Private Sub Action_Click(ByVal sender As Object, ByVal e As EventArgs)
             RaiseEvent ToolbarBtnClicked(msPresentationPath, CType(CType(sender, ToolStripItem).Tag, ButtonTypes))
+            If moPreviewForm IsNot Nothing AndAlso Not moPreviewForm.IsDisposed AndAlso moPreviewForm.Visible Then Show(miPresentationNId, miIndex, miCount)
         End Sub
 
         Private Sub Back_Click(ByVal sender As Object, ByVal e As EventArgs)

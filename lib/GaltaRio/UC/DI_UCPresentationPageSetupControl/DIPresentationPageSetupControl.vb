@@ -1,6 +1,10 @@
 Namespace GaltaRio.UC.DI_UCPresentationPageSetupControl
 
-    ''' <summary>Page setup of a presentation: paper size (or a custom size), orientation and fit to page.</summary>
+    ''' <summary>
+    ''' Page setup of a presentation: paper size (or a custom size), orientation and fit to page,
+    ''' in a box of its own whose header shows or hides the settings (the table and graph windows
+    ''' give it the height of a closed box).
+    ''' </summary>
     Public Class DIPresentationPageSetupControl
         Inherits UserControl
 
@@ -14,11 +18,15 @@ Namespace GaltaRio.UC.DI_UCPresentationPageSetupControl
         Private WithEvents nudWidth As New NumericUpDown
         Private WithEvents nudHeight As New NumericUpDown
         Private WithEvents btnPreview As New Button
+        Private WithEvents tbxPageSetup As New SteepValley.Windows.Forms.ThemedControls.XPTaskBoxSpecial
+        Private ReadOnly pnlLayout As New FlowLayoutPanel
+
+        ''' <summary>Height of the closed box: its header band.</summary>
+        Private Const COLLAPSED_HEIGHT As Integer = 42
 
         Public Sub New()
-            Dim pnlLayout As New FlowLayoutPanel
             pnlLayout.Dock = DockStyle.Fill
-            pnlLayout.FlowDirection = FlowDirection.TopDown
+            pnlLayout.BackColor = Color.Transparent
             cboPageSize.DropDownStyle = ComboBoxStyle.DropDownList
             For Each sName As String In [Enum].GetNames(GetType(DIPageSize))
                 If sName <> "diCustom" Then cboPageSize.Items.Add(sName)
@@ -27,10 +35,28 @@ Namespace GaltaRio.UC.DI_UCPresentationPageSetupControl
                 nud.Maximum = 10000
                 nud.Minimum = 1
                 nud.Value = 600
+                nud.Width = 60
             Next
+            rbPortrait.AutoSize = True
+            rbLandscape.AutoSize = True
+            chkFitToPage.AutoSize = True
             rbPortrait.Checked = True
             pnlLayout.Controls.AddRange(New Control() {cboPageSize, rbPortrait, rbLandscape, chkFitToPage, nudWidth, nudHeight, btnPreview})
-            Me.Controls.Add(pnlLayout)
+            ' The look of the task boxes beside it in the left panels.
+            With tbxPageSetup.ThemeFormat
+                .LeftHeaderColor = Color.White
+                .RightHeaderColor = Color.FromArgb(208, 208, 208)
+                .HeaderFont = New Font("Tahoma", 8.0!, FontStyle.Bold)
+                .HeaderTextColor = Color.Black
+                .HeaderTextHighlightColor = Color.Gray
+                .BodyColor = Color.FromArgb(247, 247, 247)
+                .BorderColor = Color.White
+            End With
+            tbxPageSetup.BackColor = Color.Transparent
+            tbxPageSetup.Dock = DockStyle.Fill
+            tbxPageSetup.Padding = New Padding(4, 44, 4, 4)
+            tbxPageSetup.Controls.Add(pnlLayout)
+            Me.Controls.Add(tbxPageSetup)
             cboPageSize.SelectedItem = DIPageSize.A4.ToString()
             LoadDIPresentationPageSetupControl()
         End Sub
@@ -94,6 +120,7 @@ Namespace GaltaRio.UC.DI_UCPresentationPageSetupControl
 
         ''' <summary>Captions from the language file; the custom size boxes follow the paper size.</summary>
         Public Sub LoadDIPresentationPageSetupControl()
+            tbxPageSetup.HeaderText = Common.CommonUtility.LanguageText("PAGE_SETUP", "Page setup")
             rbPortrait.Text = Common.CommonUtility.LanguageText("PORTRAIT", "Portrait")
             rbLandscape.Text = Common.CommonUtility.LanguageText("LANDSCAPE", "Landscape")
             chkFitToPage.Text = Common.CommonUtility.LanguageText("FIT_TO_PAGE", "Fit to page")
@@ -105,6 +132,20 @@ Namespace GaltaRio.UC.DI_UCPresentationPageSetupControl
             Dim bCustom As Boolean = (PageSize = DIPageSize.Custom)
             nudWidth.Enabled = bCustom
             nudHeight.Enabled = bCustom
+        End Sub
+
+        ''' <summary>Given no more than the header's height, the box starts closed.</summary>
+        Private Sub DIPresentationPageSetupControl_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
+            If Me.Height <= COLLAPSED_HEIGHT Then tbxPageSetup.IsExpanded = False
+        End Sub
+
+        ''' <summary>The control takes the height of its box: the header, and the settings when open.</summary>
+        Private Sub tbxPageSetup_ExpandedCollapsed(ByVal sender As Object, ByVal e As EventArgs) Handles tbxPageSetup.Expanded, tbxPageSetup.Collapsed
+            If tbxPageSetup.IsExpanded Then
+                Me.Height = tbxPageSetup.Padding.Vertical + pnlLayout.GetPreferredSize(New Size(Me.Width - tbxPageSetup.Padding.Horizontal, 0)).Height
+            Else
+                Me.Height = COLLAPSED_HEIGHT
+            End If
         End Sub
 
         Private Sub cboPageSize_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cboPageSize.SelectedIndexChanged

@@ -558,10 +558,11 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.DataViewPage
 
         Private Function CreateDataTable() As DataTable
             Dim dtData As New DataTable(DATA_TABLE)
-            dtData.Columns.Add("Selected", GetType(Boolean))
+            ' Data_NId first: the grid's handlers read a row's first cell as its Data_NId.
             For i As Integer = 0 To ColumnSql.GetUpperBound(0)
                 dtData.Columns.Add(CStr(ColumnSql(i, 0)), CType(ColumnSql(i, 1), Type))
             Next
+            dtData.Columns.Add("Selected", GetType(Boolean))
             dtData.Columns.Add("DataType", GetType(Integer))
             dtData.Columns.Add("NumericData", GetType(Double))
             dtData.Columns.Add("TextualData", GetType(String))
