@@ -4,7 +4,7 @@
 set -e
 cd "$(dirname "$0")"
 dotnet build src/GaltaRioDIUserInterface.vbproj -nologo -v q -clp:ErrorsOnly
-export MONO_IOMAP=all
+export MONO_IOMAP=all FONTCONFIG_FILE="$PWD/fonts.conf"
 if [ -z "${DISPLAY:-}" ]; then
   exec xvfb-run -a -s "-screen 0 1280x1024x24" sh -c '(command -v openbox >/dev/null && openbox >/dev/null 2>&1 &); exec mono bin/DI_UserInterface.exe "$@"' sh "$@"
 fi

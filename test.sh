@@ -11,8 +11,8 @@ export PGHOST=$pgdir PGPORT=5432 PGUSER=postgres PGDATABASE=galtario_sample
 su postgres -c "$pgbin/initdb -D $pgdir/data -A trust -U postgres -E UTF8 && $pgbin/pg_ctl -D $pgdir/data -o \"-k $pgdir -c listen_addresses=''\" -l $pgdir/log -w start" >/dev/null || { echo "0 passed, 1 failed"; exit 1; }
 trap 'su postgres -c "$pgbin/pg_ctl -D $pgdir/data -m fast stop" >/dev/null; rm -rf "$pgdir"' EXIT
 createdb "$PGDATABASE" && sed -e '/^PRAGMA/d' -e '/^CREATE TABLE/{s/ DOUBLE/ DOUBLE PRECISION/g;s/ DATETIME/ TIMESTAMP/g;s/ BLOB/ BYTEA/g}' -e "s/X'\([0-9A-F]*\)'/'\\\\x\1'/g" src/Adaptation/Data/sample.sql | psql -q -v ON_ERROR_STOP=1 >/dev/null || { echo "0 passed, 1 failed"; exit 1; }
-export MONO_IOMAP=all
-timeout 3600 xvfb-run -a -s "-screen 0 1280x1024x24" mono tests/GaltaRio.Tests/bin/xunit.console.exe tests/GaltaRio.Tests/bin/GaltaRio.Tests.dll -xml tests/GaltaRio.Tests/bin/results.xml -noshadow "$@"
+export MONO_IOMAP=all FONTCONFIG_FILE="$PWD/fonts.conf"
+timeout 3600 xvfb-run -a -s "-screen 0 1280x1024x24" mono tests/GaltaRio.Tests/bin/xunit.console.exe tests/GaltaRio.Tests/bin/GaltaRio.Tests.dll -xml tests/GaltaRio.Tests/bin/results.xml -noshadow -noappdomain "$@"
 python3 - tests/GaltaRio.Tests/bin/results.xml <<'PY'
 import sys, xml.etree.ElementTree as ET
 try:

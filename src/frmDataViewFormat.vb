@@ -7,7 +7,7 @@ Imports System.Xml
 ''' reused for later showings.
 ''' </summary>
 Public Class frmDataViewFormat
-    Inherits System.Windows.Forms.Form
+    Inherits GaltaRio.UC.DI_UCRTLControl.RTLForm
 
     Private appearancePickerForm As frmAppearancePicker = Nothing
 
@@ -46,10 +46,13 @@ Public Class frmDataViewFormat
 
     Private Sub frmDataViewFormat_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         'Overriding default FormClosing and just hiding the form, to avoid serialization problem
-        e.Cancel = True
-        ' Every close request ends here with the form hidden, so the instance and its grid
-        ' reference are kept for the next showing.
-        CloseForm()
+        ' A dialog (ShowDialog) is only hidden by its close anyway; any other close request ends
+        ' here with the form hidden, so the instance and its grid reference are kept for the
+        ' next showing.
+        If Not Me.Modal Then
+            e.Cancel = True
+            CloseForm()
+        End If
     End Sub
 
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
@@ -298,8 +301,12 @@ Public Class frmDataViewFormat
         End Try
     End Sub
 
+    ''' <summary>
+    ''' A dialog is ended by its result (hidden, kept): Mono leaves the other windows disabled
+    ''' after a dialog that is only made invisible.
+    ''' </summary>
     Private Sub CloseForm()
-        Me.Visible = False
+        If Me.Modal Then Me.DialogResult = DialogResult.Cancel Else Me.Visible = False
     End Sub
 
     Private Sub SetUltraGrid()

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class frmPresentationRefresh
-    Inherits System.Windows.Forms.Form
+    Inherits GaltaRio.UC.DI_UCRTLControl.RTLForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
