@@ -48,7 +48,7 @@ Public Class clsPowerPoint
     ''' of 0 detaches the window.
     ''' </summary>
     Public Sub SetParent(ByVal Ptr As Integer)
-
+        On Error Resume Next ' user32 is not there off Windows, where no PowerPoint window is embedded.
         SetParent(mptHwnd, Ptr)
 
     End Sub
@@ -59,6 +59,7 @@ Public Class clsPowerPoint
     ''' 808. With a caption of 23 hidden, Y=-27 and height 631.
     ''' </summary>
     Public Sub SetAppSize(ByRef fraApp As Control, ByRef blnShowCaption As Boolean, ByRef blnShowStatusBar As Boolean)
+        On Error Resume Next ' user32, as in SetParent.
         Dim lpRect As rect
         Dim DeltaX As Integer
         Dim DeltaY As Integer

@@ -259,11 +259,13 @@ Partial Public Class frmMap
     Private Sub dgDotCustomSymbol_CellEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgDotCustomSymbol.CellEnter
 
         Dim theme As Theme = mo_Map.Themes(cboTheme.SelectedIndex)
-        If theme IsNot Nothing Then
+        ' Only a cell the user enters picks the character: the grid also makes its first cell
+        ' current when it is created, before anything is selected.
+        If theme IsNot Nothing AndAlso dgDotCustomSymbol.ContainsFocus AndAlso e.RowIndex >= 0 AndAlso e.ColumnIndex >= 0 Then
             ' Each symbol grid cell stands for one character code, (row + 2) * 16 + column, so row
             ' 0, column 0 is 32 and row 1, column 1 is 49. This must match the scan in
             ' SetDotTheme.
-            theme.DotChar = Chr((dgDotCustomSymbol.SelectedCells(0).RowIndex + 2) * 16 + dgDotCustomSymbol.SelectedCells(0).ColumnIndex)
+            theme.DotChar = Chr((e.RowIndex + 2) * 16 + e.ColumnIndex)
         End If
         cboDotStyle.Refresh()
     End Sub

@@ -214,7 +214,7 @@ Partial Public Class frmMap
 
     Private Sub LunchMapdiVideo()
         Dim MapImage As Image = Nothing
-        Dim str_ImageFolder As String = System.IO.Path.Combine(gsFldrStock, "Temp\Map")
+        Dim str_ImageFolder As String = System.IO.Path.Combine(gsFldrStock, "Temp/Map")
         If Not Directory.Exists(str_ImageFolder) Then Directory.CreateDirectory(str_ImageFolder)
         Dim str_diVideoPath As String = System.IO.Path.Combine(Application.StartupPath, "diVideo.exe")
 

@@ -41,7 +41,23 @@ Public Class frmTime
     Private Sub frmTime_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) _
     Handles MyBase.Load
         CustomizeScreen()
+        TimeperiodControl.SetListMenus(goFrmMain.mnu_CtxAvl, goFrmMain.mnu_CtxSel)
     End Sub
+
+#Region "List menus of the main window"
+    ' frmMain's menus of the lists call these on the active page.
+    Public Sub Add_All(ByVal sender As Object, ByVal e As EventArgs)
+        TimeperiodControl.MoveItems(True, False)
+    End Sub
+
+    Public Sub Add_Highlighted(ByVal sender As Object, ByVal e As EventArgs)
+        TimeperiodControl.MoveItems(True, True)
+    End Sub
+
+    Public Sub RemoveFromSelected(ByVal highlightedOnly As Boolean)
+        TimeperiodControl.MoveItems(False, highlightedOnly)
+    End Sub
+#End Region
 
     Private Sub Splitter1_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Splitter1.Paint
         SetControlGradientEffect(CType(sender, Control), GRAD_EffectFor.BARS, e)

@@ -343,7 +343,7 @@ Public Module [Global]
     ''' <summary>
     ''' Guards ExitApplication against running twice.
     ''' </summary>
-    Private bExitApplication As Boolean = False
+    Friend bExitApplication As Boolean = False
 
     Friend gsGraphTemplatePath As String = String.Empty
 
@@ -499,9 +499,7 @@ Public Module [Global]
                 If Not Directory.Exists(Path.Combine(desPath, currentDirName)) Then
                     Directory.CreateDirectory(Path.Combine(desPath, currentDirName))
                 End If
-                ' This call passes desPath, not the child folder, as the destination for the
-                ' grandchild's own subfolders.
-                CopyDirectory(subDirectory, desPath)
+                CopyDirectory(subDirectory, Path.Combine(desPath, currentDirName))
                 CopyFiles(subDirectory, Path.Combine(desPath, currentDirName))
             Next
         Catch ex As Exception
@@ -659,8 +657,10 @@ Public Module [Global]
                     End If
                 End If
                 ' Application.Run is given no form, so closing the main window alone does not
-                ' end the loop. Only Application.Exit, as in ExitApplication, returns here.
-                Application.Run()
+                ' end the loop. Only Application.Exit, as in ExitApplication, returns here. The
+                ' first page may already have ended the program (sidebar special mode), and then
+                ' no loop is started.
+                If Not bExitApplication Then Application.Run()
                 ' The code execution can come here only when the application is closed
             Catch ex As Exception
                 ShowErrorMessage(ex)
@@ -897,9 +897,9 @@ Public Module [Global]
         ' For lite Adaptation and Data folder are inside Temp folder
         If IsDILiteSetup Then
             ' In Lite mode Stock, Reports and Gallery come from the temp copy made by
-            ' DILiteSetup, which must already have run. This path ends with "\" because other
-            ' code concatenates onto gsFldrStock.
-            gsFldrStock = msStockTempPath & "\"
+            ' DILiteSetup, which must already have run. This path ends with a separator because
+            ' other code concatenates onto gsFldrStock; "/" also serves the native image calls.
+            gsFldrStock = msStockTempPath & "/"
             gsFldrReports = IO.Path.Combine(gsFldrLiteAdaptation, goAdaptation.DirectoryLocation.Reports)
             gsFldrGall = IO.Path.Combine(gsFldrLiteAdaptation, goAdaptation.DirectoryLocation.Gallery)
         Else
@@ -1294,9 +1294,10 @@ Public Module [Global]
                 sAdaptationFolder = sTempArgs(1)
 
                 ' The test runs against the original text because the flags in sCmdLnArg are
-                ' already replaced. "/pt" does not contain "/t", so a
-                ' presentation-plus-template call reaches the ElseIf.
-                If sTempCmdLineArgs.Contains("/t") Then
+                ' already replaced. The flag is looked for with its space, as above, so "/pt"
+                ' and a path such as "/tmp/..." do not count, and a presentation-plus-type call
+                ' reaches the ElseIf.
+                If sTempCmdLineArgs.Contains("/t ") Then
                     If sTempArgs.Length > 2 Then
                         sTemplateFileLocaton = sTempArgs(2)
                         ' Quotes and every space are removed from the template path, so a
@@ -3263,10 +3264,11 @@ Public Module [Global]
     Private Sub ConvertToDI6Db_ProcessInfo(ByVal number As Integer)
         Try
             ' The form is closed only when a reported value equals the maximum exactly. It is
-            ' then set to Nothing and recreated for the next conversion.
+            ' then set to Nothing and recreated for the next conversion. Dispose closes it even
+            ' while the database browser is modal (Mono ignores Close then).
             If number = ProgressFormMaxvalue Then
                 FormProgress.HideProgressbar()
-                FormProgress.Close()
+                FormProgress.Dispose()
                 FormProgress = Nothing
             Else
                 FormProgress.SetProgressBarValue(number)

@@ -14,9 +14,9 @@ Public Class frmAdvanceReport
 #Region "Declarations"
 
     Private CurrentPageNumber As Integer
-    Private SelectedPresentationPath As List(Of String) ' will store entire path
+    Private SelectedPresentationPath As New List(Of String) ' will store entire path
 
-    Private DefaultThumbnailSize As Size ' will show default thumbnail size
+    Private DefaultThumbnailSize As New Size(75, 75) ' will show default thumbnail size
 
     Enum ReportWizardType
         NewReport = 0
@@ -49,7 +49,7 @@ Public Class frmAdvanceReport
     Private WaitTillListLoad As Boolean
     Private NewFileName As String 'Save the file path
 
-    Private msFldrTemp As String 'Folder for temporary images
+    Private msFldrTemp As String = IO.Path.Combine(gsFldrStock, "Temp") 'Folder for temporary images
     Private EditFileName As String
     Private SupressLoadPresentation As Boolean
     Private Const THUMBNAIL_EXTENSION As String = ".jpg"
@@ -130,7 +130,7 @@ Public Class frmAdvanceReport
             Me.pnlStep1.Visible = True
             Me.pnlStep2.Visible = False
             Me.pnlStep3.Visible = False
-            If Me.lvwPresentations.SelectedItems.Count > 0 Then LoadExcel(Me.lvwPresentations.SelectedItems(0).Tag.ToString)
+            If Me.lvwPresentations.SelectedItems.Count > 0 Then LoadPresentation(Me.lvwPresentations.SelectedItems(0).Tag.ToString)
         ElseIf CurrentPageNumber = 2 Then
             DI5_NavigationBar1.EnableButton(DI_UCNavigationBarControl.DI5_NavigationBar.ButtonType.Back)
             DI5_NavigationBar1.EnableButton(DI_UCNavigationBarControl.DI5_NavigationBar.ButtonType.Next)
@@ -237,6 +237,7 @@ Public Class frmAdvanceReport
         End If
 
         FillListview(gsFldrGall)
+        ApplyLanguageSettings()
 
 
         Me.Cursor = Cursors.Default
@@ -307,9 +308,8 @@ Public Class frmAdvanceReport
                         lvwPresentations.Items.Add(IO.Path.GetFileName(Fileinfo.FullName)).Tag = Fileinfo.FullName
                         ' Items(X) must be the item just added, so X advances once per added item
                         ' across both loops. Files from subfolders come first, then top-level
-                        ' files. Stored paths are lowercase, so the file path is lowercased before
-                        ' the lookup.
-                        If SelectedPresentationPath.IndexOf(Fileinfo.FullName.ToLower) >= 0 Then lvwPresentations.Items(X).Checked = True
+                        ' files.
+                        If SelectedPresentationPath.IndexOf(Fileinfo.FullName) >= 0 Then lvwPresentations.Items(X).Checked = True
                         X += 1
                     Next
                 End If
@@ -319,7 +319,7 @@ Public Class frmAdvanceReport
 
             For Each Fileinfo As IO.FileInfo In cFileInfo
                 lvwPresentations.Items.Add(IO.Path.GetFileName(Fileinfo.FullName)).Tag = Fileinfo.FullName
-                If SelectedPresentationPath.IndexOf(Fileinfo.FullName.ToLower) >= 0 Then lvwPresentations.Items(X).Checked = True
+                If SelectedPresentationPath.IndexOf(Fileinfo.FullName) >= 0 Then lvwPresentations.Items(X).Checked = True
                 X += 1
             Next
 
@@ -351,9 +351,9 @@ Public Class frmAdvanceReport
     Private Sub lvwPresentations_ItemChecked(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemCheckedEventArgs) Handles lvwPresentations.ItemChecked
         If Not WaitTillListLoad Then
             If e.Item.Checked AndAlso SelectedPresentationPath.IndexOf(e.Item.Tag.ToString) = -1 Then
-                SelectedPresentationPath.Add(e.Item.Tag.ToString.ToLower)
-            ElseIf Not e.Item.Checked AndAlso SelectedPresentationPath.IndexOf(e.Item.Tag.ToString.ToLower) >= 0 Then
-                SelectedPresentationPath.Remove(e.Item.Tag.ToString.ToLower)
+                SelectedPresentationPath.Add(e.Item.Tag.ToString)
+            ElseIf Not e.Item.Checked AndAlso SelectedPresentationPath.IndexOf(e.Item.Tag.ToString) >= 0 Then
+                SelectedPresentationPath.Remove(e.Item.Tag.ToString)
             End If
         End If
     End Sub
@@ -457,10 +457,9 @@ Public Class frmAdvanceReport
         moPreviewSpreadsheet.GetLock()
 
         ' Every shape on the active sheet is read as a presentation path. Only shapes named by
-        ' AddImagesToSpreadsheet give real paths. Names are lowercased to match the comparisons in
-        ' FillListview.
+        ' AddImagesToSpreadsheet give real paths, which FillListview compares with the files.
         For Each oShape As SpreadsheetGear.Shapes.IShape In moPreviewSpreadsheet.ActiveWorksheet.Shapes
-            SelectedPresentationPath.Add(oShape.Name.ToLower)
+            SelectedPresentationPath.Add(oShape.Name)
         Next
 
         moPreviewSpreadsheet.ReleaseLock()
@@ -796,7 +795,7 @@ Public Class frmAdvanceReport
                 pbx.BackgroundImageLayout = ImageLayout.Stretch
                 ' Image 0 in imglst is the white pushpin overlay.
                 pbx.Image = imglst.Images(0)
-                ' Tag holds the lowercase presentation path.
+                ' Tag holds the presentation path.
                 pbx.Tag = filepath
                 pbx.Size = New Point(DefaultThumbnailSize)
                 Me.pnlPreview.Controls.Add(pbx)

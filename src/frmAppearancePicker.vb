@@ -28,7 +28,9 @@ Public Class frmAppearancePicker
 
     Private Sub cmdOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOK.Click
 
-        Me.Hide()
+        ' Ending the dialog by its result hides it; Mono leaves the other windows disabled after
+        ' a dialog that is only hidden.
+        Me.DialogResult = DialogResult.OK
 
     End Sub
 

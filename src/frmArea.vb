@@ -40,7 +40,19 @@ Public Class frmArea
         ' Runs the click handler as if Name was clicked, so the form always opens in name-list
         ' mode with only Name highlighted. The handler never reads e, so Nothing is accepted.
         lblName_Click(lblName, Nothing)
+        TreeSelectionControlArea.SetListMenu(goFrmMain.mnu_CtxSel)
     End Sub
+
+#Region "List menus of the main window"
+    ' frmMain's menu of selected lists calls these on the active page.
+    Public Sub RemoveFromSelected(ByVal highlightedOnly As Boolean)
+        TreeSelectionControlArea.RemoveFromSelected(highlightedOnly)
+    End Sub
+
+    Public Sub ShowInformation()
+        TreeSelectionControlArea.ShowMetadataInfo()
+    End Sub
+#End Region
     Private Sub frmArea_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
         If Me.Width <= 0 Then Exit Sub
 
@@ -176,7 +188,7 @@ Public Class frmArea
         Else
             Me.pnlTop.Height = 54
         End If
-        [Global].SetToolBar(Me.DI5_ToolBar1, UC.DI_UCToolbarControl.ToolBarType.frmArea)
+        [Global].SetToolBar(Me.DI5_ToolBar1, GaltaRio.Lib.DI_LibBAL.Controls.TopPanelBAL.ButtonType.Search)
 
         ' The stored preference decides the docking on each activation, so the toolbar toggle must
         ' keep the preference and the control in step.

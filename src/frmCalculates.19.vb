@@ -28,12 +28,11 @@ Partial Public Class frmCalculates
 
         Dim i As Integer
         ' One entry per wizard type, numbered 1 to 6; the list text comes from the language file
-        ' under the upper-cased enum name.
+        ' under the upper-cased name of the type (WizardType gives some values several names, so
+        ' the name is not taken from the enum).
         For i = 1 To 6
 
-            ' If no WizardType member has value i, ToString gives the digit itself, and that digit
-            ' becomes the language key.
-            lsListItem(0) = GetLngStringValue(lxmlDE, CType(i, WizardType).ToString().ToUpper())
+            lsListItem(0) = GetLngStringValue(lxmlDE, Split("PERCENT,HUNDREDMINUS,COMPOSITEINDEX,SUBTOTAL,TRANSFORMUNIT,USERDEFINEDFORMULA", ",")(i - 1))
             lsListItem(1) = CType(i, Integer)
             ldt.Rows.Add(lsListItem)
 

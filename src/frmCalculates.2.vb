@@ -41,10 +41,10 @@ Partial Public Class frmCalculates
     ''' not allow. H gives an unpadded 24-hour hour.
     ''' </summary>
     Private msTimeStamp As String = Format(Date.Now, "yyyy-MMM-dd H-mm-ss")
-    Private msLogFile As String = gsFldrAdaptation & "\bin\templates\Log_Calculate.xls"
+    Private msLogFile As String = gsFldrAdaptation & "\Bin\templates\Log_Calculate.xls"
     Private msTempLogFile As String = ""
 
-    Private msDEFile As String = gsFldrAdaptation & "\bin\templates\DataEntry.xls"
+    Private msDEFile As String = gsFldrAdaptation & "\Bin\templates\DataEntry.xls"
     ''' <summary>
     ''' gsFldrStock is joined straight to "Temp\", so it must end with a path separator.
     ''' gsFldrAdaptation is given a leading "\" on the lines above, so it must not end with one.

@@ -533,6 +533,8 @@ Partial Public Class frmCalculates
     ''' </summary>
     Private Sub GetDESheetDataFromSummarySheet()
         Try
+            ' The log shown in the sheet view may have been edited there; it is read back from its file.
+            If Not IsNothing(moSpreadsheet.ActiveWorkbook) Then moSpreadsheet.ActiveWorkbook.Save()
             Calculate.GetDESheetDataFromSummarySheet(_OriginalCulture)
             '1528:DI - Calculate - while going back in succession at 1.4.3 User Decimal point changes to 0
             Select Case meWizardType

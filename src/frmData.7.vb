@@ -315,14 +315,14 @@ Partial Public Class frmData
 	End Sub
 
 	Private Sub InitializePreviewControls()
-		GraphPreviewControl.LoadGraphPreviewControl(gsFldrStock & "Temp\Graph", _
+		GraphPreviewControl.LoadGraphPreviewControl(gsFldrStock & "Temp/Graph", _
 		  True, goUserPreference.DataView.GraphPreviewLimit, _
 		  System.IO.Path.Combine(gsFldrStock, "Format"), _
 		  System.IO.Path.Combine(gsFldrSystem, "GalleryPresentation.mdb"), _
 		  goAdaptation.Presentation.ThumbnailImageSize, _
 		  goUserPreference.General.ShowExcel)
 
-		TablePreviewControl.LoadTablePreviewControl(gsFldrStock & "Temp\Table", _
+		TablePreviewControl.LoadTablePreviewControl(gsFldrStock & "Temp/Table", _
 		  True, goUserPreference.DataView.TablePreviewLimit, _
 		  System.IO.Path.Combine(gsFldrSystem, "GalleryPresentation.mdb"), _
 		  goAdaptation.Presentation.ThumbnailImageSize)
@@ -345,7 +345,7 @@ Partial Public Class frmData
 			Case Presentation.PresentationType.Table
 				' A table request clears the flag so no graph is regenerated after this table.
 				RegenrateGraphAfterTableGeneration = False
-				TablePreviewControl.LoadTablePreviewControl(gsFldrStock & "Temp\Table", _
+				TablePreviewControl.LoadTablePreviewControl(gsFldrStock & "Temp/Table", _
 				 True, goUserPreference.DataView.TablePreviewLimit, _
 				 System.IO.Path.Combine(gsFldrSystem, "GalleryPresentation.mdb"), _
 				 goAdaptation.Presentation.ThumbnailImageSize)
@@ -372,7 +372,7 @@ Partial Public Class frmData
 					GraphPreviewControl.TemplateFilePath = System.IO.Path.Combine(gsFldrGraphTemplate, "GraphNonExcelTemplate.xls")
 				End If
 
-				GraphPreviewControl.LoadGraphPreviewControl(gsFldrStock & "Temp\Graph", True, goUserPreference.DataView.GraphPreviewLimit, _
+				GraphPreviewControl.LoadGraphPreviewControl(gsFldrStock & "Temp/Graph", True, goUserPreference.DataView.GraphPreviewLimit, _
 				  System.IO.Path.Combine(gsFldrStock, "Format"), _
 				  System.IO.Path.Combine(gsFldrSystem, "GalleryPresentation.mdb"), _
 				  goAdaptation.Presentation.ThumbnailImageSize, _

@@ -324,10 +324,10 @@ Public Class frmDatabaseBrowser
         Try
             ' Reports are written to a "temp" folder under the stock folder.
             Dim sSummaryReportPath As String = System.IO.Path.Combine(gsFldrStock, "temp")
-            Dim ofrmDatabaseSummaryReportForm As New DI_UCDatabaseSummaryReport(odiConnection, odiQuery, System.IO.Path.Combine(sSummaryReportPath, sFileName), goUserPreference.Language.FontName, goUserPreference.Language.FontSize)
-            ofrmDatabaseSummaryReportForm.StartPosition = FormStartPosition.CenterParent
+            DBSummeryReport = New DI_UCDatabaseSummaryReport(odiConnection, odiQuery, System.IO.Path.Combine(sSummaryReportPath, sFileName), goUserPreference.Language.FontName, goUserPreference.Language.FontSize)
+            DBSummeryReport.StartPosition = FormStartPosition.CenterParent
             ' Shown modally, so the browser waits until the report closes.
-            ofrmDatabaseSummaryReportForm.ShowDialog()
+            DBSummeryReport.ShowDialog()
         Catch ex As Exception
 
         End Try

@@ -439,7 +439,7 @@ Partial Public Class frmGallery
             pType = Presentation.GetPresentationType(presentationPath)
 
             sPresentationText = Presentation.GetSerializedPresentationText(presentationPath, pType, goUserPreference.General.ShowExcel)
-            ' The editor reads the serialized presentation from temp\<name>.xml. An earlier file
+            ' The editor reads the serialized presentation from Temp\<name>.xml. An earlier file
             ' with the same name is overwritten.
             sPresentation = System.IO.Path.Combine(gsFldrStock, "Temp\" & IO.Path.GetFileNameWithoutExtension(presentationPath) & ".xml")
 

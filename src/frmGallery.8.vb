@@ -495,9 +495,11 @@ Partial Public Class frmGallery
             CopyPres()
 
 
-            ' The folder is read from the active presentation before moPPT.Close.
-            System.Diagnostics.Process.Start("explorer.exe", Path.GetDirectoryName(moPPT.PowerPointApp.ActivePresentation.FullName))
+            ' The folder is read from the active presentation before moPPT.Close, which saves the
+            ' slide show; Explorer is started after it, so a failed start loses no slides.
+            Dim sPPTFolder As String = Path.GetDirectoryName(moPPT.PowerPointApp.ActivePresentation.FullName)
             moPPT.Close()
+            System.Diagnostics.Process.Start("explorer.exe", sPPTFolder)
         Catch ex As Exception
 
         Finally

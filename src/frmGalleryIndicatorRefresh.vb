@@ -99,7 +99,7 @@ Public Class frmGalleryIndicatorRefresh
 
             ' Execute
             Dim drIUS As IDataReader = _DbConnection.ExecuteReader( _
-                        _DbQuery.IUS.GetIUS(FilterFieldType.Indicator, strIUSNIds, FieldSelection.Heavy))
+                        _DbQuery.IUS.GetIUS(FilterFieldType.NId, strIUSNIds, FieldSelection.Heavy))
             While drIUS.Read
 
                 ' Keyed by IUSNId, the value joins indicator, unit and subgroup with "_{#}_", e.g.

@@ -90,7 +90,7 @@ Partial Public Class frmGraphWizard
             ucTbFormatXAxis.FontColor = GraphPresentation.GraphAppearence.XAxis.FontTemplate.ForeColor
 
             chkXAxisVisible.Checked = GraphPresentation.GraphAppearence.XAxis.Show
-            cmbXAxisOrientation.SelectedValue = GraphPresentation.GraphAppearence.XAxis.Orientation
+            cmbXAxisOrientation.SelectedValue = GraphPresentation.GraphAppearence.XAxis.Orientation.ToString()
             ' Setting SelectedValue raises SelectedIndexChanged only when the index actually
             ' changes, so the handler is called directly to enable or disable the X axis angle
             ' box even when the orientation is unchanged.
@@ -106,7 +106,7 @@ Partial Public Class frmGraphWizard
             ucTbFormatYAxis.FontSize = GraphPresentation.GraphAppearence.YAxis.FontTemplate.FontSize
             ucTbFormatYAxis.FontColor = GraphPresentation.GraphAppearence.YAxis.FontTemplate.ForeColor
             chkYAxisVisible.Checked = GraphPresentation.GraphAppearence.YAxis.Show
-            cmbYAxisOrientation.SelectedValue = GraphPresentation.GraphAppearence.YAxis.Orientation
+            cmbYAxisOrientation.SelectedValue = GraphPresentation.GraphAppearence.YAxis.Orientation.ToString()
             ' SelectionChangeCommitted is raised only by user changes in the list, never by
             ' setting SelectedValue in code, so the handler is called directly here to enable
             ' or disable the Y axis angle box for the loaded template.
@@ -154,7 +154,7 @@ Partial Public Class frmGraphWizard
             End If
 
             chkLegendVisible.Checked = GraphPresentation.GraphAppearence.Legends.Show
-            cmbLegendLocation.SelectedValue = GraphPresentation.GraphAppearence.Legends.ElementPosition
+            cmbLegendLocation.SelectedValue = GraphPresentation.GraphAppearence.Legends.ElementPosition.ToString()
             ucTbFormatLegend.FontColor = GraphPresentation.GraphAppearence.Legends.FontTemplate.ForeColor
             If chkLegendShowBgColor.Checked Then
                 ucTbFormatLegend.EnableFormattingButton(ToolBarFormatControl.FormatButtonType.HightlightColor)

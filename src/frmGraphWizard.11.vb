@@ -370,6 +370,7 @@ Partial Public Class frmGraphWizard
             ' Page 1 is set while the presentation and steps are rebuilt. It is reset to 2
             ' once the dialog has been handled.
             miPgNumber = 1
+            _ExcelFileName = frmGraph._ExcelFileName
             ApplyFormat = TemplateComparison.ApplyWithoutCompare
             UpdatePresentation()
             UpdateSteps()

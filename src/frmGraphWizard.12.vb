@@ -171,7 +171,7 @@ Partial Public Class frmGraphWizard
 
         If dlgSaveAs.ShowDialog() = Windows.Forms.DialogResult.OK Then
 
-            GraphPresentation.GraphAppearence.SaveStyleTemplate(System.IO.Path.GetFileName(dlgSaveAs.FileName), GraphPresentation.GraphAppearence)
+            GraphPresentation.GraphAppearence.SaveStyleTemplate(dlgSaveAs.FileName, GraphPresentation.GraphAppearence)
         End If
 
     End Sub

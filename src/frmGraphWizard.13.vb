@@ -195,9 +195,8 @@ Partial Public Class frmGraphWizard
                             Case 2
                                 Try
                                     Thread.CurrentThread.CurrentCulture = New CultureInfo("en-US")
-                                    Thumbnail_Extension = ".png"
-                                    If Not dlgSaveAs.FileName.EndsWith(Thumbnail_Extension) Then
-                                        dlgSaveAs.FileName += Thumbnail_Extension
+                                    If Not dlgSaveAs.FileName.EndsWith(".png") Then
+                                        dlgSaveAs.FileName += ".png"
                                     End If
                                     ' If reading the workbook name failed above, strActiveBookName
                                     ' is still empty here. Image export errors are swallowed with
@@ -210,7 +209,6 @@ Partial Public Class frmGraphWizard
                             Case 3
                                 Try
                                     Thread.CurrentThread.CurrentCulture = New CultureInfo("en-US")
-                                    Thumbnail_Extension = ".jpg"
                                     If Not dlgSaveAs.FileName.EndsWith(".jpg") Then
                                         dlgSaveAs.FileName += ".jpg"
                                     End If

@@ -210,11 +210,11 @@ Partial Public Class frmGraphWizard
                 ThumbnailSize_.Width = ThumbnailSize_.Width * imageAspectRatio
             End If
 
-            ' Without Excel, the image is rendered from the saved file as JPEG and written
+            ' Without Excel, the image is rendered from the saved file in imageFormat and written
             ' below. With Excel, GenerateGraphImageFromExcel writes imageFilePath itself and
             ' imageThumbnail stays Nothing, so the save below is skipped.
             If _DbUserPreference.General.ShowExcel = False Then
-                imageThumbnail = clsExcel.GetPresentationImage(presentationFilenameWithPath, clsExcel.PresentationType.Graph, System.Drawing.Imaging.ImageFormat.Jpeg, ThumbnailSize_)
+                imageThumbnail = clsExcel.GetPresentationImage(presentationFilenameWithPath, clsExcel.PresentationType.Graph, imageFormat, ThumbnailSize_)
             Else
                 GraphPresentation.Height = ThumbnailSize_.Height
                 GraphPresentation.Width = ThumbnailSize_.Width
@@ -375,7 +375,7 @@ Partial Public Class frmGraphWizard
 
             ' An error stops the move at that item with no message, and mbRegenrateGraph is
             ' then left unset.
-            For Each item As ListViewItem In lstRows.Items
+            For Each item As ListViewItem In lstRows.Items.Cast(Of ListViewItem)().ToArray()
                 GraphPresentation.TablePresentation.Fields.Available.Add(GraphPresentation.TablePresentation.Fields.All.Item(item.Tag))
                 lstAvl.Items.Add(item.Text).Tag = item.Tag
                 lstRows.Items.Remove(item)
@@ -413,7 +413,7 @@ Partial Public Class frmGraphWizard
     Private Sub btnColRemoveAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnColRemoveAll.Click
         Try
 
-            For Each item As ListViewItem In lstColumns.Items
+            For Each item As ListViewItem In lstColumns.Items.Cast(Of ListViewItem)().ToArray()
                 GraphPresentation.TablePresentation.Fields.Available.Add(GraphPresentation.TablePresentation.Fields.All.Item(item.Tag))
                 lstAvl.Items.Add(item.Text).Tag = item.Tag
                 lstColumns.Items.Remove(item)

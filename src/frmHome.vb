@@ -427,19 +427,19 @@ Public Class frmHome
         Try
             ' A missing prelude, banner or splash file throws here and skips every later image and
             ' all caption placement. Only the two BannerBottom files are optional.
-            Me.pnlClscCenterMiddle.BackgroundImage = Image.FromFile(gsFldrAdaptaionImages & "ClassicView\prelude.jpg")
-            Me.picLogo.Image = Image.FromFile(gsFldrAdaptaionImages & "ClassicView\bannerleft.gif")
+            Me.pnlClscCenterMiddle.BackgroundImage = Image.FromFile(gsFldrAdaptaionImages & "ClassicView/prelude.jpg")
+            Me.picLogo.Image = Image.FromFile(gsFldrAdaptaionImages & "ClassicView/bannerleft.gif")
             SetImagePositioning()
             If File.Exists(gsFldrAdaptaionImages & "ClassicView\BannerBottom.gif") Then
-                Me.picBottom1.Image = Image.FromFile(gsFldrAdaptaionImages & "ClassicView\BannerBottom.gif")
+                Me.picBottom1.Image = Image.FromFile(gsFldrAdaptaionImages & "ClassicView/BannerBottom.gif")
             End If
             If File.Exists(gsFldrAdaptaionImages & "ClassicView\BannerBottom_Link.gif") Then
-                Me.picBottom2.Image = Image.FromFile(gsFldrAdaptaionImages & "ClassicView\BannerBottom_Link.gif")
+                Me.picBottom2.Image = Image.FromFile(gsFldrAdaptaionImages & "ClassicView/BannerBottom_Link.gif")
             End If
-            Me.picIndicator.Image = Image.FromFile(gsFldrAdaptaionImages & "ClassicView\SPLASH_Indicator.gif")
-            Me.picTime.Image = Image.FromFile(gsFldrAdaptaionImages & "ClassicView\SPLASH_Years.gif")
-            Me.picArea.Image = Image.FromFile(gsFldrAdaptaionImages & "ClassicView\SPLASH_Area.gif")
-            Me.picData.Image = Image.FromFile(gsFldrAdaptaionImages & "ClassicView\SPLASH_Data.gif")
+            Me.picIndicator.Image = Image.FromFile(gsFldrAdaptaionImages & "ClassicView/SPLASH_Indicator.gif")
+            Me.picTime.Image = Image.FromFile(gsFldrAdaptaionImages & "ClassicView/SPLASH_Years.gif")
+            Me.picArea.Image = Image.FromFile(gsFldrAdaptaionImages & "ClassicView/SPLASH_Area.gif")
+            Me.picData.Image = Image.FromFile(gsFldrAdaptaionImages & "ClassicView/SPLASH_Data.gif")
 
             ' Centres each caption under its icon. For example, an icon 51 wide at 483 with a
             ' caption 54 wide gives 483 + (51 - 54) / 2 = 481.5, which is stored as 482.

@@ -36,7 +36,19 @@ Partial Public Class frmIndicator
 
     Private Sub frmIndicator_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Call CustomizeScreen()
+        TreeSelectionControlIndicator.SetListMenu(goFrmMain.mnu_CtxSel)
     End Sub
+
+#Region "List menus of the main window"
+    ' frmMain's menu of selected lists calls these on the active page.
+    Public Sub RemoveFromSelected(ByVal highlightedOnly As Boolean)
+        TreeSelectionControlIndicator.RemoveFromSelected(highlightedOnly)
+    End Sub
+
+    Public Sub ShowInformation()
+        TreeSelectionControlIndicator.ShowMetadataInfo()
+    End Sub
+#End Region
 
     ''' <summary>
     ''' Keyboard focus given to the form is passed on to the tree selection control.
@@ -250,7 +262,7 @@ Partial Public Class frmIndicator
         Me.DI5_ToolBar1.GetIndicatorWithData = goUserPreference.Indicator.ShowIndicatorWithData
         Me.DI5_ToolBar1.ShowIUS = goUserPreference.UserSelection.ShowIUS
 
-        Call SetToolBar(Me.DI5_ToolBar1, TopPanelBAL.ButtonType.DataView)
+        Call SetToolBar(Me.DI5_ToolBar1, TopPanelBAL.ButtonType.Search)
 
         ' Hide Search Icon in Tree
         Me.TreeSelectionControlIndicator.ShowSearchIcon = False

@@ -57,8 +57,9 @@ Public Class frmMain
 
     Private Sub frmMain_Closing(ByVal sender As Object, ByVal e As CancelEventArgs) Handles MyBase.Closing
         ' Only OK goes ahead with the exit. Any other answer cancels the close and keeps the
-        ' window open.
-        If (GaltaRio.UC.DI_UCMessageBoxControl.MessageBoxControl.ShowMsg(DIMessage.DIConfirmCloseApp _
+        ' window open. When ExitApplication has already run (its Application.Exit closes this
+        ' window too) there is nothing left to confirm.
+        If bExitApplication OrElse (GaltaRio.UC.DI_UCMessageBoxControl.MessageBoxControl.ShowMsg(DIMessage.DIConfirmCloseApp _
          , Msg_IconType.Question, Msg_ButtonType.CancelOK) = Msg_Buttons.DIOK) Then
             ExitApplication()
         Else
@@ -252,10 +253,10 @@ Public Class frmMain
                 Else
                     If goFrmMain.ActiveMdiChild.Name.ToLower <> "frmdata" Then
                         ' Leaving another page for the data view asks for confirmation when
-                        ' indicator, area or time is empty. When confirmed, the top panel is set
-                        ' back to the current page and nothing else changes.
+                        ' indicator, area or time is empty. On Cancel the top panel is set back
+                        ' to the current page and nothing else changes.
                         If (String.IsNullOrEmpty(oUserSelection.IndicatorNIds) OrElse String.IsNullOrEmpty(oUserSelection.AreaNIds) OrElse String.IsNullOrEmpty(oUserSelection.TimePeriodNIds)) Then
-                            If (MessageBoxControl.ShowMsg(DIMessage.DISelectAtleastOneIndicatorAreaTimePeriodChangeView, Msg_IconType.Question, Msg_ButtonType.CancelOK, True) = Msg_Buttons.DIYes) Then
+                            If (MessageBoxControl.ShowMsg(DIMessage.DISelectAtleastOneIndicatorAreaTimePeriodChangeView, Msg_IconType.Question, Msg_ButtonType.CancelOK, True) = Msg_Buttons.CANCEL) Then
                                 Select Case goFrmMain.ActiveMdiChild.Name.ToLower
                                     Case "frmHome".ToLower
                                         TopPanelControl.SelectedButtonType = ButtonType.Database

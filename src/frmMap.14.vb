@@ -401,7 +401,7 @@ Partial Public Class frmMap
     End Sub
 
     Private Sub chartColorGrid_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles dgvColorLegend.Resize
-        If Not IsNothing(mo_Map) AndAlso mo_Map.Themes.Count > 0 Then
+        If Not IsNothing(mo_Map) AndAlso mo_Map.Themes.Count > 0 AndAlso cboTheme.SelectedIndex >= 0 AndAlso cboTheme.SelectedIndex < mo_Map.Themes.Count Then
             ' Relies on the combo items being in the same order as mo_Map.Themes.
             Dim oTheme As Theme = mo_Map.Themes(cboTheme.SelectedIndex)
             If Not IsNothing(oTheme) Then

@@ -502,8 +502,7 @@ Partial Public Class frmMap
                         ' drawing to keep the previous entry's pixels out.
                         myGraphics.Clear(Color.Transparent)
                         myGraphics.FillRectangle(hb, 0, 0, 16, 13)
-                        myBitmap.Save(ms, System.Drawing.Imaging.ImageFormat.Png)
-                        _Legend.Image = System.Drawing.Bitmap.FromStream(ms)
+                        _Legend.Image = New Bitmap(myBitmap)
 
                     ElseIf _ThemeType = ThemeType.SymbolMapping Then
 
@@ -517,8 +516,7 @@ Partial Public Class frmMap
                             myGraphics.DrawImage(GetImage(.SymbolImage, 16, 13), 0, 0, 16, 13)
                         End If
 
-                        myBitmap.Save(ms, System.Drawing.Imaging.ImageFormat.Png)
-                        _Legend.Image = System.Drawing.Bitmap.FromStream(ms)
+                        _Legend.Image = New Bitmap(myBitmap)
 
                     ElseIf _ThemeType = ThemeType.SizeMapping Then
                         _Legend.BackColor = .Color

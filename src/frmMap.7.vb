@@ -145,6 +145,10 @@ Partial Public Class frmMap
             pnlBottomPopup.Visible = True
             DI5_NavBar.Visible = False
             btnThemeNew.Enabled = False
+            ' The popup edits one theme and shows no map: the task-box pane and the map tools
+            ' stay hidden so the settings get the dialog's whole width.
+            pnlLegend.Visible = False
+            pnlToolBar.Visible = False
             If mi_CurrentStep = 1 Then
                 If Not MainfrmMap.mi_ActiveTheme = -1 Then
                     mi_ActiveTheme = MainfrmMap.mi_ActiveTheme

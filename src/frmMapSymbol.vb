@@ -542,18 +542,23 @@ Public Class frmMapSymbol
     End Sub
 
     Private Sub dgSymbol_CellEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgSymbol.CellEnter
-        SetSymbolPreview()
+        ' The entered cell is the chosen symbol: the grid can raise CellEnter before it moves
+        ' its selection to that cell.
+        SetSymbolPreview(e.RowIndex, e.ColumnIndex)
     End Sub
 
     Private Sub dgRecentSymbol_CellEnter(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgRecentSymbol.CellEnter
         If Not mbFormLoad Then Exit Sub
-        If dgRecentSymbol.SelectedCells.Count > 0 Then
+        ' The entered cell is the chosen symbol (the grid can raise CellEnter before it moves its
+        ' selection).
+        If e.RowIndex >= 0 AndAlso e.ColumnIndex >= 0 Then
+            Dim oCell As DataGridViewCell = dgRecentSymbol.Rows(e.RowIndex).Cells(e.ColumnIndex)
             ' With no recent fonts every cell holds "", so entering one changes nothing.
-            If dgRecentSymbol.SelectedCells(0).Value <> "" Then
+            If oCell.Value <> "" Then
                 Try
-                    Me.lblSymbolPreview.Text = CType(dgRecentSymbol.SelectedCells(0).Value, String)
-                    Me.lblSymbolPreview.ForeColor = dgRecentSymbol.SelectedCells(0).Style.ForeColor
-                    Me.lblSymbolPreview.Font = dgRecentSymbol.SelectedCells(0).Style.Font
+                    Me.lblSymbolPreview.Text = CType(oCell.Value, String)
+                    Me.lblSymbolPreview.ForeColor = oCell.Style.ForeColor
+                    Me.lblSymbolPreview.Font = oCell.Style.Font
                 Catch ex As Exception
                     Console.Write(ex.Message)
                 End Try
@@ -561,20 +566,24 @@ Public Class frmMapSymbol
         End If
     End Sub
 
-    Private Sub SetSymbolPreview()
+    Private Sub SetSymbolPreview(Optional ByVal rowIndex As Integer = -1, Optional ByVal columnIndex As Integer = -1)
         If Not mbFormLoad Then Exit Sub
-        If dgSymbol.SelectedCells.Count > 0 Then
-            Try
-                ' Converts the cell position back to a character code. This must mirror the fill
-                ' in SetSymbolTab, which starts at 32 and uses 16 columns, so row 0 is codes 32 to
-                ' 47. For example, row 1, column 5 gives (1 + 2) * 16 + 5 = 53.
-                Me.lblSymbolPreview.Text = Chr((dgSymbol.SelectedCells(0).RowIndex + 2) * 16 + dgSymbol.SelectedCells(0).ColumnIndex)
-                Me.lblSymbolPreview.ForeColor = Me.lblSymbolColor.BackColor
-                Me.lblSymbolPreview.Font = New Font(Me.dgSymbol.Font.FontFamily, Convert.ToSingle(Me.nudSymbolSize.Value))
-            Catch ex As Exception
-                Console.Write(ex.Message)
-            End Try
+        ' Without a cell given, the selected cell is the symbol.
+        If rowIndex < 0 OrElse columnIndex < 0 Then
+            If dgSymbol.SelectedCells.Count = 0 Then Exit Sub
+            rowIndex = dgSymbol.SelectedCells(0).RowIndex
+            columnIndex = dgSymbol.SelectedCells(0).ColumnIndex
         End If
+        Try
+            ' Converts the cell position back to a character code. This must mirror the fill
+            ' in SetSymbolTab, which starts at 32 and uses 16 columns, so row 0 is codes 32 to
+            ' 47. For example, row 1, column 5 gives (1 + 2) * 16 + 5 = 53.
+            Me.lblSymbolPreview.Text = Chr((rowIndex + 2) * 16 + columnIndex)
+            Me.lblSymbolPreview.ForeColor = Me.lblSymbolColor.BackColor
+            Me.lblSymbolPreview.Font = New Font(Me.dgSymbol.Font.FontFamily, Convert.ToSingle(Me.nudSymbolSize.Value))
+        Catch ex As Exception
+            Console.Write(ex.Message)
+        End Try
     End Sub
 
     Private Sub btnAddSymbol_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAddSymbol.Click

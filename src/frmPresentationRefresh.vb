@@ -348,7 +348,7 @@ Public Class frmPresentationRefresh
                 .cmbArea.ValueMember = "Area_NId"
                 .cmbArea.DataSource = dt
                 ' Selects the presentation's own area in the list.
-                .cmbArea.SelectedValue = area_NId
+                .cmbArea.SelectedValue = CInt(area_NId)
 
                 .cmbArea.Enabled = True
                 .btnAreaAdvanced.Enabled = True

@@ -72,9 +72,9 @@ Partial Public Class frmProperties
         chkShowComments.Checked = goUserPreference.General.ShowComments
 
         Dim bNotClassicView As Boolean = False
-        ' Without the HomePage images folder, the classic view option is hidden whatever the
+        ' Without the homepage images folder, the classic view option is hidden whatever the
         ' adaptation allows.
-        If System.IO.Directory.Exists(gsFldrAdaptaionImages & "HomePage") = False Then
+        If System.IO.Directory.Exists(gsFldrAdaptaionImages & "homepage") = False Then
             bNotClassicView = True
         End If
 

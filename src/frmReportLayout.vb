@@ -306,7 +306,7 @@ Public Class frmReportLayout
                 ' The stored primary level is applied only if it still exists in this
                 ' database.
                 If dt.Select("Area_Level = " & _ReportInfo.AreaSelection.PrimaryAreaLevel).Length > 0 Then
-                    cboAreaPrimaryLevel.SelectedValue = _ReportInfo.AreaSelection.PrimaryAreaLevel
+                    cboAreaPrimaryLevel.SelectedValue = CInt(_ReportInfo.AreaSelection.PrimaryAreaLevel)
                 End If
             End If
 
@@ -568,6 +568,8 @@ Public Class frmReportLayout
             CancelTabSelection = False
             tcReportLayout.SelectedIndex = 0
             CancelTabSelection = True
+            ' Index 0 was already selected (Area), so no change shows the Save page by itself.
+            tpSave.Show()
         Else
             ' With CurrentStep at 1 this stays on step 1. It only sets the buttons and hides
             ' the Save tab.

@@ -321,7 +321,7 @@ Partial Public Class frmReports
     Private Sub ExecuteStandardReport(ByVal reportFilePath As String)
         ' Settings and viewer work on a copy in the stock temp folder, not on reportFilePath.
         ' The copy overwrites any earlier file of the same name there.
-        Dim tmpPath As String = Path.Combine(gsFldrStock, "temp\" + Path.GetFileName(reportFilePath))
+        Dim tmpPath As String = Path.Combine(gsFldrStock, "Temp\" + Path.GetFileName(reportFilePath))
         Try
             File.Copy(reportFilePath, tmpPath, True)
             If CheckGalleryDatabaseForConnection(tmpPath) Then

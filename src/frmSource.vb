@@ -136,7 +136,19 @@ Partial Public Class frmSource
 
     Private Sub frmSource_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         CustomizeScreen()
+        TreeSelectionControlSource.SetListMenu(goFrmMain.mnu_CtxSel)
     End Sub
+
+#Region "List menus of the main window"
+    ' frmMain's menu of selected lists calls these on the active page.
+    Public Sub RemoveFromSelected(ByVal highlightedOnly As Boolean)
+        TreeSelectionControlSource.RemoveFromSelected(highlightedOnly)
+    End Sub
+
+    Public Sub ShowInformation()
+        TreeSelectionControlSource.ShowMetadataInfo()
+    End Sub
+#End Region
 
     Private Sub CustomizeScreen()
         pnlClassification.Height = 26

@@ -248,8 +248,7 @@ Namespace SpreadsheetGear
                     Dim lfScale As Single = 1
                     If sheet.PageSetup.FitToPages Then lfScale = Math.Min(1, Math.Min(loMargins.Width / lfWidth, loMargins.Height / lfHeight))
                     Dim g As Graphics = e.Graphics
-                    g.PageUnit = GraphicsUnit.Display
-                    ScaleToPoints(g, 100)
+                    g.PageUnit = GraphicsUnit.Point
                     g.TranslateTransform(loMargins.X, loMargins.Y)
                     g.ScaleTransform(lfScale, lfScale)
                     g.SetClip(New RectangleF(0, 0, lfWidth, lfHeight))

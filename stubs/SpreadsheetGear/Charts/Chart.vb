@@ -436,8 +436,8 @@ Namespace SpreadsheetGear.Charts
         ''' <summary>
         ''' Reads the source range. Leading rows holding no number are headings: their text names
         ''' the series. Leading columns holding no number below the headings are labels: their
-        ''' text, joined, names the categories. Trailing rows and columns holding no number (notes)
-        ''' are left out.
+        ''' text, joined, names the categories (leaving out a label column with one value all down,
+        ''' when there are several). Trailing rows and columns holding no number (notes) are left out.
         ''' </summary>
         Private Sub ReadData(ByRef categories As List(Of String), ByRef series As List(Of SeriesData))
             categories = New List(Of String)()
@@ -483,9 +483,12 @@ Namespace SpreadsheetGear.Charts
                              Next
                              Return String.Join(separator, loTexts.ToArray())
                          End Function
+            ' Of several label columns, those holding one value all down name no category apart.
+            Dim loLabelColumns As List(Of Integer) = Enumerable.Range(0, liLabels).Where(Function(c) Enumerable.Range(liHeadings, liCategories - liHeadings).Select(Function(r) Convert.ToString(lfGet(r, c))).Distinct().Count() > 1).ToList()
+            If loLabelColumns.Count = 0 Then loLabelColumns = Enumerable.Range(0, liLabels).ToList()
             For r As Integer = liHeadings To liCategories - 1
                 Dim liRow As Integer = r
-                Dim lsLabel As String = lfJoin(Enumerable.Range(0, liLabels).Select(Function(c) lfGet(liRow, c)), " - ")
+                Dim lsLabel As String = lfJoin(loLabelColumns.Select(Function(c) lfGet(liRow, c)), " - ")
                 categories.Add(If(lsLabel = String.Empty, (r - liHeadings + 1).ToString(CultureInfo.CurrentCulture), lsLabel))
             Next
             For c As Integer = liLabels To liSeries - 1
@@ -507,8 +510,12 @@ Namespace SpreadsheetGear.Charts
 #Region " Drawing "
 
         Private Function SeriesColor(ByVal index As Integer) As Color
-            ' The workbook palette's chart fill entries, 24 to 31.
-            Return moSheet.Book.Colors(24 + index Mod 8)
+            ' The workbook palette's chart fill entries, 24 to 31; past the eighth series they
+            ' come back lighter, then darker, by turns.
+            Dim loColor As Color = moSheet.Book.Colors(24 + index Mod 8)
+            Dim liRound As Integer = index \ 8
+            If liRound = 0 Then Return loColor
+            Return If(liRound Mod 2 = 1, ControlPaint.Light(loColor, 0.6F), ControlPaint.Dark(loColor, 0.2F))
         End Function
 
         Private Shared Function ValueText(ByVal value As Double) As String
@@ -634,7 +641,7 @@ Namespace SpreadsheetGear.Charts
         ''' slotWidth when not turned, else ending at it) or left of it (ending at it, centred on it
         ''' vertically).
         ''' </summary>
-        Private Shared Sub DrawLabel(ByVal g As Graphics, ByVal text As String, ByVal font As Font, ByVal brush As Brush, ByVal anchor As PointF, ByVal below As Boolean, ByVal angle As Integer, Optional ByVal slotWidth As Single = 0)
+        Private Shared Sub DrawLabel(ByVal g As Graphics, ByVal text As String, ByVal font As Font, ByVal brush As Brush, ByVal anchor As PointF, ByVal below As Boolean, ByVal angle As Integer, Optional ByVal slotWidth As Single = 0, Optional ByVal maxLength As Single = Single.MaxValue)
             If below AndAlso angle = 0 AndAlso slotWidth > 0 Then
                 Dim loBox As SizeF = WrappedSize(g, text, font, slotWidth)
                 Using loFormat As New StringFormat() With {.Alignment = StringAlignment.Center, .Trimming = StringTrimming.EllipsisWord}
@@ -643,6 +650,8 @@ Namespace SpreadsheetGear.Charts
                 Return
             End If
             Dim loSize As SizeF = g.MeasureString(text, font)
+            ' A turned label longer than the room is cut short with an ellipsis.
+            loSize.Width = Math.Min(loSize.Width, maxLength)
             Dim loTurned As SizeF = TurnedSize(loSize, angle)
             Dim loCentre As PointF
             If below Then
@@ -654,7 +663,9 @@ Namespace SpreadsheetGear.Charts
             Dim loState As GraphicsState = g.Save()
             g.TranslateTransform(loCentre.X, loCentre.Y)
             g.RotateTransform(-angle)
-            g.DrawString(text, font, brush, -loSize.Width / 2, -loSize.Height / 2)
+            Using loFormat As New StringFormat(StringFormatFlags.NoWrap) With {.Trimming = StringTrimming.EllipsisCharacter}
+                g.DrawString(text, font, brush, New RectangleF(-loSize.Width / 2, -loSize.Height / 2, loSize.Width + 1, loSize.Height), loFormat)
+            End Using
             g.Restore(loState)
         End Sub
 
@@ -670,10 +681,19 @@ Namespace SpreadsheetGear.Charts
                 ldTotal += Math.Abs(ldValue)
             Next
             If ldTotal = 0 Then Return
-            Dim lfSize As Single = Math.Min(plot.Width, plot.Height)
-            Dim loCircle As New RectangleF(plot.X + (plot.Width - lfSize) / 2, plot.Y + (plot.Height - lfSize) / 2, lfSize, lfSize)
-            Dim lfAngle As Single = -90
             Using loFont As Font = moDataLabelFont.CreateFont(), loBrush As New SolidBrush(moDataLabelFont.Color)
+                ' Data labels stand just outside the pie.
+                Dim loLabel As SizeF = SizeF.Empty
+                If HasDataLabels Then
+                    For Each ldValue As Double In values
+                        Dim loSize As SizeF = g.MeasureString(ValueText(ldValue), loFont)
+                        loLabel = New SizeF(Math.Max(loLabel.Width, loSize.Width), Math.Max(loLabel.Height, loSize.Height))
+                    Next
+                End If
+                Dim lfSize As Single = Math.Min(plot.Width - 2 * loLabel.Width, plot.Height - 2 * loLabel.Height)
+                If lfSize <= 0 Then Return
+                Dim loCircle As New RectangleF(plot.X + (plot.Width - lfSize) / 2, plot.Y + (plot.Height - lfSize) / 2, lfSize, lfSize)
+                Dim lfAngle As Single = -90
                 For i As Integer = 0 To values.Length - 1
                     Dim lfSweep As Single = CSng(Math.Abs(values(i)) / ldTotal * 360)
                     Using loSlice As New SolidBrush(SeriesColor(i))
@@ -682,7 +702,8 @@ Namespace SpreadsheetGear.Charts
                     g.DrawPie(Pens.White, loCircle.X, loCircle.Y, loCircle.Width, loCircle.Height, lfAngle, lfSweep)
                     If HasDataLabels Then
                         Dim ldMiddle As Double = (lfAngle + lfSweep / 2) * Math.PI / 180
-                        DrawDataLabel(g, loFont, loBrush, values(i), New PointF(CSng(loCircle.X + lfSize / 2 + Math.Cos(ldMiddle) * lfSize * 0.35), CSng(loCircle.Y + lfSize / 2 + Math.Sin(ldMiddle) * lfSize * 0.35)))
+                        Dim lfReach As Single = CSng(lfSize / 2 + Math.Abs(Math.Cos(ldMiddle)) * loLabel.Width / 2 + Math.Abs(Math.Sin(ldMiddle)) * loLabel.Height / 2 + 2)
+                        DrawDataLabel(g, loFont, loBrush, values(i), New PointF(CSng(loCircle.X + lfSize / 2 + Math.Cos(ldMiddle) * lfReach), CSng(loCircle.Y + lfSize / 2 + Math.Sin(ldMiddle) * lfReach)))
                     End If
                     lfAngle += lfSweep
                 Next
@@ -733,7 +754,10 @@ Namespace SpreadsheetGear.Charts
                 Dim lfValueRoom As Single = If(moValueAxis.Visible, lfRoom(loTickTexts, loValueFont, moValueAxis.TickLabelOrientation, lbHorizontal, 0), 0)
                 ' Labels under a column chart wrap within their slot.
                 Dim lfSlotWidth As Single = If(lbHorizontal, 0, (plot.Width - lfValueRoom) / categories.Count)
-                Dim lfCategoryRoom As Single = If(moCategoryAxis.Visible, lfRoom(categories, loCategoryFont, moCategoryAxis.TickLabelOrientation, Not lbHorizontal, lfSlotWidth), 0)
+                ' Labels with a word too wide for their slot stand upright instead.
+                Dim liCategoryAngle As Integer = moCategoryAxis.TickLabelOrientation
+                If Not lbHorizontal AndAlso liCategoryAngle = 0 AndAlso categories.Exists(Function(c) c.Split(" "c).Any(Function(w) g.MeasureString(w, loCategoryFont).Width > lfSlotWidth)) Then liCategoryAngle = 90
+                Dim lfCategoryRoom As Single = If(moCategoryAxis.Visible, lfRoom(categories, loCategoryFont, liCategoryAngle, Not lbHorizontal, lfSlotWidth), 0)
                 Dim loArea As RectangleF
                 If lbHorizontal Then
                     lfCategoryRoom = Math.Min(lfCategoryRoom, plot.Width / 3)
@@ -775,9 +799,9 @@ Namespace SpreadsheetGear.Charts
                     Dim lfSlotStart As Single = If(lbHorizontal, loArea.Top, loArea.Left) + i * lfSlot
                     If moCategoryAxis.Visible Then
                         If lbHorizontal Then
-                            DrawLabel(g, categories(i), loCategoryFont, loCategoryBrush, New PointF(loArea.Left - 3, lfSlotStart + lfSlot / 2), False, moCategoryAxis.TickLabelOrientation)
+                            DrawLabel(g, categories(i), loCategoryFont, loCategoryBrush, New PointF(loArea.Left - 3, lfSlotStart + lfSlot / 2), False, liCategoryAngle, 0, lfCategoryRoom)
                         Else
-                            DrawLabel(g, categories(i), loCategoryFont, loCategoryBrush, New PointF(lfSlotStart + lfSlot / 2, loArea.Bottom + 3), True, moCategoryAxis.TickLabelOrientation, lfSlot)
+                            DrawLabel(g, categories(i), loCategoryFont, loCategoryBrush, New PointF(lfSlotStart + lfSlot / 2, loArea.Bottom + 3), True, liCategoryAngle, lfSlot, lfCategoryRoom / Math.Max(0.2F, CSng(Math.Abs(Math.Sin(liCategoryAngle * Math.PI / 180)))))
                         End If
                     End If
                     If meChartType = ChartType.Line Then Continue For

@@ -211,8 +211,17 @@ Namespace SpreadsheetGear.Shapes
         End Sub
 
         Public Function GetImage(ByVal width As Integer, ByVal height As Integer) As Image Implements IShape.GetImage
-            Dim loArea As New RectangleF(0, 0, width * 72.0F / 96, height * 72.0F / 96)
-            Return SheetRenderer.DrawToImage(loArea, Sub(g As Graphics) Draw(g, loArea))
+            ' A picture smaller than the shape is the shape drawn at its own size and shrunk.
+            Dim ldScale As Double = Math.Min(1, Math.Min(width * 0.75 / Me.Width, height * 0.75 / Me.Height))
+            Dim loImage As New Bitmap(Math.Max(1, width), Math.Max(1, height))
+            loImage.SetResolution(96, 96)
+            Using g As Graphics = Graphics.FromImage(loImage)
+                g.Clear(Color.White)
+                g.PageUnit = GraphicsUnit.Pixel
+                g.ScaleTransform(CSng(96 / 72 * ldScale), CSng(96 / 72 * ldScale))
+                Draw(g, New RectangleF(0, 0, CSng(width * 0.75 / ldScale), CSng(height * 0.75 / ldScale)))
+            End Using
+            Return loImage
         End Function
 
         ''' <summary>Draws the shape into a rectangle, on a Graphics whose world unit is the point.</summary>

@@ -1,17 +1,19 @@
-Imports System.Drawing.Imaging
 Imports System.IO
+Imports GaltaRio.Lib.DI_LibBAL.UI.DataViewPage
 Imports GaltaRio.Lib.DI_LibBAL.UI.Presentations
 Imports GaltaRio.Lib.DI_LibBAL.UI.Presentations.Table
 Imports GaltaRio.Lib.DI_LibBAL.UI.UserPreference
 Imports GaltaRio.Lib.DI_LibDAL.Connection
+Imports GaltaRio.Lib.DI_LibDAL.Queries
 Imports SpreadsheetGear
 
 Namespace Gallery
 
     ''' <summary>
-    ''' Saved table presentations for the gallery tests, put together with the library calls the
-    ''' table wizard uses to save: a table sheet, a DATA sheet, the serialized presentation in the
-    ''' Selections sheet (made from the sample database) and a thumbnail beside the workbook.
+    ''' Saved table presentations for the gallery tests, made with the library calls the table
+    ''' wizard saves with: a table of the sample database's data in the default layout
+    ''' (GeneratePresentation), its data on a DATA sheet, the serialized presentation in the
+    ''' Selections sheet (InsertSelectionSheet) and its thumbnail beside the workbook.
     ''' </summary>
     Public NotInheritable Class SamplePresentation
 
@@ -27,38 +29,41 @@ Namespace Gallery
             Return sFolder
         End Function
 
-        ''' <summary>Writes "&lt;indicator&gt; - Table.xls": the indicator's value for 2005 by area.</summary>
-        Public Shared Function WriteTable(ByVal folder As String, ByVal indicator As String, ByVal ParamArray areas As String()) As String
-            Dim sFile As String = Path.Combine(folder, indicator & " - Table.xls")
-            Dim oBook As IWorkbook = Factory.GetWorkbook()
-            Dim oTable As IWorksheet = oBook.Worksheets(0)
-            oTable.Name = "Table"
-            oTable.Cells(0, 0).Value = indicator
-            oTable.Cells(2, 0).Value = "Area"
-            oTable.Cells(2, 1).Value = "2005"
-            Dim oData As IWorksheet = oBook.Worksheets.Add()
-            oData.Name = "Data"
-            For i As Integer = 0 To areas.Length - 1
-                oTable.Cells(3 + i, 0).Value = areas(i)
-                oTable.Cells(3 + i, 1).Value = 10 * (i + 1)
-                oData.Cells(i, 0).Value = indicator
-                oData.Cells(i, 1).Value = areas(i)
-                oData.Cells(i, 2).Value = 10 * (i + 1)
-            Next
-            oBook.SaveAs(sFile, FileFormat.Excel8)
-            oBook.Close()
+        ''' <summary>Writes "&lt;name&gt; - Table.xls": the IUS by the areas in the period (NIds of the sample database).</summary>
+        Public Shared Function WriteTable(ByVal folder As String, ByVal name As String, ByVal iusNId As Integer, ByVal areaNIds As String, ByVal timePeriodNId As Integer) As String
+            Return WriteTable(New DIConnectionDetails(DIServerType.MSAccess, "", "", Path.Combine(Adaptation, "Data", "Sample.mdb"), "admin", ""), folder, name, iusNId, areaNIds, timePeriodNId)
+        End Function
 
-            Dim oPresentation As New TablePresentation()
-            oPresentation.Title = indicator
-            oPresentation.UserPreference = New UserPreference(Path.Combine(Adaptation, "Language"))
-            oPresentation.UserPreference.Database.SelectedConnectionDetail = New DIConnectionDetails(DIServerType.MSAccess, "", "", Path.Combine(Adaptation, "Data", "Sample.mdb"), "", "")
-            Presentation.InsertSelectionSheet(oPresentation, sFile, Presentation.PresentationType.Table)
-
-            Using oThumbnail As New Bitmap(160, 120), g As Graphics = Graphics.FromImage(oThumbnail)
-                g.Clear(Color.White)
-                g.DrawString(indicator, SystemFonts.DefaultFont, Brushes.Navy, New RectangleF(5, 5, 150, 110))
-                oThumbnail.Save(Path.ChangeExtension(sFile, ".jpg"), ImageFormat.Jpeg)
+        ''' <summary>The same, made on the database of those connection details.</summary>
+        Public Shared Function WriteTable(ByVal database As DIConnectionDetails, ByVal folder As String, ByVal name As String, ByVal iusNId As Integer, ByVal areaNIds As String, ByVal timePeriodNId As Integer) As String
+            Dim sFile As String = Path.Combine(folder, name & " - Table.xls")
+            Dim oPreference As New UserPreference(Path.Combine(Adaptation, "Language"))
+            oPreference.Database.SelectedConnectionDetail = database
+            oPreference.Database.SelectedDatasetPrefix = "UT_"
+            oPreference.Database.DatabaseLanguage = "_en"
+            oPreference.UserSelection.ShowIUS = True
+            oPreference.UserSelection.IndicatorNIds = iusNId.ToString()
+            oPreference.UserSelection.AreaNIds = areaNIds
+            oPreference.UserSelection.TimePeriodNIds = timePeriodNId.ToString()
+            Using oConnection As New DIConnection(database)
+                Dim oQueries As New DIQueries("UT_", "_en")
+                Dim oTable As New TablePresentation(New DIDataView(oPreference, oConnection, oQueries, "", ""), oConnection, oQueries, oPreference, Path.Combine(Adaptation, "Language", "DI_English [en].xml"))
+                oTable.GeneratePresentation(folder, Path.GetFileName(sFile))
+                Dim oBook As IWorkbook = Factory.GetWorkbook(sFile)
+                Dim oData As IWorksheet = oBook.Worksheets.Add()
+                oData.Name = "Data"
+                Dim iRow As Integer = 0
+                For Each oRow As DataRowView In oTable.PresentationData
+                    oData.Cells(iRow, 0).Value = oRow("Indicator_Name")
+                    oData.Cells(iRow, 1).Value = oRow("Area_Name")
+                    oData.Cells(iRow, 2).Value = oRow("Data_Value")
+                    iRow += 1
+                Next
+                oBook.Save()
+                oBook.Close()
+                Presentation.InsertSelectionSheet(oTable, sFile, Presentation.PresentationType.Table)
             End Using
+            TablePresentation.SaveTableImage(sFile, Path.ChangeExtension(sFile, ".jpg"), New Size(160, 120))
             Return sFile
         End Function
 

@@ -1,5 +1,7 @@
 Imports System.IO
 Imports GaltaRio.Lib.DI_LibBAL.UI.DataViewPage
+Imports GaltaRio.Lib.DI_LibBAL.UI.Presentations
+Imports GaltaRio.Lib.DI_LibBAL.UI.Presentations.Common
 Imports GaltaRio.Lib.DI_LibBAL.UI.Presentations.Table
 Imports GaltaRio.Lib.DI_LibBAL.UI.UserPreference
 Imports GaltaRio.Lib.DI_LibDAL.Connection
@@ -21,11 +23,11 @@ Namespace Table
         Private ReadOnly msFolder As String = Path.Combine(Path.GetTempPath(), "TableTests" & Guid.NewGuid().ToString("N"))
 
         ''' <summary>Rows: indicator, unit, subgroup, area; columns: time period (the default layout).</summary>
-        Private Function NewTable() As TablePresentation
+        Private Function NewTable(Optional ByVal iusNIds As String = "1,2,5") As TablePresentation
             Directory.CreateDirectory(msFolder)
             Dim oPreference As New UserPreference(Path.Combine(Adaptation, "Language"))
             oPreference.UserSelection.ShowIUS = True
-            oPreference.UserSelection.IndicatorNIds = "1,2,5"
+            oPreference.UserSelection.IndicatorNIds = iusNIds
             oPreference.UserSelection.AreaNIds = "1,2,3,4"
             oPreference.UserSelection.TimePeriodNIds = "1,2,3"
             Dim oConnection As New DIConnection(DIServerType.MSAccess, "", "", Path.Combine(Adaptation, "Data", "Sample.mdb"), "", "")
@@ -110,6 +112,88 @@ Namespace Table
             Assert.Equal("Infant mortality rate", oRows(iHealth + 1)(0))
             Assert.Equal("Population", oRows(iPopulation + 1)(0))
             Assert.Equal("Number", oRows(iPopulation + 1)(1))
+        End Sub
+
+        <Fact>
+        Public Sub ClassificationNodesLeaveOutTheIndicatorsOfOthers()
+            Dim oTable As TablePresentation = NewTable()
+            oTable.GetIndicatorClassification(ICType.Sector)
+            oTable.SelectedIndicatorClassification = True
+            ' Only Health (IC 2) is checked in the classification tree of the wizard's step 3.
+            oTable.SelectedNodes.Add(New Global.GaltaRio.UC.DI_UCTreeControl.NodeInfo() With {.NId = 2})
+            Dim oRows As List(Of String()) = Generate(oTable)
+            Assert.Equal("Health", oRows(4)(0))
+            Assert.DoesNotContain(oRows, Function(r) r(0) = "Population")
+        End Sub
+
+        <Fact>
+        Public Sub AreasAggregateByTheirParent()
+            Dim oTable As TablePresentation = NewTable("1")
+            oTable.AggregateOn = True
+            oTable.AggregateFieldID = "Area_Name"
+            oTable.LstAggregateFunction.Add(AggregateType.AS_SUM)
+            oTable.TemplateStyle.SubAggregateSetting.AggregateAreaByParent = True
+            Dim oRows As List(Of String()) = Generate(oTable)
+            ' East, North and South, then their sum named after Galtaria; Galtaria's own group after.
+            Assert.Equal({"East", "North", "South", "Galtaria"}, {oRows(4)(3), oRows(5)(3), oRows(6)(3), oRows(7)(3)})
+            Assert.Equal("3000000", oRows(7)(4))
+            Assert.Equal("Galtaria", oRows(8)(3))
+        End Sub
+
+        <Fact>
+        Public Sub AreaLevelFormatAppliesToTheRowsOfItsLevel()
+            Dim oTable As TablePresentation = NewTable("1")
+            Dim oSetting As New FontSetting("Arial", FontStyle.Bold, 8, Color.Black, Color.White, StringAlignment.Near)
+            oSetting.RowHeight = 22
+            oTable.TemplateStyle.LevelFormat.Add(New AreaLevelFormat("1", oSetting))
+            Dim oSheet As IWorksheet = Factory.GetWorkbook(Path.Combine(msFolder, oTable.GeneratePresentation(msFolder))).Worksheets(0)
+            ' Row 5 is Galtaria (level 1), row 6 North (level 2).
+            Assert.Equal("Galtaria", oSheet.Cells(5, 3).Value)
+            Assert.True(oSheet.Cells(5, 0).Font.Bold)
+            Assert.Equal(22.0, oSheet.Cells(5, 0).RowHeight)
+            Assert.False(oSheet.Cells(6, 0).Font.Bold)
+        End Sub
+
+        <Fact>
+        Public Sub PageSetupIsWrittenIntoTheWorkbook()
+            Dim oTable As TablePresentation = NewTable("1")
+            oTable.PageSize = "A3"
+            oTable.Orientation = GaltaRio.Lib.DI_LibBAL.UI.Presentations.Table.Orientation.Landscape
+            oTable.FitToPage = True
+            Dim oSetup As IPageSetup = Factory.GetWorkbook(Path.Combine(msFolder, oTable.GeneratePresentation(msFolder))).Worksheets(0).PageSetup
+            Assert.Equal({CInt(8), CInt(PageOrientation.Landscape)}, {CInt(oSetup.PaperSize), CInt(oSetup.Orientation)})
+            Assert.True(oSetup.FitToPages)
+        End Sub
+
+        <Fact>
+        Public Sub ReportLayoutReopensWithItsOwnSelection()
+            Dim oTable As TablePresentation = NewTable("1")
+            oTable.TableReport.AreaSelection.SecondryAreaLevels = "1,2"
+            oTable.TemplateStyle.LevelFormat.Add(New AreaLevelFormat("1", New FontSetting("Arial", FontStyle.Bold, 8, Color.Black, Color.White, StringAlignment.Near)))
+            Dim sReport As String = Path.Combine(msFolder, "Regional.xml")
+            oTable.Save(sReport, True)
+            ' Reports' Edit and Run open the report as the table window does (frmTable1.5.vb).
+            Dim oReport As TablePresentation = TablePresentation.Load(sReport)
+            Dim oConnection As New DIConnection(DIServerType.MSAccess, "", "", Path.Combine(Adaptation, "Data", "Sample.mdb"), "", "")
+            Assert.True(oReport.IntializeTablePresentation(oConnection, New DIQueries("UT_", "_en"), String.Empty, msFolder))
+            Assert.Equal("1,2", oReport.TableReport.AreaSelection.SecondryAreaLevels)
+            Assert.NotNull(oReport.TemplateStyle.LevelFormat("1"))
+            Assert.Equal(oTable.PresentationDataRowCount, oReport.PresentationDataRowCount)
+        End Sub
+
+        <Fact>
+        Public Sub SidebarCopyCarriesThePresentationItsFormatIsImportedFrom()
+            Dim oTable As TablePresentation = NewTable("1")
+            oTable.TemplateFileName = "Cyan"
+            oTable.TemplateStyle.RowSetting.FontTemplate.ShowAlternateColor = True
+            Dim sFile As String = Path.Combine(msFolder, oTable.GeneratePresentation(msFolder))
+            Presentation.InsertSelectionSheet(oTable, sFile, Presentation.PresentationType.Table)
+            Presentation.SaveToSidebar(Path.Combine(msFolder, "Sidebar"), sFile, "Population - Table.xls", Presentation.PresentationType.Table)
+            ' Format import (frmTable1.16.vb) reads the presentation back from the saved workbook.
+            Dim sCopy As String = Path.Combine(msFolder, "Sidebar", "Table", "Population - Table.xls")
+            Dim oImported As TablePresentation = TablePresentation.LoadFromSerializeText(Presentation.GetSerializedPresentationText(sCopy, Presentation.PresentationType.Table))
+            Assert.Equal("Cyan", oImported.TemplateFileName)
+            Assert.True(oImported.TemplateStyle.RowSetting.FontTemplate.ShowAlternateColor)
         End Sub
 
         <Fact>

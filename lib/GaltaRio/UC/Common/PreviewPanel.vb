@@ -70,6 +70,13 @@ Namespace GaltaRio.UC.Common
         Protected Overridable Sub OnFullModeClicked()
         End Sub
 
+        ''' <summary>Shows a new preview picture and reports it.</summary>
+        Protected Sub ShowPreview(ByVal image As Image)
+            picPreview.BackColor = Color.Transparent
+            picPreview.Image = image
+            RaiseEvent PreviewGenerated(Me)
+        End Sub
+
         Private Sub picPreview_Click(ByVal sender As Object, ByVal e As EventArgs)
             RaiseEvent Clicked(Me)
         End Sub
@@ -78,9 +85,21 @@ Namespace GaltaRio.UC.Common
             OnFullModeClicked()
         End Sub
 
+        ''' <summary>The workbook of the previewed presentation, or an empty string when there is none.</summary>
+        Protected MustOverride Function PresentationFile() As String
+
+        ''' <summary>Saves a copy of the previewed presentation where the user chooses (last place first).</summary>
         Private Sub btnSave_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnSave.Click
-            ' Saving the previewed presentation into the gallery belongs to the data view job (B D18).
-            Throw New NotImplementedException()
+            Dim sFile As String = PresentationFile()
+            If String.IsNullOrEmpty(sFile) OrElse Not IO.File.Exists(sFile) Then Exit Sub
+            Using oDialog As New SaveFileDialog()
+                oDialog.InitialDirectory = LastSavedPresentationLocation
+                oDialog.FileName = IO.Path.GetFileName(sFile)
+                oDialog.Filter = "Microsoft Excel Files(*.xls)|*.xls"
+                If oDialog.ShowDialog() <> DialogResult.OK Then Exit Sub
+                IO.File.Copy(sFile, oDialog.FileName, True)
+                LastSavedPresentationLocation = IO.Path.GetDirectoryName(oDialog.FileName)
+            End Using
         End Sub
 
     End Class

@@ -26,7 +26,7 @@ Namespace GaltaRio.UC.DI_UCBottomPanelControl
             pnlButtons.Controls.Clear()
             If adaptation Is Nothing Then Exit Sub
             For Each oButton As Adaptation.BottomPanelButton In adaptation.BottomPanel.Buttons
-                Dim btn As New Button
+                Dim btn As New PanelButton
                 btn.Tag = oButton.ID
                 btn.FlatStyle = FlatStyle.Flat
                 btn.FlatAppearance.BorderSize = 0
@@ -55,6 +55,19 @@ Namespace GaltaRio.UC.DI_UCBottomPanelControl
                 Return New Bitmap(Image.FromStream(oStream))
             End Using
         End Function
+
+    End Class
+
+    ''' <summary>
+    ''' A button of the top and bottom panels. It takes no focus, so the page the user works on
+    ''' stays the main window's active control (the preference-change handlers look for it there).
+    ''' </summary>
+    Friend Class PanelButton
+        Inherits Button
+
+        Public Sub New()
+            SetStyle(ControlStyles.Selectable, False)
+        End Sub
 
     End Class
 

@@ -140,6 +140,21 @@ Namespace GaltaRio.UC.DI_UCDISelectionControl
             SelectionChanged()
         End Sub
 
+        ''' <summary>Gives the two lists their context menus (the main window's list menus).</summary>
+        Public Sub SetListMenus(ByVal availableMenu As ContextMenu, ByVal selectedMenu As ContextMenu)
+            lvwAvailable.ContextMenu = availableMenu
+            lvwSelected.ContextMenu = selectedMenu
+        End Sub
+
+        ''' <summary>Moves the highlighted items, or all, into the selected list or out of it, as the buttons do.</summary>
+        Public Sub MoveItems(ByVal intoSelection As Boolean, ByVal highlightedOnly As Boolean)
+            If intoSelection Then
+                AddItems(If(highlightedOnly, CType(lvwAvailable.SelectedItems, IEnumerable), lvwAvailable.Items))
+            Else
+                RemoveItems(If(highlightedOnly, CType(lvwSelected.SelectedItems, IEnumerable), lvwSelected.Items))
+            End If
+        End Sub
+
         Public Sub ClearSelectedList()
             moSelectedNids.Clear()
             SelectionChanged()

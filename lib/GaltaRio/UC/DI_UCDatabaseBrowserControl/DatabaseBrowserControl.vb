@@ -7,7 +7,8 @@ Namespace GaltaRio.UC.DI_UCDatabaseBrowserControl
 
     ''' <summary>
     ''' Lets the user choose a database: tab 0 lists the database files of the data folder and the
-    ''' recent ones (and browses for others), tab 1 the datasets of the saved server connections.
+    ''' recent ones (and browses for others), tab 1 the datasets of the saved server connections;
+    ''' a new connection made there is added to them.
     ''' </summary>
     Public Class DatabaseBrowserControl
         Inherits UserControl
@@ -25,6 +26,15 @@ Namespace GaltaRio.UC.DI_UCDatabaseBrowserControl
         Private WithEvents lvFiles As New ListView
         Private WithEvents btnBrowse As New Button
         Private WithEvents tvServers As New TreeView
+        Private ReadOnly tlpConnection As New TableLayoutPanel
+        Private ReadOnly txtConnection As New TextBox
+        Private ReadOnly txtServer As New TextBox
+        Private ReadOnly txtPort As New TextBox
+        Private ReadOnly txtDatabase As New TextBox
+        Private ReadOnly txtUser As New TextBox
+        Private ReadOnly txtPassword As New TextBox
+        Private ReadOnly moFieldLabels As New List(Of Label)
+        Private WithEvents btnConnect As New Button
         Private moDatabasePreference As UserPreference.DatabasePreference
         Private msLastBrowsedLocation As String = String.Empty
         Private msSelectedOfflineDB As String = String.Empty
@@ -44,6 +54,21 @@ Namespace GaltaRio.UC.DI_UCDatabaseBrowserControl
             tvServers.Dock = DockStyle.Fill
             tvServers.HideSelection = False
             tpServers.Controls.Add(tvServers)
+            tlpConnection.Dock = DockStyle.Bottom
+            tlpConnection.AutoSize = True
+            tlpConnection.ColumnCount = 2
+            tlpConnection.ColumnStyles.Add(New ColumnStyle(SizeType.AutoSize))
+            tlpConnection.ColumnStyles.Add(New ColumnStyle(SizeType.Percent, 100))
+            txtPassword.UseSystemPasswordChar = True
+            For Each txtField As TextBox In New TextBox() {txtConnection, txtServer, txtPort, txtDatabase, txtUser, txtPassword}
+                txtField.Dock = DockStyle.Fill
+                moFieldLabels.Add(New Label With {.AutoSize = True, .Anchor = AnchorStyles.Left})
+                tlpConnection.Controls.Add(moFieldLabels(moFieldLabels.Count - 1))
+                tlpConnection.Controls.Add(txtField)
+            Next
+            btnConnect.AutoSize = True
+            tlpConnection.Controls.Add(btnConnect, 1, 6)
+            tpServers.Controls.Add(tlpConnection)
             tabBrowser.Dock = DockStyle.Fill
             tabBrowser.TabPages.Add(tpFiles)
             tabBrowser.TabPages.Add(tpServers)
@@ -123,9 +148,13 @@ Namespace GaltaRio.UC.DI_UCDatabaseBrowserControl
                 If String.Compare(sFullPath, msSelectedOfflineDB, True) = 0 Then oItem.Selected = True
             Next
 
+            LoadServers()
+        End Sub
+
+        Private Sub LoadServers()
             tvServers.Nodes.Clear()
-            If databasePreference Is Nothing Then Exit Sub
-            For Each oConnection As UserPreference.DatabasePreference.OnlineConnectionDetail In databasePreference.OnlineDatabaseDetails
+            If moDatabasePreference Is Nothing Then Exit Sub
+            For Each oConnection As UserPreference.DatabasePreference.OnlineConnectionDetail In moDatabasePreference.OnlineDatabaseDetails
                 Dim oNode As TreeNode = tvServers.Nodes.Add(oConnection.Connection)
                 oNode.Tag = oConnection
                 For Each oDataset As UserPreference.DatabasePreference.DatasetInfo In oConnection.OnlineDatasetInfo
@@ -141,6 +170,13 @@ Namespace GaltaRio.UC.DI_UCDatabaseBrowserControl
             btnBrowse.Text = CommonUtility.LanguageText("BROWSE", "Browse...")
             lvFiles.Columns(0).Text = CommonUtility.LanguageText("NAME", "Name")
             lvFiles.Columns(1).Text = CommonUtility.LanguageText("FOLDER", "Folder")
+            Dim sCaptions() As String = {CommonUtility.LanguageText("CONNECTION", "Connection"), CommonUtility.LanguageText("SERVER", "Server"), _
+                CommonUtility.LanguageText("PORT", "Port"), CommonUtility.LanguageText("DATABASE", "Database"), _
+                CommonUtility.LanguageText("USERNAME", "User name"), CommonUtility.LanguageText("PASSWORD", "Password")}
+            For i As Integer = 0 To sCaptions.Length - 1
+                moFieldLabels(i).Text = sCaptions(i)
+            Next
+            btnConnect.Text = CommonUtility.LanguageText("CONNECT", "Connect")
         End Sub
 
         Private Sub lvFiles_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles lvFiles.SelectedIndexChanged
@@ -171,6 +207,37 @@ Namespace GaltaRio.UC.DI_UCDatabaseBrowserControl
 
         Private Sub tvServers_NodeMouseDoubleClick(ByVal sender As Object, ByVal e As TreeNodeMouseClickEventArgs) Handles tvServers.NodeMouseDoubleClick
             RaiseOnline(e.Node, True)
+        End Sub
+
+        ''' <summary>
+        ''' Opens the server database given in the fields, saves the connection with its datasets
+        ''' under its name (replacing one of the same name) and selects its first dataset.
+        ''' </summary>
+        Private Sub btnConnect_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnConnect.Click
+            If moDatabasePreference Is Nothing OrElse txtConnection.Text.Trim().Length = 0 Then Exit Sub
+            Dim oConnection As New UserPreference.DatabasePreference.OnlineConnectionDetail
+            oConnection.Connection = txtConnection.Text.Trim()
+            oConnection.DIConnectionDetails = New DIConnectionDetails(DIServerType.MicrosoftSQLServer2005, txtServer.Text.Trim(), txtPort.Text.Trim(), txtDatabase.Text.Trim(), txtUser.Text.Trim(), txtPassword.Text)
+            Try
+                Using oDatabase As New DIConnection(oConnection.DIConnectionDetails)
+                    For Each oRow As DataRow In oDatabase.DIDataSets().Rows
+                        oConnection.OnlineDatasetInfo.Add(New UserPreference.DatabasePreference.DatasetInfo With {.Prefix = CStr(oRow("AvlDB_Prefix")), .DatasetName = CStr(oRow("AvlDB_Name"))})
+                    Next
+                End Using
+            Catch ex As Exception
+                DI_UCMessageBoxControl.MessageBoxControl.ShowErrorMessage(ex)
+                Exit Sub
+            End Try
+            Dim iIndex As Integer = moDatabasePreference.OnlineDatabaseDetails.FindIndex(Function(o) String.Compare(o.Connection, oConnection.Connection, True) = 0)
+            If iIndex >= 0 Then
+                moDatabasePreference.OnlineDatabaseDetails(iIndex) = oConnection
+            Else
+                moDatabasePreference.OnlineDatabaseDetails.Add(oConnection)
+            End If
+            LoadServers()
+            For Each oNode As TreeNode In tvServers.Nodes
+                If oNode.Tag Is oConnection AndAlso oNode.Nodes.Count > 0 Then tvServers.SelectedNode = oNode.Nodes(0)
+            Next
         End Sub
 
         Private Sub RaiseOnline(ByVal node As TreeNode, ByVal changeConnection As Boolean)

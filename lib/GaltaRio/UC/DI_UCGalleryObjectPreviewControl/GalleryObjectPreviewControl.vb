@@ -132,6 +132,7 @@ Namespace GaltaRio.UC.DI_UCGalleryObjectPreviewControl
             tsActions = New ToolStrip
             tsActions.GripStyle = ToolStripGripStyle.Hidden
             tsActions.RenderMode = ToolStripRenderMode.System
+            tsActions.LayoutStyle = ToolStripLayoutStyle.Flow
             For i As Integer = 0 To ToolbarButtons.Length - 1
                 Dim oItem As New ToolStripButton(CommonUtility.LanguageText(ToolbarButtons(i).ToString().ToUpperInvariant(), ToolbarTexts(i)))
                 oItem.Tag = ToolbarButtons(i)

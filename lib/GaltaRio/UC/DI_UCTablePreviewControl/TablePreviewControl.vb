@@ -1,3 +1,4 @@
+Imports System.IO
 Imports GaltaRio.Lib.DI_LibBAL.UI.DataViewPage
 Imports GaltaRio.Lib.DI_LibBAL.UI.Presentations.Table
 Imports GaltaRio.Lib.DI_LibBAL.UI.UserPreference
@@ -28,11 +29,18 @@ Namespace GaltaRio.UC.DI_UCTablePreviewControl
             moThumbnailSize = thumbnailSize
         End Sub
 
-        ''' <summary>Makes the default table of the data view and draws its thumbnail.</summary>
+        ''' <summary>Makes the default table of the data view (a workbook in the temp folder) and draws its thumbnail.</summary>
         Public Sub SetTablePreview(ByVal dataView As DIDataView, ByVal dbConnection As DIConnection, ByVal dbQueries As DIQueries, ByVal userPreference As UserPreference, ByVal formatFolder As String)
-            ' Building and drawing the table belongs to the data view previews job (B D17).
-            Throw New NotImplementedException()
+            If Not Directory.Exists(msTempFolder) Then Directory.CreateDirectory(msTempFolder)
+            TablePresentation = New TablePresentation(dataView, dbConnection, dbQueries, userPreference, String.Empty)
+            ExcelFileName = TablePresentation.GeneratePresentation(msTempFolder)
+            ShowPreview(TablePresentation.GetTableImage(Path.Combine(msTempFolder, ExcelFileName), moThumbnailSize))
         End Sub
+
+        Protected Overrides Function PresentationFile() As String
+            If String.IsNullOrEmpty(ExcelFileName) Then Return String.Empty
+            Return Path.Combine(msTempFolder, ExcelFileName)
+        End Function
 
         Protected Overrides Sub OnFullModeClicked()
             RaiseEvent FullMode_Clicked(Me)

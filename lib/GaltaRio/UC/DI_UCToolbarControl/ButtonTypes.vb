@@ -117,6 +117,10 @@ Namespace GaltaRio.UC.DI_UCToolbarControl
         TopAdvanceView = 109
         XMLEXPORT = 110
         ZoomButton = 111
+        btnDetail = 112
+        btnDelete = 113
+        btnAdd = 114
+        btnCopyToPPt = 115
 
         Actual_Selection = ToolButton_MA_Default
         AreaAnimator = ToolButton_TP_TAT
@@ -127,11 +131,7 @@ Namespace GaltaRio.UC.DI_UCToolbarControl
         bbNew = Add
         bbRefresh = Custom_Preview
         bbSaveAs = Display
-        btnAdd = Import
         btnClipGallery = Gallery
-        btnCopyToPPt = ShowPPTicon
-        btnDelete = Delete
-        btnDetail = GridView
         btnEdit = Open
         btnReplicate = Refresh
         btnSaveas = SaveAs
@@ -150,7 +150,7 @@ Namespace GaltaRio.UC.DI_UCToolbarControl
         Move_Label_Nudge = ToolButton_MA_LabelNudge
         PanMode = ToolButton_MA_Pan
         PlayTimePeriod = ToolButton_TP_Clock
-        PowerPoint = ShowPPTicon
+        PowerPoint = btnCopyToPPt
         Select_To_Highlight = ToolButton_MA_SelectShape
         ViewFootNode = GraphDataLabels
         ZoomIn = ToolButton_MA_ZoomIn

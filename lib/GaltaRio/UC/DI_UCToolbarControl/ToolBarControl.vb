@@ -98,6 +98,8 @@ Namespace GaltaRio.UC.DI_UCToolbarControl
             If ftsSearch Is Nothing Then
                 ftsSearch = New FreeTextSearchBox
                 ftsSearch.Width = 220
+                ' Under Mono the host would shrink the box to its button.
+                ftsSearch.MinimumSize = New Size(220, 0)
             End If
             Dim oHost As New ToolStripControlHost(ftsSearch)
             oHost.Alignment = ToolStripItemAlignment.Right
@@ -129,17 +131,29 @@ Namespace GaltaRio.UC.DI_UCToolbarControl
             tsButtons.BackColor = Me.BackColor
         End Sub
 
+        ''' <summary>Map buttons that stay pressed: a click flips their state before the page reads it.</summary>
+        Private Shared ReadOnly CheckOnClick() As ButtonTypes = {ButtonTypes.ToolButton_MA_HideShowLabel, ButtonTypes.ToolButton_TP_Clock, ButtonTypes.ToolButton_TP_TAT, ButtonTypes.ToolButton_BaseMap_ChooseImageName}
+
         Private Sub Button_Click(ByVal sender As Object, ByVal e As EventArgs)
-            RaiseEvent ButtonClicked(CType(CType(sender, ToolStripItem).Tag, ButtonTypes))
+            Dim eButton As ButtonTypes = CType(CType(sender, ToolStripItem).Tag, ButtonTypes)
+            If Array.IndexOf(CheckOnClick, eButton) >= 0 Then moButtons(eButton).Checked = Not moButtons(eButton).Checked
+            RaiseEvent ButtonClicked(eButton)
         End Sub
 
         Private Sub ftsSearch_SearchChanged(ByVal indicatorNIds As String, ByVal areaNIds As String, ByVal timePeriodNIds As String, ByVal sourceNIds As String) Handles ftsSearch.SearchChanged
             RaiseEvent FreeTextSearchChanged(indicatorNIds, areaNIds, timePeriodNIds, sourceNIds)
         End Sub
 
-        ''' <summary>The language text of a button, keyed by its name in capitals; else its name in words.</summary>
+        ''' <summary>
+        ''' The language text of a button, keyed by its name in capitals; else its name in words.
+        ''' Of the names a value has, the first declared is taken, or a page's own (btn..., bb...).
+        ''' </summary>
         Private Shared Function Caption(ByVal button As ButtonTypes) As String
-            Dim sName As String = button.ToString()
+            Dim sName As String = Nothing
+            For Each oField As Reflection.FieldInfo In GetType(ButtonTypes).GetFields(Reflection.BindingFlags.Public Or Reflection.BindingFlags.Static)
+                If CType(oField.GetValue(Nothing), ButtonTypes) <> button Then Continue For
+                If sName Is Nothing OrElse oField.Name.StartsWith("btn") OrElse oField.Name.StartsWith("bb") Then sName = oField.Name
+            Next
             Dim sWords As String = Regex.Replace(sName, "^(ToolButton_[A-Za-z]+_|btn|bb)", String.Empty)
             sWords = Regex.Replace(sWords, "([a-z])([A-Z])", "$1 $2").Replace("_", " ")
             Return CommonUtility.LanguageText(sName.ToUpperInvariant(), sWords)
@@ -161,7 +175,7 @@ Namespace GaltaRio.UC.DI_UCToolbarControl
                 Case ToolBarType.ReportsView
                     Return New ButtonTypes() {ButtonTypes.bbNew, ButtonTypes.bbEdit, ButtonTypes.bbSaveAs, ButtonTypes.bbDelete, ButtonTypes.bbRefresh, ButtonTypes.bbExportData}
                 Case ToolBarType.Gallery
-                    Return New ButtonTypes() {ButtonTypes.btnTile, ButtonTypes.btnDetail, ButtonTypes.btnClassic, ButtonTypes.btnFolderExplorer, ButtonTypes.ZoomButton, ButtonTypes.ReturnToSearchResult, ButtonTypes.btnEdit, ButtonTypes.btnReplicate, ButtonTypes.btnSaveas, ButtonTypes.Rename, ButtonTypes.Save, ButtonTypes.btnDelete, ButtonTypes.btnAdd, ButtonTypes.btnCopyToPPt, ButtonTypes.Excel, ButtonTypes.btnSidebar, ButtonTypes.btnPublish, ButtonTypes.btnClipGallery, ButtonTypes.New}
+                    Return New ButtonTypes() {ButtonTypes.btnTile, ButtonTypes.btnDetail, ButtonTypes.btnClassic, ButtonTypes.btnFolderExplorer, ButtonTypes.btnEdit, ButtonTypes.btnReplicate, ButtonTypes.btnSaveas, ButtonTypes.btnDelete, ButtonTypes.btnAdd, ButtonTypes.btnCopyToPPt, ButtonTypes.btnSidebar, ButtonTypes.btnPublish}
                 Case ToolBarType.Graph_SlideShow, ToolBarType.All
                     Return New ButtonTypes() {ButtonTypes.GraphColumn, ButtonTypes.GraphLine, ButtonTypes.GraphStrip, ButtonTypes.GraphPie, ButtonTypes.GraphDataLabels}
                 Case ToolBarType.Presentation

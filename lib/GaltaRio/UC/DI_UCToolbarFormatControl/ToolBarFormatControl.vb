@@ -218,8 +218,9 @@ Namespace GaltaRio.UC.DI_UCToolbarFormatControl
 
         Private Sub ShowValues()
             mbLoading = True
-            cboFontName.Text = msFontName
-            cboFontSize.Text = msngFontSize.ToString()
+            ' Left as typed when it already says the same, so the caret stays where the user types.
+            If cboFontName.Text <> msFontName Then cboFontName.Text = msFontName
+            If cboFontSize.Text <> msngFontSize.ToString() Then cboFontSize.Text = msngFontSize.ToString()
             mbLoading = False
             CType(moItems(FormatButtonType.Boldbutton), ToolStripButton).Checked = (meFontStyle And Drawing.FontStyle.Bold) <> 0
             CType(moItems(FormatButtonType.ItalicButton), ToolStripButton).Checked = (meFontStyle And Drawing.FontStyle.Italic) <> 0
@@ -284,14 +285,14 @@ Namespace GaltaRio.UC.DI_UCToolbarFormatControl
             RaiseEvent FontStyleChanged()
         End Sub
 
-        Private Sub cboFontName_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cboFontName.SelectedIndexChanged
+        Private Sub cboFontName_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cboFontName.SelectedIndexChanged, cboFontName.TextChanged
             If mbLoading OrElse String.IsNullOrEmpty(cboFontName.Text) Then Exit Sub
             msFontName = cboFontName.Text
             ShowValues()
             RaiseEvent FontChanged()
         End Sub
 
-        Private Sub cboFontSize_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cboFontSize.SelectedIndexChanged
+        Private Sub cboFontSize_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cboFontSize.SelectedIndexChanged, cboFontSize.TextChanged
             Dim sngSize As Single
             If mbLoading OrElse Not Single.TryParse(cboFontSize.Text, sngSize) OrElse sngSize <= 0 Then Exit Sub
             msngFontSize = sngSize

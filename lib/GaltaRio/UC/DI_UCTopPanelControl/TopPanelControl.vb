@@ -34,6 +34,8 @@ Namespace GaltaRio.UC.DI_UCTopPanelControl
         Private ReadOnly moButtons As New Dictionary(Of TopPanelBAL.ButtonType, Button)
         Private meSelectedButtonType As TopPanelBAL.ButtonType = TopPanelBAL.ButtonType.Database
         Private moUserPreference As UserPreference
+        Private moConnection As DIConnection
+        Private moQueries As DIQueries
         Private msImagesFolder As String = String.Empty
 
         Public Sub New()
@@ -55,7 +57,7 @@ Namespace GaltaRio.UC.DI_UCTopPanelControl
                 TopPanelBAL.ButtonType.Database, TopPanelBAL.ButtonType.Indicators, TopPanelBAL.ButtonType.Area, _
                 TopPanelBAL.ButtonType.Time, TopPanelBAL.ButtonType.Source, TopPanelBAL.ButtonType.DataView, _
                 TopPanelBAL.ButtonType.Gallery, TopPanelBAL.ButtonType.Reports}
-                Dim btn As New Button
+                Dim btn As New DI_UCBottomPanelControl.PanelButton
                 btn.Tag = eType
                 btn.FlatStyle = FlatStyle.Flat
                 btn.Size = New Size(84, 64)
@@ -112,6 +114,8 @@ Namespace GaltaRio.UC.DI_UCTopPanelControl
         ''' <summary>Shows the database now open and adds it to the recent databases.</summary>
         Public Sub UpdateDBConnectionDetails(ByVal dbConnection As DIConnection, ByVal dbQueries As DIQueries)
             ftsSearch.SetConnection(dbConnection, dbQueries)
+            moConnection = dbConnection
+            moQueries = dbQueries
             Dim sInfo As String = String.Empty
             If dbConnection IsNot Nothing AndAlso moUserPreference IsNot Nothing Then sInfo = CurrentDatabaseInfo()
             If sInfo.Length > 0 Then
@@ -243,7 +247,17 @@ Namespace GaltaRio.UC.DI_UCTopPanelControl
             RaiseEvent MoreClicked()
         End Sub
 
+        ''' <summary>
+        ''' The search finds indicators; a selection that shows IUS gets the IUS of those indicators.
+        ''' </summary>
         Private Sub ftsSearch_SearchChanged(ByVal indicatorNIds As String, ByVal areaNIds As String, ByVal timePeriodNIds As String, ByVal sourceNIds As String) Handles ftsSearch.SearchChanged
+            If indicatorNIds.Length > 0 AndAlso moUserPreference IsNot Nothing AndAlso moUserPreference.UserSelection.ShowIUS Then
+                Dim sIUSNIds As New List(Of String)
+                For Each oRow As DataRow In moConnection.ExecuteDataTable(moQueries.IUS.GetIUSFromIndicator(indicatorNIds)).Rows
+                    sIUSNIds.Add(oRow("IUSNId").ToString())
+                Next
+                indicatorNIds = String.Join(",", sIUSNIds.ToArray())
+            End If
             RaiseEvent FreeTextSearchChanged(indicatorNIds, areaNIds, timePeriodNIds, sourceNIds)
         End Sub
 

@@ -259,6 +259,20 @@ Namespace GaltaRio.UC.DI_UCTreeSelectionControl
             SelectionChanged()
         End Sub
 
+        ''' <summary>Gives the selected list its context menu (the main window's menu of selected lists).</summary>
+        Public Sub SetListMenu(ByVal selectedMenu As ContextMenu)
+            lvwSelected.ContextMenu = selectedMenu
+        End Sub
+
+        ''' <summary>Removes the highlighted selected items, or all, as the buttons do.</summary>
+        Public Sub RemoveFromSelected(ByVal highlightedOnly As Boolean)
+            If highlightedOnly Then
+                btnRemove_Click(Me, EventArgs.Empty)
+            Else
+                ClearAllSelectedItems()
+            End If
+        End Sub
+
         Public Sub ClearAllSelectedItems()
             moSelectedNIds.Clear()
             SelectionChanged()

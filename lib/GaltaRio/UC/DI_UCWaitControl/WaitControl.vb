@@ -7,14 +7,19 @@ Namespace GaltaRio.UC.DI_UCWaitControl
 
         Public Sub ShowWaitAnimator()
             Cursor.Current = Cursors.WaitCursor
-            If moWindow Is Nothing OrElse moWindow.IsDisposed Then moWindow = CreateWindow()
+            If moWindow Is Nothing Then moWindow = CreateWindow()
             If Not moWindow.Visible Then moWindow.Show()
             moWindow.Refresh()
         End Sub
 
+        ''' <summary>
+        ''' The window is disposed, not hidden: under Mono a modeless window shown while a modal
+        ''' dialog runs stays on screen when hidden or closed.
+        ''' </summary>
         Public Sub HideWaitAnimator()
             Cursor.Current = Cursors.Default
-            If moWindow IsNot Nothing AndAlso Not moWindow.IsDisposed Then moWindow.Hide()
+            If moWindow IsNot Nothing Then moWindow.Dispose()
+            moWindow = Nothing
         End Sub
 
         Private Function CreateWindow() As Form

@@ -113,10 +113,11 @@ Namespace SpreadsheetGear.Windows.Forms
             Threading.Monitor.Enter(moLock)
         End Sub
 
-        ''' <summary>Releases the lock and shows what changed while it was held.</summary>
+        ''' <summary>Releases the lock and shows what changed.</summary>
         Public Sub ReleaseLock()
             If Threading.Monitor.IsEntered(moLock) Then Threading.Monitor.Exit(moLock)
-            If Not Threading.Monitor.IsEntered(moLock) AndAlso Me.IsHandleCreated Then
+            ' Shown at each release, also when a caller left an earlier lock unreleased.
+            If Me.IsHandleCreated Then
                 If Me.InvokeRequired Then
                     Me.BeginInvoke(New MethodInvoker(AddressOf Refresh))
                 Else

@@ -128,7 +128,11 @@ Namespace GaltaRio.Lib.DI_LibBAL.Export
             If dataTable.Rows.Count = 0 Then Exit Sub
             Dim sIndicators As String = String.Join(",", dataTable.DefaultView.ToTable(True, "Indicator_NId").Rows.Cast(Of DataRow)().Select(Function(r) r(0).ToString()).ToArray())
             Dim oSectors As New Dictionary(Of String, List(Of String))
-            For Each oRow As DataRow In dbConnection.ExecuteDataTable(dbQueries.IndicatorClassification.GetICForIndicators(ICType.Sector, sIndicators, FieldSelection.Light)).Rows
+            Dim sSQL As String = "SELECT DISTINCT IUS.Indicator_NId, C.IC_Name FROM ((" & dbQueries.TableName("Indicator_Classifications_IUS") & " CI" _
+                & " INNER JOIN " & dbQueries.TableName("Indicator_Unit_Subgroup") & " IUS ON IUS.IUSNId = CI.IUSNId)" _
+                & " INNER JOIN " & dbQueries.LanguageTableName("Indicator_Classifications") & " C ON C.IC_NId = CI.IC_NId)" _
+                & " WHERE C.IC_Type = " & SqlText.Value(CInt(ICType.Sector)) & " AND " & SqlText.InFilter("IUS.Indicator_NId", sIndicators) & " ORDER BY C.IC_Name"
+            For Each oRow As DataRow In dbConnection.ExecuteDataTable(sSQL).Rows
                 Dim sIndicator As String = oRow("Indicator_NId").ToString()
                 If Not oSectors.ContainsKey(sIndicator) Then oSectors(sIndicator) = New List(Of String)
                 If Not oSectors(sIndicator).Contains(oRow("IC_Name").ToString()) Then oSectors(sIndicator).Add(oRow("IC_Name").ToString())
@@ -140,10 +144,11 @@ Namespace GaltaRio.Lib.DI_LibBAL.Export
         End Sub
 
         ''' <summary>
-        ''' A copy of the database (an Access file, here the program's SQLite file) holding the
-        ''' data of the user's selection (its filters applied, deleted rows left out). Without
-        ''' maintainTemplate the IUS, indicators, units, subgroup values, time periods and
-        ''' footnotes that no kept data uses go too. The dataset takes the new file's name.
+        ''' A copy of the database (an Access file, here the program's SQLite file; from a server
+        ''' connection a new file of the dataset) holding the data of the user's selection (its
+        ''' filters applied, deleted rows left out). Without maintainTemplate the IUS, indicators,
+        ''' units, subgroup values, time periods and footnotes that no kept data uses go too. The
+        ''' dataset takes the new file's name.
         ''' </summary>
         Public Shared Sub ExportDatabase(ByVal userSelection As DI_LibDAL.UserSelection.UserSelection, ByVal dbConnection As DIConnection, ByVal dbQueries As DIQueries, ByVal maintainTemplate As Boolean, ByVal destinationDatabasePath As String, ByVal tempFolderPath As String)
             Dim oPreference As New UI.UserPreference.UserPreference()
@@ -151,7 +156,11 @@ Namespace GaltaRio.Lib.DI_LibBAL.Export
             Dim oKept As DataView = New UI.DataViewPage.DIDataView(oPreference, dbConnection, dbQueries, String.Empty, String.Empty).GetPresentationData()
             Dim oNIds As List(Of String) = oKept.Cast(Of DataRowView)().Select(Function(r) r("Data_NId").ToString()).ToList()
 
-            File.Copy(dbConnection.ConnectionStringParameters.DbName, destinationDatabasePath, True)
+            If dbConnection.ConnectionStringParameters.ServerType = DIServerType.MSAccess Then
+                File.Copy(dbConnection.ConnectionStringParameters.DbName, destinationDatabasePath, True)
+            Else
+                CopyServerDataset(dbConnection, dbQueries, oNIds, destinationDatabasePath)
+            End If
             Using oDestination As New DIConnection(DIServerType.MSAccess, String.Empty, String.Empty, destinationDatabasePath, String.Empty, String.Empty)
                 oDestination.ExecuteNonQuery("CREATE TEMP TABLE KeptData (Data_NId INTEGER PRIMARY KEY)")
                 For i As Integer = 0 To oNIds.Count - 1 Step 500
@@ -162,6 +171,61 @@ Namespace GaltaRio.Lib.DI_LibBAL.Export
                 If Not maintainTemplate Then RemoveUnusedTemplate(oDestination, dbQueries)
                 oDestination.InsertNewDBFileName(dbQueries.DataPrefix, Path.GetFileName(destinationDatabasePath))
             End Using
+        End Sub
+
+        ''' <summary>
+        ''' A server database has no file to copy: a new database file gets the dataset's entry in
+        ''' DB_Available_Databases, the dataset's tables in each of its languages (as the converter
+        ''' makes them) and their rows from the server; of the data, only the rows kept.
+        ''' </summary>
+        Private Shared Sub CopyServerDataset(ByVal source As DIConnection, ByVal queries As DIQueries, ByVal keptDataNIds As List(Of String), ByVal destinationDatabasePath As String)
+            File.WriteAllBytes(destinationDatabasePath, New Byte() {})
+            Dim sPrefix As String = queries.DataPrefix
+            Using oDestination As New DIConnection(DIServerType.MSAccess, String.Empty, String.Empty, destinationDatabasePath, String.Empty, String.Empty)
+                oDestination.ExecuteNonQuery("CREATE TABLE DB_Available_Databases (AvlDB_NId INTEGER PRIMARY KEY, AvlDB_Name TEXT, AvlDB_Prefix TEXT, AvlDB_Default BOOLEAN)")
+                For Each oLanguage As DataRow In source.DILanguages(sPrefix).Rows
+                    Dim oQueries As New DIQueries(sPrefix, "_" & SqlText.Identifier(oLanguage("Language_Code").ToString()))
+                    Call New Converter.Database.DBConverterDecorator(oDestination, oQueries).DoConversion(False)
+                Next
+                oDestination.ExecuteNonQuery("BEGIN")
+                Try
+                    CopyRows(source, oDestination, "DB_Available_Databases", " WHERE AvlDB_Prefix = " & SqlText.Value(sPrefix.TrimEnd("_"c)))
+                    For Each oTable As DataRow In oDestination.ExecuteDataTable("SELECT name FROM sqlite_master WHERE type = 'table' ORDER BY name").Rows
+                        Dim sTable As String = oTable("name").ToString()
+                        If String.Equals(sTable, "DB_Available_Databases", StringComparison.OrdinalIgnoreCase) Then Continue For
+                        If String.Equals(sTable, queries.TableName("Data"), StringComparison.OrdinalIgnoreCase) Then
+                            For i As Integer = 0 To keptDataNIds.Count - 1 Step 500
+                                CopyRows(source, oDestination, sTable, " WHERE " & SqlText.InFilter("Data_NId", String.Join(",", keptDataNIds.Skip(i).Take(500).ToArray())))
+                            Next
+                        Else
+                            CopyRows(source, oDestination, sTable, String.Empty)
+                        End If
+                    Next
+                    oDestination.ExecuteNonQuery("COMMIT")
+                Catch
+                    oDestination.ExecuteNonQuery("ROLLBACK")
+                    Throw
+                End Try
+            End Using
+        End Sub
+
+        ''' <summary>The rows of a table (the destination's columns) from one database into the same table of another.</summary>
+        Private Shared Sub CopyRows(ByVal source As DIConnection, ByVal destination As DIConnection, ByVal table As String, ByVal where As String)
+            Dim sColumns As List(Of String) = destination.ExecuteDataTable("SELECT * FROM " & table & " LIMIT 0").Columns.Cast(Of DataColumn)().Select(Function(c) c.ColumnName).ToList()
+            Dim dtRows As DataTable
+            Try
+                dtRows = source.ExecuteDataTable("SELECT " & String.Join(", ", sColumns.ToArray()) & " FROM " & table & where)
+            Catch ex As Exception
+                ' A table or column the source database lacks stays empty.
+                Exit Sub
+            End Try
+            For Each oRow As DataRow In dtRows.Rows
+                Dim sValues As New List(Of String)
+                For i As Integer = 0 To sColumns.Count - 1
+                    sValues.Add(SqlText.Value(oRow(i)))
+                Next
+                destination.ExecuteNonQuery("INSERT INTO " & table & " (" & String.Join(", ", sColumns.ToArray()) & ") VALUES (" & String.Join(", ", sValues.ToArray()) & ")")
+            Next
         End Sub
 
         ''' <summary>The template rows that no kept data uses, in every language of the dataset.</summary>

@@ -251,15 +251,16 @@ Namespace GaltaRio.Lib.DI_LibBAL.Utility
         End Function
 
         ''' <summary>
-        ''' True when the database file is in the current format: it opens and its dataset list,
-        ''' which older formats lack, can be read.
+        ''' True when the database file is in the current format: its default dataset has the
+        ''' language table, which the older format lacks.
         ''' </summary>
         Public Shared Function ISGaltaRio6Database(ByVal databaseFilePath As String) As Boolean
             Dim oConnection As DIConnection = Nothing
             If String.IsNullOrEmpty(databaseFilePath) OrElse Not File.Exists(databaseFilePath) Then Return False
             Try
                 oConnection = New DIConnection(DIServerType.MSAccess, String.Empty, String.Empty, databaseFilePath, String.Empty, String.Empty)
-                Return oConnection.DIDataSets IsNot Nothing
+                oConnection.DILanguages(oConnection.DIDataSetDefault())
+                Return True
             Catch ex As Exception
                 Return False
             Finally
@@ -272,13 +273,15 @@ Namespace GaltaRio.Lib.DI_LibBAL.Utility
 #Region " Environment "
 
         ''' <summary>
-        ''' True when an Office program ("excel", "powerpoint"...) is registered on this machine.
+        ''' True when an Office program ("excel", "powerpoint"...) is registered on this machine, or
+        ''' the program can make it by its ProgId ("Excel.Application").
         ''' </summary>
         Public Shared Function IsOfficeApplicationExist(ByVal applicationName As String) As Boolean
             Try
                 Using oKey As RegistryKey = Registry.ClassesRoot.OpenSubKey(applicationName & ".Application\CLSID")
-                    Return oKey IsNot Nothing
+                    If oKey IsNot Nothing Then Return True
                 End Using
+                Return CreateObject(applicationName & ".Application") IsNot Nothing
             Catch ex As Exception
                 Return False
             End Try

@@ -73,6 +73,13 @@ Namespace GaltaRio.Lib.DI_LibBAL.Utility
             End Get
         End Property
 
+        ''' <summary>The language file open now ("" before Open).</summary>
+        Friend Shared ReadOnly Property LanguageFilePath() As String
+            Get
+                Return msLanguageFilePath
+            End Get
+        End Property
+
         ''' <summary>
         ''' Two-letter code of a language name written as "name [code]", e.g. "DI_English [en]"
         ''' gives "en". A name without brackets is returned as it is.

@@ -5,7 +5,8 @@ Namespace GaltaRio.Lib.DI_LibBAL.Utility
     ''' <summary>
     ''' Stand-in for the client of the online "di Worldwide" registration service, which cannot be
     ''' reached from here. It registers nobody and keeps nothing: registration gives no user id,
-    ''' the country list and user details are empty and status reports are dropped. The service
+    ''' user details are empty and status reports are dropped; the countries offered are those this
+    ''' machine's culture data knows. The service
     ''' address is the DIWorldwideUrl setting of the program's configuration file (it points at
     ''' this machine); DICommon.CheckInternetConnectivity tests it.
     ''' </summary>
@@ -38,13 +39,23 @@ Namespace GaltaRio.Lib.DI_LibBAL.Utility
         End Sub
 
         ''' <summary>
-        ''' Countries known to the service (none here): Country_NId, Country_Name.
+        ''' Countries (those of the machine's culture data), by name: Country_NId, Country_Name.
         ''' </summary>
         Public Shared Function GetCountryList() As DataTable
             Dim dtCountries As New DataTable("Country")
             dtCountries.Columns.Add("Country_NId", GetType(Integer))
             dtCountries.Columns.Add("Country_Name", GetType(String))
-            Return dtCountries
+            For Each oCulture As Globalization.CultureInfo In Globalization.CultureInfo.GetCultures(Globalization.CultureTypes.SpecificCultures)
+                Dim oRegion As Globalization.RegionInfo
+                Try
+                    oRegion = New Globalization.RegionInfo(oCulture.Name)
+                Catch ex As ArgumentException
+                    Continue For
+                End Try
+                If dtCountries.Select("Country_NId = " & oRegion.GeoId).Length = 0 Then dtCountries.Rows.Add(oRegion.GeoId, oRegion.EnglishName)
+            Next
+            dtCountries.DefaultView.Sort = "Country_Name"
+            Return dtCountries.DefaultView.ToTable()
         End Function
 
         ''' <summary>

@@ -118,7 +118,7 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Calculates
         Private miDecimalsRow As Integer
         Private miDecimalsColumn As Integer
         Private moLanguage As XmlDocument
-        ''' <summary>Widest text written in each column of each sheet, for the column widths.</summary>
+        ''' <summary>Widest text written below the header block in each column of each sheet, for the column widths.</summary>
         Private moWidths As New Dictionary(Of IWorksheet, Dictionary(Of Integer, Integer))
 
 #End Region
@@ -216,6 +216,8 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Calculates
         ''' <summary>Writes a value into a cell given 1-based, as the sheet's addresses count.</summary>
         Private Sub Put(ByVal sheet As IWorksheet, ByVal row As Integer, ByVal column As Integer, ByVal value As Object)
             sheet.Cells(row - 1, column - 1).Value = value
+            ' The header block (rows 1 to 5) may run over the columns beside it.
+            If row <= 5 Then Return
             If Not moWidths.ContainsKey(sheet) Then moWidths.Add(sheet, New Dictionary(Of Integer, Integer))
             Dim iLength As Integer = If(value Is Nothing, 0, Convert.ToString(value, CultureInfo.CurrentCulture).Length)
             Dim iWidest As Integer = 0
@@ -295,7 +297,6 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Calculates
             End If
             If moWidths.ContainsKey(sheet) Then
                 For Each oWidth As KeyValuePair(Of Integer, Integer) In moWidths(sheet)
-                    ' Column A holds the long header texts; the title may run over.
                     sheet.Cells(0, oWidth.Key - 1).ColumnWidth = Math.Min(50, Math.Max(8, oWidth.Value + 2))
                 Next
             End If

@@ -14,12 +14,13 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.DataViewPage
     ''' at once, the others by GenerateAllPages or in the background); filters and sort work on
     ''' all of them in memory once every page is read.
     ''' </summary>
-    Public Class DIDataView
+    Partial Public Class DIDataView
 
 #Region " Variables "
 
         Private Const DATA_TABLE As String = "Data"
         Private Const FOOTNOTE As String = "FootNote"
+        Private Const NOTES As String = "Notes"
         Private Const DEFAULT_SORT As String = "Indicator_Name ASC,Unit_Name ASC,Subgroup_Val ASC,Area_ID ASC,TimePeriod ASC,IC_Name ASC"
         ''' <summary>A data value is a number when it reads as one in this culture (the database keeps "12.5").</summary>
         Private Shared ReadOnly NumberCulture As CultureInfo = CultureInfo.InvariantCulture
@@ -69,6 +70,8 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.DataViewPage
             BuildSelectionFilter()
             miSelectionCount = CInt(moConnection.ExecuteDataTable("SELECT COUNT(*) AS RecordCount" & FromClause() & msWhere).Rows(0)(0))
             LoadSubgroupInfo()
+            LoadClassifications()
+            LoadMetadata()
             moData = CreateDataTable()
 
             ' The database orders the pages only by the columns it has; filters need every row.
@@ -251,17 +254,50 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.DataViewPage
 
         ''' <summary>
         ''' The rows not deleted, for the presentations: every column of the data view (the
-        ''' footnote text too), in sort order.
+        ''' footnote text too) and Notes, the approved comments of each value joined by "; ",
+        ''' in sort order.
         ''' </summary>
         Public Function GetPresentationData() As DataView
             Dim dtData As DataTable
+            Dim oNotes As Dictionary(Of Integer, String) = GetApprovedNotes()
             SyncLock moLock
                 dtData = moData.Clone()
+                If Not dtData.Columns.Contains(NOTES) Then
+                    Dim sCaption As String = DILanguage.GetLanguageString("COMMENTS")
+                    dtData.Columns.Add(NOTES, GetType(String)).Caption = If(String.IsNullOrEmpty(sCaption), "Comments", sCaption)
+                End If
+                dtData.BeginLoadData()
                 For Each oRow As DataRow In GetPresentationRows()
                     dtData.ImportRow(oRow)
+                    Dim oNew As DataRow = dtData.Rows(dtData.Rows.Count - 1)
+                    Dim sNote As String = Nothing
+                    If Not IsDBNull(oRow("Data_NId")) AndAlso oNotes.TryGetValue(CInt(oRow("Data_NId")), sNote) Then oNew(NOTES) = sNote
                 Next
+                dtData.EndLoadData()
+                dtData.AcceptChanges()
             End SyncLock
             Return dtData.DefaultView
+        End Function
+
+        ''' <summary>Per Data_NId, its approved comments (oldest first) joined by "; ".</summary>
+        Private Function GetApprovedNotes() As Dictionary(Of Integer, String)
+            Dim oNotes As New Dictionary(Of Integer, String)
+            Dim dtNotes As DataTable
+            Try
+                dtNotes = moConnection.ExecuteDataTable("SELECT ND.Data_NId, N.Notes FROM " & moQueries.TableName("Notes_Data") & " ND" _
+                    & " INNER JOIN " & moQueries.LanguageTableName("Notes") & " N ON N.Notes_NId = ND.Notes_NId" _
+                    & " WHERE N.Notes_Approved = " & SqlText.Value(True) & " ORDER BY ND.Data_NId, N.Notes_DateTime, N.Notes_NId")
+            Catch ex As Exception
+                ' A database without the comment tables has no comments.
+                Return oNotes
+            End Try
+            For Each oRow As DataRow In dtNotes.Rows
+                If IsDBNull(oRow("Data_NId")) OrElse IsDBNull(oRow("Notes")) Then Continue For
+                Dim iDataNId As Integer = CInt(oRow("Data_NId"))
+                Dim sNote As String = CStr(oRow("Notes"))
+                If oNotes.ContainsKey(iDataNId) Then oNotes(iDataNId) &= "; " & sNote Else oNotes.Add(iDataNId, sNote)
+            Next
+            Return oNotes
         End Function
 
         ''' <summary>Data_NId of every row of the selection.</summary>
@@ -411,21 +447,24 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.DataViewPage
             End Get
         End Property
 
+        ''' <summary>Indicator_NId and the indicator metadata (MD_IND_) columns, per indicator of the data view.</summary>
         Public ReadOnly Property MetadataIndicator() As DataTable
             Get
-                Throw New NotImplementedException()
+                Return MetadataTable("IND")
             End Get
         End Property
 
+        ''' <summary>Area_NId and the area metadata (MD_AREA_) columns, per area of the data view.</summary>
         Public ReadOnly Property MetadataArea() As DataTable
             Get
-                Throw New NotImplementedException()
+                Return MetadataTable("AREA")
             End Get
         End Property
 
+        ''' <summary>IC_NId and the source metadata (MD_SRC_) columns, per source of the data view.</summary>
         Public ReadOnly Property MetadataSource() As DataTable
             Get
-                Throw New NotImplementedException()
+                Return MetadataTable("SRC")
             End Get
         End Property
 
@@ -476,19 +515,46 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.DataViewPage
             {"Area_Global", GetType(Boolean), "A.Area_Global"}, {"Area_Level", GetType(Integer), "A.Area_Level"}, _
             {"IC_NId", GetType(Integer), "D.Source_NId"}, {"IC_Name", GetType(String), "C.IC_Name"}, {"IC_Global", GetType(Boolean), "C.IC_Global"}}
 
-        ''' <summary>Data_Value read as a number (the rule DataType and NumericData follow).</summary>
-        Private Const SQL_IS_NUMBER As String = "(D.Data_Value GLOB '*[0-9]*' AND NOT D.Data_Value GLOB '*[^0-9.eE+-]*')"
+        ''' <summary>True for the file database (SQLite); a server connection is PostgreSQL.</summary>
+        Private Function IsFileDatabase() As Boolean
+            Return moConnection.ConnectionStringParameters Is Nothing OrElse moConnection.ConnectionStringParameters.ServerType = DIServerType.MSAccess
+        End Function
 
-        ''' <summary>The columns the database can order the pages by.</summary>
-        Private Shared ReadOnly SortSql As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase) From { _
-            {"TimePeriod", "T.TimePeriod COLLATE NOCASE"}, {"TimePeriodStartDate", "T.StartDate"}, {"TimePeriodEndDate", "T.EndDate"}, _
-            {"Area_ID", "A.Area_ID COLLATE NOCASE"}, {"Area_Name", "A.Area_Name COLLATE NOCASE"}, {"Area_Level", "A.Area_Level"}, _
-            {"Indicator_Name", "I.Indicator_Name COLLATE NOCASE"}, {"Unit_Name", "U.Unit_Name COLLATE NOCASE"}, _
-            {"Subgroup_Val", "S.Subgroup_Val COLLATE NOCASE"}, {"IC_Name", "C.IC_Name COLLATE NOCASE"}, {"IC_IUS_Order", "CI.IC_IUS_Order"}, _
-            {"Data_Value", "D.Data_Value COLLATE NOCASE"}, {"Data_NId", "D.Data_NId"}, _
-            {"DataType", "(CASE WHEN " & SQL_IS_NUMBER & " THEN 0 ELSE 1 END)"}, _
-            {"NumericData", "(CASE WHEN " & SQL_IS_NUMBER & " THEN CAST(D.Data_Value AS REAL) END)"}, _
-            {"TextualData", "(CASE WHEN " & SQL_IS_NUMBER & " THEN NULL ELSE D.Data_Value END) COLLATE NOCASE"}}
+        ''' <summary>Data_Value read as a number (the rule DataType and NumericData follow).</summary>
+        Private Function SqlIsNumber() As String
+            If IsFileDatabase() Then Return "(D.Data_Value GLOB '*[0-9]*' AND NOT D.Data_Value GLOB '*[^0-9.eE+-]*')"
+            Return "(TRIM(D.Data_Value) ~ '^[-+]?[0-9]*\.?[0-9]+([eE][-+]?[0-9]+)?$')"
+        End Function
+
+        ''' <summary>A text expression ordered without regard to case.</summary>
+        Private Function SqlCaseBlind(ByVal expression As String) As String
+            If IsFileDatabase() Then Return expression & " COLLATE NOCASE"
+            Return "LOWER(" & expression & ")"
+        End Function
+
+        ''' <summary>The expression the database orders a data view column by; Nothing when the column is not in the database.</summary>
+        Private Function SortSql(ByVal column As String) As String
+            Select Case column.ToLowerInvariant()
+                Case "timeperiod" : Return SqlCaseBlind("T.TimePeriod")
+                Case "timeperiodstartdate" : Return "T.StartDate"
+                Case "timeperiodenddate" : Return "T.EndDate"
+                Case "area_id" : Return SqlCaseBlind("A.Area_ID")
+                Case "area_name" : Return SqlCaseBlind("A.Area_Name")
+                Case "area_level" : Return "A.Area_Level"
+                Case "indicator_name" : Return SqlCaseBlind("I.Indicator_Name")
+                Case "unit_name" : Return SqlCaseBlind("U.Unit_Name")
+                Case "subgroup_val" : Return SqlCaseBlind("S.Subgroup_Val")
+                Case "ic_name" : Return SqlCaseBlind("C.IC_Name")
+                Case "ic_ius_order" : Return "CI.IC_IUS_Order"
+                Case "data_value" : Return SqlCaseBlind("D.Data_Value")
+                Case "data_nid" : Return "D.Data_NId"
+                Case "datatype" : Return "(CASE WHEN " & SqlIsNumber() & " THEN 1 ELSE 0 END)"
+                Case "numericdata"
+                    Return "(CASE WHEN " & SqlIsNumber() & " THEN CAST(D.Data_Value AS " & If(IsFileDatabase(), "REAL", "DOUBLE PRECISION") & ") END)"
+                Case "textualdata" : Return SqlCaseBlind("(CASE WHEN " & SqlIsNumber() & " THEN NULL ELSE D.Data_Value END)")
+            End Select
+            Return Nothing
+        End Function
 
         Private Function FromClause() As String
             Return " FROM ((((((" & moQueries.DataIUSFrom().Substring(" FROM ".Length) & ")" _
@@ -546,8 +612,9 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.DataViewPage
             Dim sParts As New List(Of String)
             For Each sField As String In GetSortFields()
                 Dim sWords() As String = sField.Split(" "c)
-                If SortSql.ContainsKey(sWords(0)) Then
-                    sParts.Add(SortSql(sWords(0)) & If(sWords(sWords.Length - 1).ToUpperInvariant() = "DESC", " DESC", " ASC"))
+                Dim sExpression As String = SortSql(sWords(0))
+                If sExpression IsNot Nothing Then
+                    sParts.Add(sExpression & If(sWords(sWords.Length - 1).ToUpperInvariant() = "DESC", " DESC", " ASC"))
                 Else
                     sortable = False
                 End If
@@ -575,6 +642,7 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.DataViewPage
                 dtData.Columns.Add(CStr(oInfo("GId")), GetType(String))
                 dtData.Columns.Add(CStr(oInfo("Global")), GetType(Boolean))
             Next
+            AddExtraColumns(dtData)
             SetCaptions(dtData)
             Return dtData
         End Function
@@ -649,10 +717,10 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.DataViewPage
             Dim sValue As String = If(IsDBNull(row("Data_Value")), String.Empty, CStr(row("Data_Value")))
             row("Selected") = True
             If Double.TryParse(sValue.Trim(), NumberStyles.Float, NumberCulture, dValue) Then
-                row("DataType") = 0
+                row("DataType") = 1
                 row("NumericData") = dValue
             Else
-                row("DataType") = 1
+                row("DataType") = 0
                 row("TextualData") = sValue
             End If
             row("IUSNId_IC_NId") = row("IUSNId").ToString() & "_" & row("IC_NId").ToString()
@@ -667,6 +735,7 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.DataViewPage
                     row(CStr(oInfo("Global"))) = ColumnValue(oDimension("Subgroup_Global"), GetType(Boolean))
                 Next
             Next
+            FillExtraColumns(row)
         End Sub
 
         ''' <summary>The number of pages the selection is read in.</summary>
@@ -878,7 +947,7 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.DataViewPage
                     "Indicator_NId", "Indicator_Name", "Indicator_Global", "Subgroup_Val_NId", "Subgroup_Val", "Subgroup_Val_Global", "Indicator_NId_Subgroup_Val_NId")
                 moLookups("SubgroupVals") = DistinctRows("SubgroupVals", "Subgroup_Val", "Subgroup_Val_NId", If(.ShowSubgroupByIndicator, String.Empty, .DeletedSubgroupNIds), "Subgroup_Val_NId", "Subgroup_Val", "Subgroup_Val_Global", "Subgroup_Val_GId")
             End With
-            moLookups("IUSICNIdInfo") = moData.DefaultView.ToTable("IUSICNIdInfo", True, "IUSNId")
+            moLookups("IUSICNIdInfo") = BuildIUSICNIdInfo()
         End Sub
 
         ''' <summary>

@@ -46,8 +46,8 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations
 
         ''' <summary>
         ''' How a wizard was opened. Callers spell one mode several ways; those names share a value:
-        ''' 0 = a new presentation built from the data view (the default),
-        ''' 1 = an existing presentation edited and written back (gallery edit, sidebar),
+        ''' 0 = a new presentation built from the data view (the default), saved as a new file (SaveAs),
+        ''' 1 = an existing presentation edited (gallery edit, sidebar), saved again (Save),
         ''' 2 = an existing presentation or report opened.
         ''' The other modes are used by one form each.
         ''' </summary>
@@ -66,7 +66,6 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations
             NewMap = 0
             NewPresentation = 0
             Visualization = 0
-            Save = 0
             SaveAs = 0
             Temporary = 0
             Edit = 1
@@ -75,6 +74,7 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations
             EditMap = 1
             GalleryMode = 1
             SidebarMode = 1
+            Save = 1
             Open = 2
             OpenMode = 2
             OpenPresentation = 2

@@ -141,7 +141,10 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Graph
             EditChart(workbookFileNameWPath, AddressOf FormatChart)
         End Sub
 
-        ''' <summary>Puts a new chart of SpreadsheetGearChartType, Width by Height, over the table of a saved workbook.</summary>
+        ''' <summary>
+        ''' Puts a new chart of SpreadsheetGearChartType, Width by Height (600 by 400 at least, so
+        ''' that smaller pictures are the chart shrunk), over the table of a saved workbook.
+        ''' </summary>
         Public Sub CreateChartAndSetDataRange(ByVal workbookFileNameWPath As String)
             Dim oWorkbook As IWorkbook = Factory.GetWorkbook(workbookFileNameWPath)
             Try
@@ -149,7 +152,7 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Graph
                 For Each oShape As IShape In oSheet.Shapes
                     oShape.Delete()
                 Next
-                Dim oChart As IChart = oSheet.Shapes.AddChart(10, 10, Width * 0.75, Height * 0.75).Chart
+                Dim oChart As IChart = oSheet.Shapes.AddChart(10, 10, Math.Max(Width, 600) * 0.75, Math.Max(Height, 400) * 0.75).Chart
                 oChart.SetSourceData(oWorkbook.Worksheets(TablePresentation.XLSSheetIndex).UsedRange, RowCol.Columns)
                 oChart.ChartType = SpreadsheetGearChartType
                 oSheet.Select()

@@ -31,7 +31,7 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map
             Dim oContext As New DrawContext
             oContext.Matrix = GetMatrix()
             oContext.ActiveTheme = moThemes.GetActiveTheme()
-            oContext.FillTheme = moThemes.Find(Function(oTheme) oTheme.Visible AndAlso (oTheme.Type = ThemeType.Color OrElse oTheme.Type = ThemeType.Hatch))
+            oContext.FillTheme = moThemes.Find(Function(oTheme) oTheme.Visible AndAlso oTheme.Type = ThemeType.Color)
             For iLayer As Integer = 0 To moLayers.Count - 1
                 If IsLayerShown(moLayers(iLayer)) Then DrawLayer(g, oContext, iLayer)
             Next
@@ -39,6 +39,7 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map
             For Each oTheme As Theme In moThemes
                 If Not oTheme.Visible Then Continue For
                 Select Case oTheme.Type
+                    Case ThemeType.Hatch : DrawHatches(g, oContext, oTheme)
                     Case ThemeType.DotDensity : DrawDots(g, oContext, oTheme)
                     Case ThemeType.Symbol, ThemeType.Label : DrawThemeMarks(g, oContext, oTheme)
                     Case ThemeType.Chart : DrawCharts(g, oContext, oTheme)
@@ -67,7 +68,8 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map
 
         Private Sub DrawLayer(ByVal g As Graphics, ByVal context As DrawContext, ByVal layerIndex As Integer)
             Dim oLayer As Layer = moLayers(layerIndex)
-            Dim oTheme As Theme = If(context.FillTheme IsNot Nothing AndAlso context.FillTheme.LayerVisibility(oLayer.ID), context.FillTheme, Nothing)
+            ' A buffer layer keeps its own fill and border: no theme colours it.
+            Dim oTheme As Theme = If(oLayer.LayerType <> ShapeType.PolygonBuffer AndAlso context.FillTheme IsNot Nothing AndAlso context.FillTheme.LayerVisibility(oLayer.ID), context.FillTheme, Nothing)
             Dim iKind As Integer = GetGeometryKind(oLayer.LayerType)
             Using oPen As New Pen(If(oTheme Is Nothing, oLayer.BorderColor, oTheme.BorderColor), If(oTheme Is Nothing, oLayer.BorderSize, oTheme.BorderWidth))
                 oPen.DashStyle = If(oTheme Is Nothing, oLayer.BorderStyle, CType(oTheme.BorderStyle, DashStyle))
@@ -125,7 +127,6 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map
             Else
                 Return Nothing
             End If
-            If theme.Type = ThemeType.Hatch Then Return New HatchBrush(CType(oLegend.FillStyle, HatchStyle), oLegend.Color, Color.White)
             Return New SolidBrush(oLegend.Color)
         End Function
 
@@ -149,7 +150,7 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map
             Return False
         End Function
 
-        ''' <summary>A point marker: circle, square, triangle, cross, or a character of the font.</summary>
+        ''' <summary>A point marker: circle, square, triangle, cross, or a character of the font (size: pixels).</summary>
         Private Shared Sub DrawMarker(ByVal g As Graphics, ByVal point As PointF, ByVal style As MarkerStyle, ByVal size As Single, ByVal color As Color, ByVal font As Font, ByVal character As Char)
             Dim oBox As New RectangleF(point.X - size / 2, point.Y - size / 2, size, size)
             Using oBrush As New SolidBrush(color), oPen As New Pen(color, Math.Max(1, size / 5))
@@ -161,7 +162,13 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map
                         g.DrawLine(oPen, oBox.Left, point.Y, oBox.Right, point.Y)
                         g.DrawLine(oPen, point.X, oBox.Top, point.X, oBox.Bottom)
                     Case Else
-                        DrawCentredText(g, character.ToString(), font, oBrush, point)
+                        If font.OriginalFontName IsNot Nothing AndAlso String.Compare(font.Name, font.OriginalFontName, True) <> 0 Then
+                            ' The symbol font is not installed: its character is drawn as a ringed disc.
+                            g.FillEllipse(oBrush, oBox)
+                            g.DrawEllipse(Pens.DimGray, oBox)
+                        Else
+                            DrawCentredText(g, character.ToString(), font, oBrush, point)
+                        End If
                 End Select
             End Using
         End Sub
@@ -174,6 +181,22 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map
 #End Region
 
 #Region " Themes "
+
+        ''' <summary>Hatch themes: the class hatch (style and colour) over each area seen, on top of its fill.</summary>
+        Private Sub DrawHatches(ByVal g As Graphics, ByVal context As DrawContext, ByVal theme As Theme)
+            For Each oShown As KeyValuePair(Of Layer, Shape) In context.Shown.Values
+                Dim oShape As Shape = oShown.Value
+                Dim oInfo As AreaInfo = Nothing
+                If Not theme.LayerVisibility(oShown.Key.ID) OrElse GetGeometryKind(oShown.Key.LayerType) <> 5 OrElse Not theme.AreaIndexes.TryGetValue(oShape.AreaId, oInfo) Then Continue For
+                Dim oLegend As Legend = theme.GetLegend(oInfo.DataValue)
+                Using oPath As New GraphicsPath(FillMode.Alternate), oBrush As New HatchBrush(CType(oLegend.FillStyle, HatchStyle), oLegend.Color, Color.Transparent)
+                    For Each oRing As PointF() In oShape.Parts
+                        If oRing.Length > 2 Then oPath.AddPolygon(ToPixels(oRing, context.Matrix))
+                    Next
+                    g.FillPath(oBrush, oPath)
+                End Using
+            Next
+        End Sub
 
         ''' <summary>Value / DotValue dots, placed at random (the same for an area each time) inside each area.</summary>
         Private Sub DrawDots(ByVal g As Graphics, ByVal context As DrawContext, ByVal theme As Theme)
@@ -215,7 +238,7 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map
                 oPoint = New PointF(oPoint.X + theme.X_Offset, oPoint.Y - theme.Y_Offset)
                 If theme.Type = ThemeType.Symbol Then
                     If oLegend.SymbolImage <> "" AndAlso IO.File.Exists(oLegend.SymbolImage) Then
-                        Using oImage As Image = Image.FromFile(oLegend.SymbolImage)
+                        Using oStream As IO.FileStream = IO.File.OpenRead(oLegend.SymbolImage), oImage As Image = Image.FromStream(oStream)
                             g.DrawImage(oImage, oPoint.X - oLegend.MarkerSize / 2.0F, oPoint.Y - oLegend.MarkerSize / 2.0F, oLegend.MarkerSize, oLegend.MarkerSize)
                         End Using
                     Else
@@ -264,15 +287,20 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map
                         End Using
                     End If
                 End If
-                Dim oBars As New List(Of KeyValuePair(Of Color, Decimal()))
+                Dim oBars As New List(Of KeyValuePair(Of Color, Decimal?()))
                 For i As Integer = 0 To Math.Min(sSeries.Length, theme.SubgroupFillStyle.Length) - 1
                     If i < sVisible.Length AndAlso sVisible(i) <> "1" Then Continue For
-                    Dim dSeries(oPeriods.Count - 1) As Decimal
+                    ' A period without a value stays Nothing: no bar, point or label is drawn for it.
+                    Dim dSeries(oPeriods.Count - 1) As Decimal?
                     Dim bAny As Boolean = False
                     For j As Integer = 0 To oPeriods.Count - 1
-                        bAny = oValues.TryGetValue(oShape.AreaId & "|" & sSeries(i) & "|" & oPeriods(j), dSeries(j)) OrElse bAny
+                        Dim dValue As Decimal
+                        If oValues.TryGetValue(oShape.AreaId & "|" & sSeries(i) & "|" & oPeriods(j), dValue) Then
+                            dSeries(j) = dValue
+                            bAny = True
+                        End If
                     Next
-                    If bAny Then oBars.Add(New KeyValuePair(Of Color, Decimal())(Color.FromArgb(CInt(theme.SubgroupFillStyle(i))), dSeries))
+                    If bAny Then oBars.Add(New KeyValuePair(Of Color, Decimal?())(Color.FromArgb(CInt(theme.SubgroupFillStyle(i))), dSeries))
                 Next
                 If oBars.Count = 0 Then Continue For
                 Select Case theme.ChartType
@@ -303,18 +331,20 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map
             Return oValues
         End Function
 
-        Private Shared Sub DrawColumns(ByVal g As Graphics, ByVal theme As Theme, ByVal bars As List(Of KeyValuePair(Of Color, Decimal())), ByVal point As PointF, ByVal max As Decimal, ByVal height As Single)
+        Private Shared Sub DrawColumns(ByVal g As Graphics, ByVal theme As Theme, ByVal bars As List(Of KeyValuePair(Of Color, Decimal?())), ByVal point As PointF, ByVal max As Decimal, ByVal height As Single)
             Dim iPeriods As Integer = bars(0).Value.Length
             Dim fWidth As Single = Math.Max(2, theme.ChartWidth)
             Dim fTotal As Single = iPeriods * bars.Count * fWidth + (iPeriods - 1) * theme.ColumnsGap
             Dim fX As Single = point.X - fTotal / 2
             For j As Integer = 0 To iPeriods - 1
-                For Each oBar As KeyValuePair(Of Color, Decimal()) In bars
-                    Dim fBar As Single = CSng(oBar.Value(j) / max) * height
-                    Using oBrush As New SolidBrush(oBar.Key)
-                        g.FillRectangle(oBrush, fX, point.Y - Math.Max(0, fBar), fWidth, Math.Abs(fBar))
-                    End Using
-                    If theme.DisplayChartData Then DrawChartLabel(g, theme.ChartDataLabelSettings, Math.Round(oBar.Value(j), theme.RoundDecimals).ToString(), New PointF(fX + fWidth / 2, point.Y - Math.Max(0, fBar)))
+                For Each oBar As KeyValuePair(Of Color, Decimal?()) In bars
+                    If oBar.Value(j).HasValue Then
+                        Dim fBar As Single = CSng(oBar.Value(j).Value / max) * height
+                        Using oBrush As New SolidBrush(oBar.Key)
+                            g.FillRectangle(oBrush, fX, point.Y - Math.Max(0, fBar), fWidth, Math.Abs(fBar))
+                        End Using
+                        If theme.DisplayChartData Then DrawChartLabel(g, theme.ChartDataLabelSettings, Math.Round(oBar.Value(j).Value, theme.RoundDecimals).ToString(), New PointF(fX + fWidth / 2, point.Y - Math.Max(0, fBar)))
+                    End If
                     fX += fWidth
                 Next
                 fX += theme.ColumnsGap
@@ -326,18 +356,28 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map
             End If
         End Sub
 
-        Private Shared Sub DrawLineChart(ByVal g As Graphics, ByVal theme As Theme, ByVal bars As List(Of KeyValuePair(Of Color, Decimal())), ByVal point As PointF, ByVal max As Decimal, ByVal height As Single)
+        Private Shared Sub DrawLineChart(ByVal g As Graphics, ByVal theme As Theme, ByVal bars As List(Of KeyValuePair(Of Color, Decimal?())), ByVal point As PointF, ByVal max As Decimal, ByVal height As Single)
             Dim iPeriods As Integer = bars(0).Value.Length
             Dim fStep As Single = Math.Max(2, theme.ChartWidth)
             Dim fLeft As Single = point.X - fStep * (iPeriods - 1) / 2
-            For Each oBar As KeyValuePair(Of Color, Decimal()) In bars
-                Dim oPoints(iPeriods - 1) As PointF
-                For j As Integer = 0 To iPeriods - 1
-                    oPoints(j) = New PointF(fLeft + j * fStep, point.Y - CSng(oBar.Value(j) / max) * height)
-                    If theme.DisplayChartData Then DrawChartLabel(g, theme.ChartDataLabelSettings, Math.Round(oBar.Value(j), theme.RoundDecimals).ToString(), oPoints(j))
-                Next
+            For Each oBar As KeyValuePair(Of Color, Decimal?()) In bars
+                ' Periods without a value break the line; a value standing alone is a small ring.
+                Dim oPoints As New List(Of PointF)
                 Using oPen As New Pen(oBar.Key, Math.Max(1, theme.ChartLineThickness))
-                    If iPeriods > 1 Then g.DrawLines(oPen, oPoints) Else g.DrawEllipse(oPen, oPoints(0).X - 2, oPoints(0).Y - 2, 4, 4)
+                    For j As Integer = 0 To iPeriods
+                        If j < iPeriods AndAlso oBar.Value(j).HasValue Then
+                            Dim oPoint As New PointF(fLeft + j * fStep, point.Y - CSng(oBar.Value(j).Value / max) * height)
+                            oPoints.Add(oPoint)
+                            If theme.DisplayChartData Then DrawChartLabel(g, theme.ChartDataLabelSettings, Math.Round(oBar.Value(j).Value, theme.RoundDecimals).ToString(), oPoint)
+                        Else
+                            If oPoints.Count > 1 Then
+                                g.DrawLines(oPen, oPoints.ToArray())
+                            ElseIf oPoints.Count = 1 Then
+                                g.DrawEllipse(oPen, oPoints(0).X - 2, oPoints(0).Y - 2, 4, 4)
+                            End If
+                            oPoints.Clear()
+                        End If
+                    Next
                 End Using
             Next
             If theme.ShowChartAxis Then
@@ -350,20 +390,21 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map
 
         ''' <summary>A pie of the series' most recent values; its size grows with the area's total when
         ''' auto-sized, else PieSize pixels.</summary>
-        Private Shared Sub DrawPie(ByVal g As Graphics, ByVal theme As Theme, ByVal bars As List(Of KeyValuePair(Of Color, Decimal())), ByVal point As PointF, ByVal maxSum As Decimal)
-            Dim dSum As Decimal = bars.Sum(Function(oBar) Math.Abs(oBar.Value(0)))
+        Private Shared Sub DrawPie(ByVal g As Graphics, ByVal theme As Theme, ByVal bars As List(Of KeyValuePair(Of Color, Decimal?())), ByVal point As PointF, ByVal maxSum As Decimal)
+            Dim dSum As Decimal = bars.Sum(Function(oBar) Math.Abs(oBar.Value(0).GetValueOrDefault()))
             If dSum = 0 Then Exit Sub
             Dim fSize As Single = If(theme.PieAutoSize, CSng(Math.Sqrt(dSum / maxSum)) * theme.ChartSize * 3 * theme.PieAutoSizeFactor, theme.PieSize)
             fSize = Math.Max(4, fSize)
             Dim fAngle As Single = -90
-            For Each oBar As KeyValuePair(Of Color, Decimal()) In bars
-                Dim fSweep As Single = CSng(Math.Abs(oBar.Value(0)) / dSum) * 360
+            For Each oBar As KeyValuePair(Of Color, Decimal?()) In bars
+                If Not oBar.Value(0).HasValue Then Continue For
+                Dim fSweep As Single = CSng(Math.Abs(oBar.Value(0).Value) / dSum) * 360
                 Using oBrush As New SolidBrush(oBar.Key)
                     g.FillPie(oBrush, point.X - fSize / 2, point.Y - fSize / 2, fSize, fSize, fAngle, fSweep)
                 End Using
                 If theme.DisplayChartData Then
                     Dim dRadians As Double = (fAngle + fSweep / 2) * Math.PI / 180
-                    DrawChartLabel(g, theme.ChartDataLabelSettings, Math.Round(oBar.Value(0), theme.RoundDecimals).ToString(), New PointF(point.X + CSng(Math.Cos(dRadians)) * fSize * 0.7F, point.Y + CSng(Math.Sin(dRadians)) * fSize * 0.7F))
+                    DrawChartLabel(g, theme.ChartDataLabelSettings, Math.Round(oBar.Value(0).Value, theme.RoundDecimals).ToString(), New PointF(point.X + CSng(Math.Cos(dRadians)) * fSize * 0.7F, point.Y + CSng(Math.Sin(dRadians)) * fSize * 0.7F))
                 End If
                 fAngle += fSweep
             Next

@@ -60,7 +60,7 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map
             End If
             Try
                 Using oImage As Bitmap = DrawImage(miWidth, miHeight, moCurrentExtent)
-                    oImage.Save(Path.Combine(folder, name & "." & extension), GetImageFormat(extension))
+                    SaveImage(oImage, Path.Combine(folder, name & "." & extension))
                 End Using
             Finally
                 mbNorthSymbol = bNorth : mbScale = bScale : mbDisplayMapTitle = bTitle
@@ -77,7 +77,7 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map
         ''' no metafiles, and Image.FromFile reads either.</summary>
         Public Sub GetInsetImage(ByVal folder As String, ByVal extension As String, ByVal width As Integer, ByVal height As Integer, ByVal insetIndex As Integer, ByVal name As String)
             Dim oImage As Bitmap = DrawImage(width, height, moInsets(insetIndex).Extent)
-            oImage.Save(Path.Combine(folder, name & insetIndex & "." & extension), GetImageFormat(extension))
+            SaveImage(oImage, Path.Combine(folder, name & insetIndex & "." & extension))
             moInsets(insetIndex).InsetImage = oImage
         End Sub
 
@@ -102,6 +102,14 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map
             Return oImage
         End Function
 
+        ''' <summary>Writes an image in the format of the file's extension, through a file stream (the
+        ''' native image writer takes no backslash paths).</summary>
+        Private Shared Sub SaveImage(ByVal image As Image, ByVal fileName As String)
+            Using oStream As FileStream = File.Create(fileName)
+                image.Save(oStream, GetImageFormat(Path.GetExtension(fileName)))
+            End Using
+        End Sub
+
         Private Shared Function GetImageFormat(ByVal extension As String) As ImageFormat
             Select Case extension.TrimStart("."c).ToLowerInvariant()
                 Case "jpg", "jpeg" : Return ImageFormat.Jpeg
@@ -117,7 +125,7 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map
         Public Sub GetCompositeMapImage(ByVal folder As String, ByVal name As String, ByVal extension As String, ByVal tempFolder As String, ByVal withDecorations As Boolean, ByVal caption As String, ByVal includeLegends As Boolean, ByVal includeTitle As Boolean)
             If Not Directory.Exists(folder) Then Directory.CreateDirectory(folder)
             Using oImage As Bitmap = GetCompositeImage(withDecorations, caption, includeLegends, includeTitle)
-                oImage.Save(Path.Combine(folder, name & "." & extension), GetImageFormat(extension))
+                SaveImage(oImage, Path.Combine(folder, name & "." & extension))
             End Using
         End Sub
 
@@ -144,7 +152,7 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map
                 Dim sImage As String = Path.Combine(folder, "MapPresentation.png")
                 Dim iWidth As Integer, iHeight As Integer
                 Using oImage As Bitmap = GetCompositeImage(True, String.Empty, True, False)
-                    oImage.Save(sImage, ImageFormat.Png)
+                    SaveImage(oImage, sImage)
                     iWidth = oImage.Width : iHeight = oImage.Height
                 End Using
                 Dim oBook As IWorkbook = Factory.GetWorkbook()
@@ -167,7 +175,35 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map
 
         ''' <summary>Saves a copy of a map presentation workbook whose map picture is a bitmap of the given format.</summary>
         Public Shared Function ReplaceVectorMapImageWithBitmap(ByVal presentationFile As String, ByVal format As ImageFormat, ByVal newPresentationFile As String) As Boolean
-            Throw New NotImplementedException()
+            If Not File.Exists(presentationFile) Then Return False
+            Dim sImage As String = Path.Combine(Path.GetDirectoryName(Path.GetFullPath(newPresentationFile)), Path.GetFileNameWithoutExtension(newPresentationFile) & "_Map.img")
+            Try
+                Dim oBook As IWorkbook = Factory.GetWorkbook(presentationFile)
+                Dim oSheet As IWorksheet = oBook.Worksheets("Map")
+                Dim bReplaced As Boolean = False
+                If oSheet IsNot Nothing Then
+                    For i As Integer = oSheet.Shapes.Count - 1 To 0 Step -1
+                        Dim oShape As SpreadsheetGear.Shapes.IShape = oSheet.Shapes(i)
+                        If oShape.Chart IsNot Nothing Then Continue For
+                        ' The picture drawn at its own size (points to pixels) and written in the format asked.
+                        Using oImage As Image = oShape.GetImage(CInt(oShape.Width / 0.75), CInt(oShape.Height / 0.75)), oStream As FileStream = File.Create(sImage)
+                            oImage.Save(oStream, format)
+                        End Using
+                        Dim dLeft As Double = oShape.Left, dTop As Double = oShape.Top, dWidth As Double = oShape.Width, dHeight As Double = oShape.Height
+                        oShape.Delete()
+                        oSheet.Shapes.AddPicture(sImage, dLeft, dTop, dWidth, dHeight)
+                        bReplaced = True
+                    Next
+                End If
+                If bReplaced Then oBook.SaveAs(newPresentationFile, FileFormat.Excel8)
+                oBook.Close()
+                Return bReplaced
+            Catch ex As Exception
+                Trace.WriteLine("Map pictures not replaced: " & ex.Message)
+                Return False
+            Finally
+                If File.Exists(sImage) Then File.Delete(sImage)
+            End Try
         End Function
 
         ''' <summary>Writes the map as a Google Earth file: a KML ground overlay of the map image (written

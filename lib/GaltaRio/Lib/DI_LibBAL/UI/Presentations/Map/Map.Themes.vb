@@ -205,7 +205,7 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map
         End Sub
 
         ''' <summary>How the classes of a new symbol, hatch or label theme are drawn: growing symbols, a
-        ''' hatch pattern each, the data value as label.</summary>
+        ''' black hatch pattern each, the data value as black label.</summary>
         Private Shared Sub SetLegendMarks(ByVal theme As Theme)
             Dim iHatches() As Integer = {3, 2, 5, 4, 0, 1, 21, 26, 32, 36}
             For i As Integer = 0 To theme.Legends.Count - 1
@@ -218,8 +218,12 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map
                         oLegend.MarkerSize = iSize
                         oLegend.MarkerChar = "n"c
                     Case ThemeType.Hatch
+                        ' Black lines (and black label text below): both are drawn over the colour fill,
+                        ' whose class colours they would repeat.
                         oLegend.FillStyle = iHatches(i Mod iHatches.Length)
+                        oLegend.Color = Color.Black
                     Case ThemeType.Label
+                        oLegend.Color = Color.Black
                         oLegend.MarkerFont = New Font("Arial", 8)
                         oLegend.LabelVisible = True
                         oLegend.LabelField = "2"
@@ -291,6 +295,10 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map
         Private Shared Sub SetThemeNames(ByVal theme As Theme, ByVal rows As List(Of DataRow))
             theme.IndicatorName = New String() {rows(0)("Indicator_Name").ToString()}
             theme.UnitName = rows(0)("Unit_Name").ToString()
+            If rows(0).Table.Columns.Contains("IUSNId") AndAlso Not IsDBNull(rows(0)("IUSNId")) Then
+                ' One indicator, unit and subgroup: the id of that combination (the change-indicator list keys on it).
+                theme.IUSNid = If(GetDistinct(rows, "IUSNId").Count = 1, CInt(rows(0)("IUSNId")), -1)
+            End If
             theme.SubgroupName = GetDistinct(rows, "Subgroup_Val").ToArray()
             If theme.SubgroupSelectAll Then
                 theme.SetLegendTitle(theme.IndicatorName(0), theme.UnitName, theme.IndicatorName(0) & " - " & theme.UnitName)

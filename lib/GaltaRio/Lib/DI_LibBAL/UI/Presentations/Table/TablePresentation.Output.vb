@@ -3,6 +3,7 @@ Imports System.IO
 Imports GaltaRio.Lib.DI_LibBAL.UI.Presentations.Common
 Imports GaltaRio.Lib.DI_LibBAL.UI.Presentations.Common.TableGraph
 Imports GaltaRio.Lib.DI_LibBAL.Utility
+Imports GaltaRio.Lib.DI_LibDAL.Queries
 Imports SpreadsheetGear
 
 Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Table
@@ -19,6 +20,9 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Table
         Private Const DENOMINATOR As String = "Data_Denominator"
         Private Const COMMENTS As String = "Notes"
         Private Const AREA_LEVEL As String = "Area_Level"
+        Private Const AREA_NAME As String = "Area_Name"
+        Private Const AREA_ID As String = "Area_ID"
+        Private Const AREA_PARENT_NID As String = "Area_Parent_NId"
         Private Const SORT_VALUE As String = "SortValue"
         Private Const KEY_SEPARATOR As Char = ChrW(1)
 
@@ -308,7 +312,8 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Table
         ''' <summary>
         ''' With the classification arrangement on, the rows go under a header per classification
         ''' (of the chosen level, or every level nested for -1), restricted to the selected nodes
-        ''' when there are any. Rows whose indicator has no classification come last.
+        ''' when there are any: an indicator under none of them is left out. Rows whose indicator
+        ''' has no classification of the type come last.
         ''' </summary>
         Private Function GroupByClassification(ByVal rows As List(Of TableRow)) As List(Of TableRow)
             If Not SelectedIndicatorClassification OrElse ClassificationValuesTable Is Nothing OrElse ClassificationValuesTable.Rows.Count = 0 Then Return rows
@@ -366,35 +371,44 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Table
                     If oLevels(iIC) = IndicatorClassificationLevel Then fAddGroup(iIC, oUnder(iIC))
                 Next
             End If
-            oResult.AddRange(rows.FindAll(Function(r) Not oPlaced.Contains(r)))
+            Dim oClassified As New HashSet(Of Integer)
+            For Each oIndicators As HashSet(Of Integer) In oUnder.Values
+                oClassified.UnionWith(oIndicators)
+            Next
+            oResult.AddRange(rows.FindAll(Function(r) Not oPlaced.Contains(r) AndAlso Not oClassified.Contains(fIndicator(r))))
             Return oResult
         End Function
 
         ''' <summary>
         ''' With the group-by on, the rows of each value of the group-by field are kept together
-        ''' and followed by one row per aggregate function.
+        ''' and followed by one row per aggregate function. Grouped by an area field with
+        ''' AggregateAreaByParent, the areas go together by their parent area, named on the
+        ''' aggregate rows.
         ''' </summary>
         Private Function AddAggregates(ByVal rows As List(Of TableRow), ByVal rowIds As List(Of String)) As List(Of TableRow)
             Dim iField As Integer = rowIds.FindIndex(Function(s) String.Equals(s, AggregateFieldID, StringComparison.OrdinalIgnoreCase))
             If Not AggregateOn OrElse iField < 0 OrElse LstAggregateFunction.Count = 0 Then Return rows
+            Dim oParents As Dictionary(Of String, String) = Nothing
+            If TemplateStyle.SubAggregateSetting.AggregateAreaByParent AndAlso (rowIds(iField) = AREA_NAME OrElse rowIds(iField) = AREA_ID) AndAlso moPresentationData.Table.Columns.Contains(AREA_PARENT_NID) Then oParents = GetParentAreas(rowIds(iField))
+            Dim fKey = Function(r As TableRow) If(oParents Is Nothing, r.Values(iField), FirstCell(r)(AREA_PARENT_NID).ToString())
             Dim oResult As New List(Of TableRow)
             Dim oSegment As New List(Of TableRow)
             Dim fFlush = Sub()
                              Dim oGroups As New List(Of List(Of TableRow))
                              Dim oByValue As New Dictionary(Of String, List(Of TableRow))
                              For Each oRow As TableRow In oSegment
-                                 If Not oByValue.ContainsKey(oRow.Values(iField)) Then
-                                     oByValue.Add(oRow.Values(iField), New List(Of TableRow))
-                                     oGroups.Add(oByValue(oRow.Values(iField)))
+                                 If Not oByValue.ContainsKey(fKey(oRow)) Then
+                                     oByValue.Add(fKey(oRow), New List(Of TableRow))
+                                     oGroups.Add(oByValue(fKey(oRow)))
                                  End If
-                                 oByValue(oRow.Values(iField)).Add(oRow)
+                                 oByValue(fKey(oRow)).Add(oRow)
                              Next
                              For Each oGroup As List(Of TableRow) In oGroups
                                  oResult.AddRange(oGroup)
                                  For Each eFunction As AggregateType In LstAggregateFunction
                                      Dim oAggregate As New TableRow() With {.Aggregate = CInt(eFunction), .Group = oGroup}
                                      oAggregate.Values = New String(rowIds.Count - 1) {}
-                                     oAggregate.Values(iField) = oGroup(0).Values(iField)
+                                     oAggregate.Values(iField) = If(oParents Is Nothing, oGroup(0).Values(iField), If(oParents.ContainsKey(fKey(oGroup(0))), oParents(fKey(oGroup(0))), String.Empty))
                                      oResult.Add(oAggregate)
                                  Next
                              Next
@@ -410,6 +424,17 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Table
             Next
             fFlush()
             Return oResult
+        End Function
+
+        ''' <summary>The name (or ID, for that field) of each parent area of the data's areas, by its NId, read from the database.</summary>
+        Private Function GetParentAreas(ByVal fieldId As String) As Dictionary(Of String, String)
+            Dim oNames As New Dictionary(Of String, String)
+            Dim sParents As String = String.Join(",", DistinctValues(moPresentationData.ToTable(), AREA_PARENT_NID).ToArray())
+            If sParents = String.Empty Then Return oNames
+            For Each oArea As DataRow In moDBConnection.ExecuteDataTable(moDBQueries.Area.GetArea(FilterFieldType.NId, sParents)).Rows
+                oNames(oArea("Area_NId").ToString()) = oArea(fieldId).ToString()
+            Next
+            Return oNames
         End Function
 
         ''' <summary>The aggregate of the numeric values of a column key over a group; Nothing when it has none.</summary>

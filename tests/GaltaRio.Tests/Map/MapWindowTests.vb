@@ -1,0 +1,74 @@
+Imports System.IO
+Imports System.Reflection
+Imports GaltaRio.DI_UserInterface
+Imports Xunit
+
+Namespace Map
+
+    ''' <summary>The map window as Global.LaunchMapWizard opens it: the data view preview's map handed in.</summary>
+    Public Class MapWindowTests
+
+        Private Shared Function OpenWindow() As frmMap
+            Dim oMap As GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map.Map = NewMap()
+            Dim oForm As New frmMap
+            oForm.Map = oMap
+            oForm.Show()
+            CallForm(oForm, "frmMap_Activated", oForm, EventArgs.Empty)
+            Return oForm
+        End Function
+
+        <Fact>
+        Public Sub OpensOnTheMapAndWalksTheWizardToFinish()
+            Dim oForm As frmMap = OpenWindow()
+            Try
+                Assert.True(oForm.pnlStep3.Visible)
+                Assert.Equal(1, oForm.xptbsThemeLegend.Controls.Count)
+                oForm.DI5_NavBar.diprop_SelectedItem = "1"
+                Assert.True(oForm.pnlStep1.Visible)
+                Assert.Equal(oForm.Map.Themes(0).Legends.Count + 1, oForm.dgvColorLegend.Rows.Count)
+                oForm.DI5_NavBar.diprop_SelectedItem = "5"
+                Assert.Equal("Population", oForm.txtPresentation.Text)
+                Dim sGallery As String = Path.Combine(Folder, "Gallery")
+                Directory.CreateDirectory(sGallery)
+                File.Delete(Path.Combine(sGallery, "Walk - Map.xls"))
+                oForm.txtGallery.Text = sGallery
+                oForm.txtPresentation.Text = "Walk"
+                CallForm(oForm, "DI5_NavBar_DINav_Finish_Clicked")
+                Assert.True(File.Exists(Path.Combine(sGallery, "Walk - Map.xls")))
+                Assert.True(File.Exists(Path.Combine(sGallery, "Walk - Map.jpg")))
+            Finally
+                oForm.Dispose()
+            End Try
+        End Sub
+
+        <Fact>
+        Public Sub DragZoomsToTheRectangleAndAClickIdentifies()
+            Dim oForm As frmMap = OpenWindow()
+            Try
+                Dim oAction As FieldInfo = GetType(frmMap).GetField("meMapAction", BindingFlags.Instance Or BindingFlags.NonPublic)
+                oAction.SetValue(oForm, [Enum].ToObject(oAction.FieldType, 1))
+                Dim oCorner1 As PointF = oForm.Map.PointToClient(20, 30), oCorner2 As PointF = oForm.Map.PointToClient(120, 90)
+                Mouse(oForm, "OnMouseDown", 20, 30)
+                Mouse(oForm, "OnMouseMove", 120, 90)
+                Mouse(oForm, "OnMouseUp", 120, 90)
+                Assert.Equal(oCorner2.X - oCorner1.X, oForm.Map.CurrentExtent.Width, 3)
+                Assert.Equal(oCorner1.Y, oForm.Map.CurrentExtent.Y, 3)
+                oForm.Map.ZoomFullExtent()
+                oAction.SetValue(oForm, [Enum].ToObject(oAction.FieldType, 5))
+                Dim oPixel As Point = ToPixel(oForm.Map, oForm.Map.Layers("GAL_Districts").Records("GAL002002").Centroid)
+                Mouse(oForm, "OnMouseUp", oPixel.X, oPixel.Y)
+                Dim oIdentify As frmMapIdentify = CType(GetType(frmMap).GetField("mo_frmMapIdentify", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(oForm), frmMapIdentify)
+                Assert.Contains("Saltmarsh", oIdentify.lvIdentify.Items.Cast(Of ListViewItem)().Select(Function(oItem) oItem.SubItems(1).Text))
+                oIdentify.Dispose()
+            Finally
+                oForm.Dispose()
+            End Try
+        End Sub
+
+        Private Shared Sub Mouse(ByVal form As frmMap, ByVal name As String, ByVal x As Integer, ByVal y As Integer)
+            GetType(Control).GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(form.picMap, New Object() {New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)})
+        End Sub
+
+    End Class
+
+End Namespace

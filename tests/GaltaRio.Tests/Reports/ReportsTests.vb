@@ -1,0 +1,145 @@
+Imports System.IO
+Imports System.Reflection
+Imports GaltaRio.DI_UserInterface
+Imports GaltaRio.Lib.DI_LibBAL.UI.Presentations.Table
+Imports Xunit
+
+Namespace Reports
+
+    ''' <summary>The reports window (top panel "Reports") and its dialogs, on the sample database.</summary>
+    Public Class ReportsTests
+
+        <Fact>
+        Public Sub WindowListsTheStandardAndTheAdvancedReports()
+            Program.Start()
+            Dim sStandard As String = Path.Combine([Global].gsFldrReports, "Mortality by area.xml")
+            Dim sAdvanced As String = Path.Combine([Global].gsFldrReports, "Mortality book.xls")
+            WriteStandardReport(sStandard, "1", "1,2")
+            WriteAdvancedReport(sAdvanced, WritePresentation(NewFolder(), "Mortality"))
+            Try
+                Using oForm As New frmReports()
+                    oForm.Show()
+                    Dim oItem As ListViewItem = ListOf(oForm.dgvStandardReport).Items.Cast(Of ListViewItem)().Single(Function(i) i.Text = "Mortality by area")
+                    Assert.Equal("Infant mortality by area", oItem.SubItems(1).Text)
+                    Assert.Contains("Mortality book", ListOf(oForm.dgvAdvancedReport).Items.Cast(Of ListViewItem)().Select(Function(i) i.Text))
+                End Using
+            Finally
+                File.Delete(sStandard)
+                File.Delete(sAdvanced)
+            End Try
+        End Sub
+
+        <Fact>
+        Public Sub SettingsGiveTheReportTheAreasBelowAndThePeriodsChecked()
+            Program.Start()
+            Dim sReport As String = Path.Combine(NewFolder(), "Mortality by area.xml")
+            WriteStandardReport(sReport, "1", "1,2")
+            Using oForm As New frmReportSettings()
+                oForm.ReportFilenameWPath = sReport
+                oForm.Show()
+                ' The primary level (country) with the saved selection's area checked.
+                Assert.Equal({"Galtaria"}, ListOf(oForm.lstArea).CheckedItems.Cast(Of ListViewItem)().Select(Function(i) i.Text).ToArray())
+                oForm.btnNext.PerformClick()
+                ' The periods with data for the report, newest first; the user keeps 2015 only.
+                Dim oPeriods As ListView = ListOf(oForm.lvwTimePeriod)
+                Assert.Equal({"2015", "2010"}, oPeriods.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text).ToArray())
+                oPeriods.Items(0).Checked = True
+                oPeriods.Items(1).Checked = False
+                oForm.btnFinish.PerformClick()
+                Assert.Equal(DialogResult.OK, oForm.DialogResult)
+                ' Galtaria and the regions below it (level 2), not the districts (level 3).
+                Assert.Equal({"1", "2", "3", "4"}, oForm.DbUserPreference.UserSelection.AreaNIds.Split(","c).OrderBy(Function(n) n).ToArray())
+                Assert.Equal("4", oForm.DbUserPreference.UserSelection.TimePeriodNIds)
+            End Using
+            Assert.Equal("4", TablePresentation.Load(sReport).UserPreference.UserSelection.TimePeriodNIds)
+        End Sub
+
+        <Fact>
+        Public Sub LayoutWizardWritesTheLevelsAndSaveAsRefusesAnExistingName()
+            Program.Start()
+            Dim oInfo As TableReportInfo
+            Using oForm As New frmReportLayout()
+                oForm.Show()
+                CType(oForm.pnlAreaLevel.Controls("chkSecondary2"), CheckBox).Checked = True
+                For i As Integer = 1 To 3
+                    oForm.btnNext.PerformClick()
+                Next
+                oForm.txtReportFileName.Text = "Regions"
+                oForm.btnFinish.PerformClick()
+                Assert.Equal(DialogResult.OK, oForm.DialogResult)
+                oInfo = oForm.ReportInfo
+            End Using
+            Assert.Equal("1", oInfo.AreaSelection.PrimaryAreaLevel)
+            Assert.Equal("1,2", oInfo.AreaSelection.SecondryAreaLevels)
+            Assert.Equal("Regions.xml", oInfo.ReportFileName)
+
+            Dim sExisting As String = Path.Combine([Global].gsFldrReports, "Regions.xml")
+            WriteStandardReport(sExisting, "1", "1,2")
+            Try
+                Using oForm As New frmReportLayout()
+                    oForm.ReportInfo = oInfo
+                    oForm.ReportMode = frmReportLayout.Mode.SaveAsReport
+                    oForm.Show()
+                    ' Save As shows its one page, the name left to the user.
+                    Assert.True(oForm.tpSave.Visible)
+                    Assert.Equal("", oForm.txtReportFileName.Text)
+                    oForm.txtReportFileName.Text = "Regions"
+                    Assert.Equal(1, Gallery.GalleryFormTests.AnswerMessages(Sub() oForm.btnFinish.PerformClick()))
+                    Assert.Equal(DialogResult.None, oForm.DialogResult)
+                End Using
+            Finally
+                File.Delete(sExisting)
+            End Try
+        End Sub
+
+        <Fact>
+        Public Sub AdvancedReportEditKeepsItsPresentationsAndPlacesAnotherPicture()
+            Program.Start()
+            Dim sGallery As String = NewFolder()
+            Dim sPresentation As String = WritePresentation(sGallery, "Mortality")
+            Dim sReport As String = WriteAdvancedReport(Path.Combine(NewFolder(), "Book.xls"), sPresentation)
+            Dim sSaved As String = Path.Combine([Global].gsFldrReports, "Book.xls")
+            Dim sGalleryBefore As String = [Global].gsFldrGall
+            [Global].gsFldrGall = sGallery
+            Try
+                Using oForm As New frmAdvanceReport()
+                    oForm.WizardType = frmAdvanceReport.ReportWizardType.EditReport
+                    oForm.ReportName = sReport
+                    oForm.Show()
+                    ' The presentation whose picture the report holds is ticked (its name keeps its capitals).
+                    Assert.True(oForm.lvwPresentations.Items.Cast(Of ListViewItem)().Single().Checked)
+                    oForm.DI5_NavigationBar1.diprop_SelectedItem = "2"
+                    Dim oThumbnail As PictureBox = oForm.pnlPreview.Controls.OfType(Of PictureBox)().Single()
+                    Dim oDoubleClick As MethodInfo = GetType(frmAdvanceReport).GetMethod("picThumbnail_DoubleClick", BindingFlags.Instance Or BindingFlags.NonPublic)
+                    Gallery.GalleryFormTests.Answer(Of frmPresentationImageSize)(Sub(f)
+                                                                                    f.txtWidth.Text = "200"
+                                                                                    f.txtHeight.Text = "100"
+                                                                                    f.btnOk.PerformClick()
+                                                                                End Sub, Sub() oDoubleClick.Invoke(oForm, {oThumbnail, EventArgs.Empty}))
+                    GetType(frmAdvanceReport).GetMethod("DI5_NavigationBar1_DINav_Finish_Clicked", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(oForm, Nothing)
+                End Using
+                Dim oShapes As SpreadsheetGear.Shapes.IShapes = SpreadsheetGear.Factory.GetWorkbook(sSaved).Worksheets(0).Shapes
+                Assert.Equal({sPresentation, sPresentation}, oShapes.Cast(Of SpreadsheetGear.Shapes.IShape)().Select(Function(s) s.Name).ToArray())
+                ' The new picture below the first, 50 points apart.
+                Assert.Equal(oShapes(0).Top + oShapes(0).Height + 50, oShapes(1).Top, 1)
+            Finally
+                [Global].gsFldrGall = sGalleryBefore
+                File.Delete(sSaved)
+            End Try
+        End Sub
+
+        <Fact>
+        Public Sub ReportViewShowsTheWorkbookWithItsPictures()
+            Program.Start()
+            Dim sReport As String = WriteAdvancedReport(Path.Combine(NewFolder(), "Book.xls"), WritePresentation(NewFolder(), "Mortality"))
+            Using oForm As New frmReportView()
+                oForm.ReportFileWPath = sReport
+                oForm.Show()
+                Assert.Equal("Advanced Reports - Book", oForm.Text)
+                Assert.Equal(1, oForm.moSpreadSheet.ActiveWorkbook.Worksheets(0).Shapes.Count)
+            End Using
+        End Sub
+
+    End Class
+
+End Namespace
