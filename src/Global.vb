@@ -2139,8 +2139,10 @@ Public Module [Global]
     Public Sub RunApplication(ByVal sFileName As String)
 
         ' Runs through the shell, so documents, folders and mailto links open in their
-        ' associated program. A failure is shown as Invalid_file_format.
+        ' associated program. A failure is shown as Invalid_file_format. Mono's shell-open hands
+        ' nothing to the desktop, so off Windows the desktop's own opener (xdg-open) takes it.
         Dim oProcInfo As New ProcessStartInfo(sFileName)
+        If Environment.OSVersion.Platform = PlatformID.Unix Then oProcInfo = New ProcessStartInfo("xdg-open", """" & sFileName & """")
         oProcInfo.WindowStyle = ProcessWindowStyle.Normal
         Try
             Dim oProcess As Process = Process.Start(oProcInfo)

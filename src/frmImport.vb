@@ -10,7 +10,7 @@ Imports System.IO
 Public Class frmImport
 
     ''' <summary>
-    ''' Filled only when a file is double-clicked in the available list, and read by Import.
+    ''' Filled when a file is moved into the selected list, and read by Import.
     ''' </summary>
     Private TempUserSelection As UserSelection
 

@@ -19,9 +19,9 @@ Namespace GaltaRio.UC.DI_UCSelectionListControl
             enuSelectHighlighted
         End Enum
 
-        ''' <summary>A file was moved into the selected list by a double-click.</summary>
+        ''' <summary>A file was moved into the selected list (by a double-click or the buttons).</summary>
         Public Event DoubleClickAVL()
-        ''' <summary>A file was moved back out of the selected list by a double-click.</summary>
+        ''' <summary>A file was moved back out of the selected list (by a double-click or the buttons).</summary>
         Public Event DoubleClickSEL()
 
         Private ReadOnly lblAvailable As New Label
@@ -240,23 +240,31 @@ Namespace GaltaRio.UC.DI_UCSelectionListControl
         End Sub
 
         Private Sub btnSelectHighlighted_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnSelectHighlighted.Click
+            If lstAvailable.SelectedItem Is Nothing Then Exit Sub
             MoveToSelected(lstAvailable.SelectedItem)
+            RaiseEvent DoubleClickAVL()
         End Sub
 
         Private Sub btnSelectAll_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnSelectAll.Click
+            If lstAvailable.Items.Count = 0 Then Exit Sub
             For Each oItem As Object In New ArrayList(lstAvailable.Items)
                 MoveToSelected(oItem)
             Next
+            RaiseEvent DoubleClickAVL()
         End Sub
 
         Private Sub btnRemoveHighlighted_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnRemoveHighlighted.Click
+            If lstSelected.SelectedItem Is Nothing Then Exit Sub
             MoveToAvailable(lstSelected.SelectedItem)
+            RaiseEvent DoubleClickSEL()
         End Sub
 
         Private Sub btnRemoveAll_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnRemoveAll.Click
+            If lstSelected.Items.Count = 0 Then Exit Sub
             For Each oItem As Object In New ArrayList(lstSelected.Items)
                 MoveToAvailable(oItem)
             Next
+            RaiseEvent DoubleClickSEL()
         End Sub
 
     End Class
