@@ -29,6 +29,8 @@ Namespace SpreadsheetGear.Windows.Forms
             Me.AutoScroll = True
             Me.BackColor = Color.White
             Me.SetStyle(ControlStyles.ResizeRedraw Or ControlStyles.Selectable, True)
+            ' A new view holds an empty workbook of one blank sheet until code sets another.
+            moBook = DirectCast(Factory.GetWorkbook(), Workbook)
         End Sub
 
         Public Sub New(ByVal workbook As IWorkbook)
