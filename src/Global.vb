@@ -1308,8 +1308,8 @@ Public Module [Global]
                     sArgs(1) = sTemplateFileLocaton
                 ElseIf sTempCmdLineArgs.Contains("/p") AndAlso sTempCmdLineArgs.Contains("/pt") Then
 
-                    ' presentation path and the template path 
-                    sArgs(1) = sTempArgs(2).Trim
+                    ' presentation path (without the quotes a path with spaces comes in) and the template path
+                    sArgs(1) = sTempArgs(2).Trim.Replace("""", "")
                     ' Only reached when both "/p" and "/pt" are present. It assumes four parts
                     ' exist, otherwise the Catch clears slots 0 and 1 and slot 2 keeps its
                     ' empty default.
@@ -2140,9 +2140,10 @@ Public Module [Global]
 
         ' Runs through the shell, so documents, folders and mailto links open in their
         ' associated program. A failure is shown as Invalid_file_format. Mono's shell-open hands
-        ' nothing to the desktop, so off Windows the desktop's own opener (xdg-open) takes it.
+        ' nothing to the desktop, so off Windows the desktop's own opener (xdg-open) takes it, with
+        ' the path's backslashes as slashes (xdg-open maps none).
         Dim oProcInfo As New ProcessStartInfo(sFileName)
-        If Environment.OSVersion.Platform = PlatformID.Unix Then oProcInfo = New ProcessStartInfo("xdg-open", """" & sFileName & """")
+        If Environment.OSVersion.Platform = PlatformID.Unix Then oProcInfo = New ProcessStartInfo("xdg-open", """" & sFileName.Replace("\", "/") & """")
         oProcInfo.WindowStyle = ProcessWindowStyle.Normal
         Try
             Dim oProcess As Process = Process.Start(oProcInfo)

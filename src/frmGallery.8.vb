@@ -357,13 +357,14 @@ Partial Public Class frmGallery
                 PresentationRefresh.RefreshFileType = ReplicateType.Gallery
                 ' Excel is closed before the refresh form opens; in Classic view the workbook
                 ' embedded in the main form's panel is closed as well. The refresh form is
-                ' shown without blocking this one.
+                ' modal: under Mono a form shown modeless from this modal window never gets
+                ' the focus, so its lists could not be dropped down.
                 CloseExcel()
                 If GalleryView = GalleryPresentationView.ClassicView Then
                     goExcel.CloseWorkbook()
                     goExcel.CloseExcelApplication(goFrmMain.pnlExcelParent.Handle)
                 End If
-                PresentationRefresh.Show()
+                PresentationRefresh.ShowDialog()
             End If
         Else
             UC.DI_UCMessageBoxControl.MessageBoxControl.ShowMsg(UC.DI_UCMessageBoxControl.DIMessage.NoPresentationSelected, UC.DI_UCMessageBoxControl.Msg_IconType.Warning, UC.DI_UCMessageBoxControl.Msg_ButtonType.MsgButton_OK)

@@ -421,12 +421,16 @@ Partial Public Class frmGraphWizard
     End Sub
     Private Sub FillSort()
         ' Setting chkDataValue.Checked below still runs its CheckedChanged handler. The flag
-        ' only skips the presentation update there. The handler still rewrites Sort to
-        ' Area_Name then TimePeriod, and re-takes the TempGraphPresentation snapshot.
+        ' only skips the presentation update there. The handler still rewrites Sort (to
+        ' Area_Name then TimePeriod, or to the data value in the order read before), and
+        ' re-takes the TempGraphPresentation snapshot.
         SupressSortByDataValueEvent = True
         If Me.GraphPresentation.TablePresentation.Fields.Sort.Count > 0 Then
+            Dim oValueSort As TableGraph.Field = Me.GraphPresentation.TablePresentation.Fields.Sort("Data_Value")
             chkDataValue.Checked = False
-            If Not IsNothing(Me.GraphPresentation.TablePresentation.Fields.Sort("Data_Value")) Then
+            If Not IsNothing(oValueSort) Then
+                mbSortOrderAsc = (oValueSort.SortType = TableGraph.OrderType.Ascending)
+                chkDataValue.Checked = True
 
                 If GraphPresentation.TablePresentation.Fields.Sort("Data_Value").SortType = TableGraph.OrderType.Ascending Then
                     ' Image 9 marks ascending and image 10 descending. picOrderType_Click uses

@@ -76,7 +76,6 @@ Partial Public Class frmGraphWizard
 
                 ' Any result other than Cancel is treated as acceptance.
                 If Not frmGrphWzrd.ShowDialog = Windows.Forms.DialogResult.Cancel Then
-                    miPgNumber = frmGrphWzrd.miPgNumber
                     ApplyFormat = TemplateComparison.ApplyWithCompare
                     TempGraphPresentation = frmGrphWzrd.TempGraphPresentation
 
@@ -130,7 +129,6 @@ Partial Public Class frmGraphWizard
             ' UpdateTemplate runs before the child dialog opens.
             UpdateTemplate()
             If Not frmGrphWzrd.ShowDialog = Windows.Forms.DialogResult.Cancel Then
-                miPgNumber = frmGrphWzrd.miPgNumber
                 _ExcelFileName = frmGrphWzrd._ExcelFileName
                 ApplyFormat = TemplateComparison.ApplyWithCompare
                 UpdatePresentation()
@@ -472,9 +470,10 @@ Partial Public Class frmGraphWizard
 
                 Try
                     ' The copy goes to _PresentationPath, named after the report with an ".xls"
-                    ' extension, and overwrites any existing file. A failed copy is ignored.
+                    ' extension, and overwrites any existing file. A failed copy is ignored; the
+                    ' workbook shown may be that file itself, which is not copied onto itself.
                     lsFileName = System.IO.Path.Combine(_PresentationPath, System.IO.Path.GetFileNameWithoutExtension(_ReportName) & ".xls")
-                    System.IO.File.Copy(lsFilePath, lsFileName, True)
+                    If System.IO.Path.GetFullPath(lsFilePath) <> System.IO.Path.GetFullPath(lsFileName) Then System.IO.File.Copy(lsFilePath, lsFileName, True)
                 Catch ex As Exception
 
                 End Try

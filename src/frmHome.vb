@@ -540,6 +540,8 @@ Public Class frmHome
         Me.lblPresentation.ForeColor = System.Drawing.ColorTranslator.FromHtml(goAdaptation.HomePage.HomePageHeadOptionColor)
         Me.lblContent.ForeColor = System.Drawing.ColorTranslator.FromHtml(goAdaptation.HomePage.HomePageHeadOptionColor)
         Me.lblTour.ForeColor = System.Drawing.ColorTranslator.FromHtml(goAdaptation.HomePage.HomePageHeadOptionColor)
+        Me.lblImages.ForeColor = System.Drawing.ColorTranslator.FromHtml(goAdaptation.HomePage.HomePageHeadOptionColor)
+        Me.lblHelpdesk.ForeColor = System.Drawing.ColorTranslator.FromHtml(goAdaptation.HomePage.HomePageHeadOptionColor)
 
         ' Lable Bottom Color Change
         Me.lblIndicator.ForeColor = System.Drawing.ColorTranslator.FromHtml(goAdaptation.HomePage.HomePageBottomOptionColor)

@@ -51,7 +51,8 @@ Public Class frmMain
         Application.DoEvents()
 
 
-        ProcessWorldwideRegistration(True)
+        ' The offer waits for the message loop, so the window is shown and maximised behind it.
+        Me.BeginInvoke(New MethodInvoker(Sub() ProcessWorldwideRegistration(True)))
 
     End Sub
 

@@ -114,8 +114,8 @@ Partial Public Class frmMap
         PageFormatting()
 
         ' Load runs before Activated, so the toolbar set-up here only happens when a map was
-        ' supplied through the Map property before the form was shown. Maps created or opened
-        ' in Activated skip it.
+        ' supplied through the Map property before the form was shown. Activated loads the
+        ' toolbar of a map it creates or opens.
         If Not IsNothing(mo_Map) Then
             With DI5_ToolBar1
                 .BackColor = System.Drawing.ColorTranslator.FromHtml(goAdaptation.Graphics.ToolbarBgColor)
@@ -272,6 +272,10 @@ Partial Public Class frmMap
                 Catch ex As Exception
 
                 End Try
+
+                ' The toolbar set-up in Load ran before this map existed.
+                DI5_ToolBar1.Type = UC.DI_UCToolbarControl.ToolBarType._Map
+                DI5_ToolBar1.LoadToolBarControl()
 
             Else
                 ' Set map's height and width

@@ -381,9 +381,10 @@ Partial Public Class frmMap
                             txtPresentation.Enabled = True
                             txtPresentation.Focus()
                             LoadGalleryFiles(msGalleryPath)
-                        ' Save As writes to _PresentationPath and _ReportName in Finish, so the
-                        ' folder and name inputs are cleared and locked.
-                        Case WizardMode.SaveAs
+                        ' Save As, and Edit of a saved map (the gallery's Edit sets EditMap),
+                        ' write to _PresentationPath and _ReportName in Finish, so the folder and
+                        ' name inputs are cleared and locked.
+                        Case WizardMode.SaveAs, WizardMode.EditMap
                             txtGallery.Text = ""
                             txtGallery.Enabled = False
                             btnGallery.Enabled = False
@@ -453,7 +454,7 @@ Partial Public Class frmMap
                     lstGallery.Focus()
                     Exit Sub
                 End If
-            Case WizardMode.SaveAs
+            Case WizardMode.SaveAs, WizardMode.EditMap
                 sPath = _PresentationPath
                 sFname = System.IO.Path.Combine(sPath, System.IO.Path.GetFileNameWithoutExtension(_ReportName) & ".xls")
         End Select

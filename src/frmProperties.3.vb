@@ -403,6 +403,7 @@ Partial Public Class frmProperties
         nudFontSize.Minimum = 6
         nudFontSize.Maximum = 40
 
+        If Not cmbFontName.Items.Contains(goUserPreference.Language.FontName) Then cmbFontName.Items.Add(goUserPreference.Language.FontName)
         cmbFontName.Text = goUserPreference.Language.FontName
         ' The style is picked by text, which matches the style names stored in StyleName.
         cmbFontStyle.Text = goUserPreference.Language.FontStyle.ToString

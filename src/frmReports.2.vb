@@ -104,8 +104,8 @@ Partial Public Class frmReports
         Me.Size = New Size(ProjWidth, ProjHeight)
         Me.Location = New Point(ileftMargin, iTopMargin)
 
-        bgImagePath = Path.Combine(gsFldrAdaptaionImages, "diReports\direports_background.jpg")
-        logoImagePath = Path.Combine(gsFldrAdaptaionImages, "diReports\direports_logo.png")
+        bgImagePath = Path.Combine(gsFldrAdaptaionImages, "diReports/direports_background.jpg")
+        logoImagePath = Path.Combine(gsFldrAdaptaionImages, "diReports/direports_logo.png")
 
         ' If the adaptation image is missing or fails to load, the panel keeps the image set in
         ' the designer.

@@ -76,18 +76,18 @@ Partial Public Class frmTable1
                ' Only checked items toggle. Unchecked items keep their direction and the table is
                ' not rebuilt.
                If lvwSort.SelectedItems(0).Checked Then
-                  ' Image 10 marks ascending and 9 marks descending. The item index is used
+                  ' Image 9 marks ascending and 10 descending (FillSort). The item index is used
                   ' directly as the index into Fields.Sort, so the list view order must match Sort
                   ' order.
                   If lvwSort.SelectedItems(0).ImageIndex = 10 Then
                      'asc
                      lvwSort.SelectedItems(0).ImageIndex = 9
-                     TablePresentation.Fields.Sort.Item(lvwSort.SelectedItems(0).Index).SortType = TableGraph.OrderType.Desc
+                     TablePresentation.Fields.Sort.Item(lvwSort.SelectedItems(0).Index).SortType = TableGraph.OrderType.Asc
 
                   Else
                      'desc
                      lvwSort.SelectedItems(0).ImageIndex = 10
-                     TablePresentation.Fields.Sort.Item(lvwSort.SelectedItems(0).Index).SortType = TableGraph.OrderType.Asc
+                     TablePresentation.Fields.Sort.Item(lvwSort.SelectedItems(0).Index).SortType = TableGraph.OrderType.Desc
                   End If
 
                   UpdatePresentation()
@@ -578,6 +578,9 @@ Partial Public Class frmTable1
          If (IsFileSaved) OrElse (Not File.Exists(fileNameWithPath) Or checkDuplicacy = False) Then
             SaveTablePresentation(fileNameWithPath, False, False)
             Presentation.InsertSelectionSheet(TablePresentation, fileNameWithPath, Presentation.PresentationType.Table)
+            ' The shown workbook is read back with that sheet, so saving it again (an image export
+            ' saves it first) keeps the selection.
+            LoadSpreadsheetGear(fileNameWithPath)
          ElseIf checkDuplicacy = True Then
             MessageBoxControl.ShowMsg(DIMessage.File_Name_Already_Exists, Msg_IconType.Inf_Icon, Msg_ButtonType.OK_Only)
             bSaved = False

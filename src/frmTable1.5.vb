@@ -229,7 +229,9 @@ Partial Public Class frmTable1
             End If
             ' The workbook is expected beside the report with the same base name and is copied
             ' over any old cache copy. Any failure here is swallowed and also skips resetting
-            ' gbPresentationOpen below.
+            ' gbPresentationOpen below. The workbook cached from an earlier table goes first, so
+            ' that without one beside the report (a standard report has none) step 6 generates it.
+            File.Delete(Path.Combine(msFldrCache, TableCache))
             File.Copy(Path.Combine(_PresentationPath, System.IO.Path.GetFileNameWithoutExtension(_ReportName) & ".xls"), Path.Combine(msFldrCache, TableCache), True)
 
             TablePresentation.Save(Path.Combine(msFldrCache, SERIALIZE_TABLE_CACHE), False)

@@ -98,6 +98,7 @@ Partial Public Class frmTable1
                             .Header.Caption = GetLngStringValue(lXmlDoc, "COLOR") 'Color
                             .Header.VisiblePosition = i
                             .Header.Appearance.TextHAlign = Infragistics.Win.HAlign.Center
+                            .Hidden = False
                             .SortIndicator = Infragistics.Win.UltraWinGrid.SortIndicator.Disabled
                         End With
                     Case 6

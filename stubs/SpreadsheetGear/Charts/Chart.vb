@@ -431,6 +431,8 @@ Namespace SpreadsheetGear.Charts
         Private Class SeriesData
             Public Name As String
             Public Values As Double()
+            ''' <summary>Points whose cell holds no number: a line leaves a gap there, as Excel does.</summary>
+            Public Blank As Boolean()
         End Class
 
         ''' <summary>
@@ -497,9 +499,10 @@ Namespace SpreadsheetGear.Charts
                 loSeries.Name = lfJoin(Enumerable.Range(0, liHeadings).Select(Function(r) lfGet(r, liColumn)), " ")
                 If loSeries.Name = String.Empty Then loSeries.Name = "Series" & (c - liLabels + 1)
                 loSeries.Values = New Double(categories.Count - 1) {}
+                loSeries.Blank = Enumerable.Repeat(True, categories.Count).ToArray()
                 For r As Integer = liHeadings To liCategories - 1
                     Dim loValue As Object = lfGet(r, c)
-                    If TypeOf loValue Is Double Then loSeries.Values(r - liHeadings) = CDbl(loValue)
+                    If TypeOf loValue Is Double Then loSeries.Values(r - liHeadings) = CDbl(loValue) : loSeries.Blank(r - liHeadings) = False
                 Next
                 series.Add(loSeries)
             Next
@@ -832,8 +835,11 @@ Namespace SpreadsheetGear.Charts
                             loPoints(i) = New PointF(loArea.Left + (i + 0.5F) * lfSlot, lfValue(series(s).Values(i)))
                         Next
                         Using loPen As New Pen(SeriesColor(s), 2), loBrush As New SolidBrush(SeriesColor(s))
-                            If loPoints.Length > 1 Then g.DrawLines(loPen, loPoints)
+                            For i As Integer = 1 To loPoints.Length - 1
+                                If Not (series(s).Blank(i - 1) OrElse series(s).Blank(i)) Then g.DrawLine(loPen, loPoints(i - 1), loPoints(i))
+                            Next
                             For i As Integer = 0 To loPoints.Length - 1
+                                If series(s).Blank(i) Then Continue For
                                 g.FillRectangle(loBrush, loPoints(i).X - 2.5F, loPoints(i).Y - 2.5F, 5, 5)
                                 If HasDataLabels Then DrawDataLabel(g, loLabelFont, loLabelBrush, series(s).Values(i), New PointF(loPoints(i).X, loPoints(i).Y - loLabelFont.GetHeight(g)))
                             Next

@@ -23,6 +23,16 @@ Namespace DataView
             Assert.Equal({"TimePeriod", "Area_ID", "Area_Name", "Indicator_Name", "Data_Value"}, oPage.GetDataViewForExport().Table.Columns.Cast(Of DataColumn)().Take(5).Select(Function(c) c.ColumnName).ToArray())
         End Sub
 
+        ''' <summary>
+        ''' Sidebar special mode (D23) opens the presentation named on the command line; a path with
+        ''' spaces comes in quoted, and frmData_Load only finds the file without the quotes.
+        ''' </summary>
+        <Fact>
+        Public Sub QuotedSidebarPresentationPathIsTakenWithoutItsQuotes()
+            Dim sArgs As String() = [Global].GetCommandLineArgs("DI_UserInterface.exe /a /data/A /p ""/data/di Sidebar/Graph/Population - Graph.xls"" /pt Graph")
+            Assert.Equal({"/data/A", "/data/di Sidebar/Graph/Population - Graph.xls", "Graph"}, sArgs)
+        End Sub
+
     End Class
 
 End Namespace

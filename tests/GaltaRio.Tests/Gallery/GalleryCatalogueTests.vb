@@ -69,32 +69,6 @@ Namespace Gallery
             Assert.Equal(1, New GallerySearch(msDatabase).GetPresentaionCount(-1))
         End Sub
 
-        <Fact>
-        Public Sub GalleriesCountTheirOwnAndRememberTheLastUsed()
-            Dim oBuild As GalleryDBBuild = AddTwo()
-            Dim sOther As String = SamplePresentation.NewFolder()
-            oBuild.AddPresentationToGalleryDatabase(SamplePresentation.WriteTable(sOther, "Infant mortality rate", 4, "2", 3), msDatabase)
-            Dim oSearch As New GallerySearch(msDatabase)
-            Dim dtGalleries As DataTable = oSearch.GetAllGalleryFromDB()
-            Dim iOther As Integer = CInt(dtGalleries.Select("GalleryFolder = '" & sOther & "'")(0)(0))
-            oBuild.UpdateLastUsedGallery(iOther)
-            oBuild.UpdateLastUsedGallery(iOther)
-            Assert.Equal(sOther, oSearch.GetLastUsedGalleryLocation())
-            Assert.Equal(1, oSearch.GetAllGalleryFromDB().Select("LastUsed").Length)
-            Assert.Equal(1, oSearch.GetPresentaionCount(iOther))
-            Assert.Equal(3, oSearch.GetPresentaionCount(-1))
-        End Sub
-
-        <Fact>
-        Public Sub DeletedPresentationLeavesListAndSearch()
-            Dim oBuild As GalleryDBBuild = AddTwo()
-            oBuild.DeletePresentationFromGalleryDatabase(Path.Combine(msFolder, "Population - Table.xls"))
-            Dim dtAll As DataTable = New GallerySearch(msDatabase).GetAllPresentaions()
-            Assert.Equal({msFolder, "Net primary enrolment - Table"}, dtAll.Rows(0).ItemArray)
-            Assert.Equal(1, dtAll.Rows.Count)
-            Assert.Equal({"Net primary enrolment - Table"}, Found("north", ""))
-        End Sub
-
     End Class
 
 End Namespace

@@ -128,6 +128,7 @@ Namespace Gallery
             moGallery.cboGallery.Text = sOther
             Assert.Equal({"Infant mortality rate - Table"}, Tiles().Select(Function(t) t.ThumbnailText).ToArray())
             Assert.Equal(sOther, New GallerySearch(msDatabase).GetLastUsedGalleryLocation())
+            Assert.Equal(1, New GallerySearch(msDatabase).GetAllGalleryFromDB().Select("LastUsed").Length)
         End Sub
 
         <Fact>
@@ -192,11 +193,14 @@ Namespace Gallery
         <Fact>
         Public Sub ReplicateRewritesThePresentationForTheChosenPeriod()
             Open()
-            Run("ReplicatePresentation", msPopulation)
-            Dim oRefresh As frmPresentationRefresh = Application.OpenForms.OfType(Of frmPresentationRefresh)().Single()
-            oRefresh.cmbYearFrom.SelectedIndex = oRefresh.cmbYearFrom.FindStringExact("2000")
-            oRefresh.cmbYearTo.SelectedIndex = oRefresh.cmbYearTo.FindStringExact("2000")
-            Assert.Equal(0, AnswerMessages(Sub() oRefresh.btnSave.PerformClick()))
+            Dim iMessages As Integer = -1
+            Dim oChoose As Action(Of frmPresentationRefresh) = Sub(f)
+                                                                   f.cmbYearFrom.SelectedIndex = f.cmbYearFrom.FindStringExact("2000")
+                                                                   f.cmbYearTo.SelectedIndex = f.cmbYearTo.FindStringExact("2000")
+                                                                   iMessages = AnswerMessages(Sub() f.btnSave.PerformClick())
+                                                               End Sub
+            Assert.Equal(1, Answer(oChoose, Sub() Run("ReplicatePresentation", msPopulation)))
+            Assert.Equal(0, iMessages)
             Dim oSaved As GaltaRio.Lib.DI_LibBAL.UI.Presentations.Table.TablePresentation = GaltaRio.Lib.DI_LibBAL.UI.Presentations.Table.TablePresentation.LoadFromSerializeText(GaltaRio.Lib.DI_LibBAL.UI.Presentations.Presentation.GetSerializedPresentationText(msPopulation, GaltaRio.Lib.DI_LibBAL.UI.Presentations.Presentation.PresentationType.Table))
             Assert.Equal("1", oSaved.UserPreference.UserSelection.TimePeriodNIds)
             Assert.Equal({"Population - Table"}, New GallerySearch(msDatabase).GetAllPresentaions().Select("gallery = '" & msFolder & "' AND file LIKE 'Pop*'").Select(Function(r) CStr(r("file"))).ToArray())
@@ -225,6 +229,26 @@ Namespace Gallery
             Assert.False(File.Exists(Path.ChangeExtension(msPopulation, ".jpg")))
             Assert.Equal(1, New GallerySearch(msDatabase).GetPresentaionCount(GalleryId(msFolder)))
         End Sub
+
+        <Fact>
+        Public Sub SaveAsCopiesWorkbookPictureAndKeywordsUnderTheTypedName()
+            Dim oBuild As New GalleryDBBuild(msDatabase)
+            oBuild.UpdateUserKeywordInDatabase(oBuild.GetPresNIdByPresPath(msPopulation, GaltaRio.Lib.DI_LibBAL.UI.Presentations.Presentation.PresentationType.Table), "census")
+            Open()
+            Dim oSave As Action(Of Form) = Sub(f)
+                                               If f.Text <> "Save As" Then Return
+                                               Controls(f).OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = Path.Combine(msFolder, "Headcount.xls")
+                                               f.AcceptButton.PerformClick()
+                                           End Sub
+            Answer(oSave, Sub() Run("SavePresWithDiffName", msPopulation))
+            Dim sCopy As String = Path.Combine(msFolder, "Headcount Table.xls")
+            Assert.True(File.Exists(Path.ChangeExtension(sCopy, ".jpg")))
+            Assert.Equal("census", oBuild.GetUserKeywordsFromDatabase(oBuild.GetPresNIdByPresPath(sCopy, GaltaRio.Lib.DI_LibBAL.UI.Presentations.Presentation.PresentationType.Table)))
+        End Sub
+
+        Private Shared Function Controls(ByVal parent As Control) As IEnumerable(Of Control)
+            Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(Controls(c)))
+        End Function
 
         <Fact>
         Public Sub ImportCopiesAValidWorkbookWithItsTypeAndRegistersIt()

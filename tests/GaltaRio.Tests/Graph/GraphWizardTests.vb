@@ -60,10 +60,10 @@ Namespace Graph
         End Function
 
         ''' <summary>
-        ''' Runs the action; meanwhile the message boxes it shows are answered No (or OK), and each
-        ''' other wizard window it shows is handed once to look.
+        ''' Runs the action; meanwhile the message boxes it shows are answered No (or OK), a file
+        ''' dialog is given the file, and each other wizard window it shows is handed once to look.
         ''' </summary>
-        Private Function Answer(ByVal action As Action, Optional ByVal look As Action(Of frmGraphWizard) = Nothing) As Integer
+        Private Function Answer(ByVal action As Action, Optional ByVal look As Action(Of frmGraphWizard) = Nothing, Optional ByVal file As String = Nothing) As Integer
             Dim iMessages As Integer = 0
             Dim oError As Exception = Nothing
             Dim oSeen As New HashSet(Of Form)({moWizard})
@@ -72,6 +72,10 @@ Namespace Graph
                                                 iMessages += 1
                                                 Dim oButtons As List(Of Button) = Buttons(oBox)
                                                 oButtons.Find(Function(b) CType(b.Tag, Msg_Buttons) = Msg_Buttons.NO OrElse b Is oButtons.Last()).PerformClick()
+                                            Next
+                                            For Each oDialog As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Visible AndAlso file IsNot Nothing AndAlso f.Controls.OfType(Of ComboBox)().Any() AndAlso oSeen.Add(f)).ToArray()
+                                                oDialog.Controls.OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = file
+                                                CType(oDialog.AcceptButton, Button).PerformClick()
                                             Next
                                             For Each oChild As frmGraphWizard In Application.OpenForms.OfType(Of frmGraphWizard)().Where(Function(f) f.Visible AndAlso oSeen.Add(f)).ToArray()
                                                 Try
@@ -182,6 +186,10 @@ Namespace Graph
             Assert.Equal({"Total", "North"}, {TableCell(Book(oWizard), 1, 2), TableCell(Book(oWizard), 1, 3)})
             Run(oWizard, "picOrderType_Click", Nothing, EventArgs.Empty)
             Assert.Equal({"Female", "East"}, {TableCell(Book(oWizard), 1, 2), TableCell(Book(oWizard), 1, 3)})
+            ' The left panel is filled again after the X/Y-axis dialog; the sort stays as it is.
+            oWizard.LoadLeftPanel()
+            Assert.True(oWizard.chkDataValue.Checked)
+            Assert.Equal(Common.TableGraph.OrderType.Ascending, oWizard.GraphPresentation.TablePresentation.Fields.Sort("Data_Value").SortType)
         End Sub
 
         <Fact>
@@ -208,7 +216,6 @@ Namespace Graph
                    Sub(oDialog)
                        oDialog.txtTitleCaption.Text = "Regions"
                        oDialog.cmbLegendLocation.SelectedValue = LegendPosition.Right.ToString()
-                       oDialog.btnApply.PerformClick()
                        oDialog.btnOk.PerformClick()
                    End Sub)
             Dim oChart As IChart = ChartOf(Book(oWizard))
@@ -276,33 +283,98 @@ Namespace Graph
             Assert.Equal("Population", GraphPresentation.LoadFromSerializeText(Presentation.GetSerializedPresentationText(sCopy, Presentation.PresentationType.Graph)).TablePresentation.Title)
         End Sub
 
-        <Fact>
-        Public Sub SavedGraphOpensForEditOnItsOwnWorkbook()
+        ''' <summary>
+        ''' Finishes the wizard's graph as "Regions", then opens the saved graph in the mode given,
+        ''' as the gallery (or the sidebar) hands it over; gives the saved file.
+        ''' </summary>
+        Private Function OpenSaved(ByVal mode As Presentation.WizardMode) As String
             Dim oWizard As frmGraphWizard = Open()
             oWizard.NvBar.diprop_SelectedItem = "3"
             oWizard.txtGalleryLocation.Text = msFolder
             oWizard.txtFileName.Text = "Regions"
             Answer(Sub() Run(oWizard, "DI5_NavigationBar1_DINav_Finish_Clicked"))
             Dim sSaved As String = Path.Combine(msFolder, "Regions - Graph.xls")
-            ' The gallery hands the serialized graph over as an XML file beside the stock.
+            ' The serialized graph is handed over as an XML file beside the stock.
             Dim sReport As String = Path.Combine([Global].gsFldrStock, "Temp", "Regions - Graph.xml")
             File.WriteAllText(sReport, Presentation.GetSerializedPresentationText(sSaved, Presentation.PresentationType.Graph))
             moWizard = New frmGraphWizard()
-            moWizard.WizardMode = Presentation.WizardMode.Edit
+            moWizard.WizardMode = mode
             moWizard.ReportName = sReport
             moWizard.PresentationPath = msFolder
             moWizard.DbConnection = [Global].goDIConnection
             moWizard.DbQuery = [Global].goDIQueries
             moWizard.Show()
             Application.DoEvents()
+            Return sSaved
+        End Function
+
+        <Fact>
+        Public Sub StyleTemplateIsSavedToAFileAndImportedFromASavedGraph()
+            Dim oWizard As frmGraphWizard = Open()
+            Dim sTemplate As String = Path.Combine(msFolder, "Mine.xml")
+            oWizard.GraphPresentation.GraphAppearence.Legends.ElementPosition = LegendPosition.Left
+            Answer(Sub() Run(oWizard, "picFormatSaveAs_Click", Nothing, EventArgs.Empty), file:=sTemplate)
+            Assert.Equal(LegendPosition.Left, Common.StyleTemplate.LoadStyleTemplate(sTemplate).Legends.ElementPosition)
+            ' A graph saved with that style lends it to another graph's chart.
+            oWizard.GraphPresentation.TablePresentation.TemplateFileName = "GraphWizardTests"
+            Run(oWizard, "DI5_ToolBar1_ButtonClicked", ButtonTypes.GraphDataLabels)
+            Assert.Equal(LegendPosition.Left, ChartOf(Book(oWizard)).Legend.Position)
+            oWizard.NvBar.diprop_SelectedItem = "3"
+            oWizard.txtGalleryLocation.Text = msFolder
+            oWizard.txtFileName.Text = "Styled"
+            Answer(Sub() Run(oWizard, "DI5_NavigationBar1_DINav_Finish_Clicked"))
+            Dim oSecond As frmGraphWizard = Open()
+            Try
+                Answer(Sub() Run(oSecond, "picFormatImport_Click", Nothing, EventArgs.Empty), file:=Path.Combine(msFolder, "Styled - Graph.xls"))
+                Assert.Equal(LegendPosition.Left, ChartOf(Book(oSecond)).Legend.Position)
+            Finally
+                File.Delete(Path.Combine([Global].gsFldrStock, "Format", "Graph", "GraphWizardTests.xml"))
+            End Try
+        End Sub
+
+        <Fact>
+        Public Sub SaveAsksForAFileOnceThenSavesTheChangesThere()
+            Dim oWizard As frmGraphWizard = Open()
+            Dim sSaved As String = Path.Combine(msFolder, "Mine - Graph.xls")
+            Answer(Sub() Run(oWizard, "lnlSave_LinkClicked", Nothing, Nothing), file:=sSaved)
+            Assert.Equal("Mine - Graph", oWizard.Text)
+            Run(oWizard, "DI5_ToolBar1_ButtonClicked", ButtonTypes.GraphStrip)
+            Answer(Sub() Run(oWizard, "lnlSave_LinkClicked", Nothing, Nothing))
+            Assert.Equal(ChartType.Line, ChartOf(Factory.GetWorkbook(sSaved)).ChartType)
+        End Sub
+
+        <Fact>
+        Public Sub SavedGraphOpensForEditOnItsOwnWorkbook()
+            Dim sSaved As String = OpenSaved(Presentation.WizardMode.Edit)
             Assert.Equal(Path.GetFullPath(sSaved), Book(moWizard).FullName)
             Assert.EndsWith("Regions - Graph", moWizard.Text)
         End Sub
 
         <Fact>
+        Public Sub SidebarModeKeepsTheChangesInTheSidebarFile()
+            Dim sSaved As String = OpenSaved(Presentation.WizardMode.SidebarMode)
+            Run(moWizard, "DI5_ToolBar1_ButtonClicked", ButtonTypes.GraphStrip)
+            [Global].gbSidebarSpecialMode = True
+            Try
+                Answer(Sub() Run(moWizard, "lnlSlidebarSave_LinkClicked", Nothing, Nothing))
+            Finally
+                [Global].gbSidebarSpecialMode = False
+            End Try
+            Assert.Equal(ChartType.Line, ChartOf(Factory.GetWorkbook(sSaved)).ChartType)
+            Assert.NotNull(GraphPresentation.LoadFromSerializeText(Presentation.GetSerializedPresentationText(sSaved, Presentation.PresentationType.Graph)))
+        End Sub
+
+        <Fact>
         Public Sub ClosingAsksToSaveAndCachesTheGraphForThePreview()
             Dim oWizard As frmGraphWizard = Open()
-            Assert.Equal(1, Answer(AddressOf oWizard.Close))
+            ' The prompt is a preference (on by default) that other tests turn off for a while.
+            Dim bAsk As Boolean = [Global].goUserPreference.General.ShowPresentationSaveDialog
+            [Global].goUserPreference.General.ShowPresentationSaveDialog = True
+            Try
+                Assert.Equal(1, Answer(AddressOf oWizard.Close))
+            Finally
+                [Global].goUserPreference.General.ShowPresentationSaveDialog = bAsk
+            End Try
             Dim sCache As String = Path.Combine([Global].gsFldrStock, "Temp", "Cache")
             Assert.Equal("Population", GraphPresentation.Load(Path.Combine(sCache, "Graph.xml")).TablePresentation.Title)
             Assert.Equal(File.ReadAllBytes(Path.Combine(sCache, "Graph.xls")), File.ReadAllBytes(Path.Combine([Global].gsFldrStock, "Temp", "Graph", oWizard.ExcelFileName)))

@@ -190,10 +190,12 @@ Namespace Map
             Dim oFeature As New CustomFeature With {.FeatureType = CustomFeature.FeatureField.area_ID}
             oFeature.FeatureCol.Add("gal003002", New FeatureInfo("Greenvale") With {.FillSet = True, .FillColor = Color.Lime})
             oMap.CFL.Add(oFeature)
+            ' A buffer's circles keep the IDs of the areas they surround: the feature fills the area, not the circle.
+            oMap.Layers.Add(oMap.CreateBufferLayer(oMap.Layers("GAL_Districts"), 20))
             Dim oShape As Shape = oMap.Layers("GAL_Districts").Records("GAL003002")
             Using oImage As Bitmap = Draw(oMap)
                 Dim oPixel As Point = ToPixel(oMap, oShape.Centroid)
-                Assert.Equal(Color.Lime.ToArgb(), oImage.GetPixel(oPixel.X, oPixel.Y).ToArgb())
+                Assert.Equal(Color.Lime.ToArgb(), oImage.GetPixel(oPixel.X + 8, oPixel.Y).ToArgb())
             End Using
             Dim oLayer As Layer = oMap.Layers("GAL_Districts")
             oLayer.LabelField = "1,5"

@@ -1,11 +1,12 @@
 Imports System.IO
 Imports System.Reflection
 Imports GaltaRio.DI_UserInterface
+Imports GaltaRio.Lib.DI_LibBAL.UI.Presentations
 Imports Xunit
 
 Namespace Map
 
-    ''' <summary>The map window as Global.LaunchMapWizard opens it: the data view preview's map handed in.</summary>
+    ''' <summary>The map window as Global.LaunchMapWizard opens it (the data view preview's map handed in) and as the gallery's Edit opens a saved map.</summary>
     Public Class MapWindowTests
 
         Private Shared Function OpenWindow() As frmMap
@@ -60,6 +61,46 @@ Namespace Map
                 Dim oIdentify As frmMapIdentify = CType(GetType(frmMap).GetField("mo_frmMapIdentify", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(oForm), frmMapIdentify)
                 Assert.Contains("Saltmarsh", oIdentify.lvIdentify.Items.Cast(Of ListViewItem)().Select(Function(oItem) oItem.SubItems(1).Text))
                 oIdentify.Dispose()
+            Finally
+                oForm.Dispose()
+            End Try
+        End Sub
+
+        <Fact>
+        Public Sub GalleryEditOpensTheSavedMapWithItsToolsAndFinishSavesOverIt()
+            Dim oSaved As GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map.Map = NewMap()
+            Dim sBook As String = oSaved.GeneratePresentation(Path.Combine(Folder, "Temp"))
+            Presentation.InsertSelectionSheet(oSaved, sBook, Presentation.PresentationType.Map)
+            Dim sText As String = Path.Combine(Folder, "Edit.xml")
+            File.WriteAllText(sText, Presentation.GetSerializedPresentationText(sBook, Presentation.PresentationType.Map))
+            Dim sGallery As String = Path.Combine(Folder, "Gallery")
+            Directory.CreateDirectory(sGallery)
+            File.Delete(Path.Combine(sGallery, "Edit.xls"))
+            Dim oForm As New frmMap With {.WizardMode = Presentation.WizardMode.Edit, .ReportName = sText, .PresentationPath = sGallery}
+            Try
+                oForm.Show()
+                CallForm(oForm, "frmMap_Activated", oForm, EventArgs.Empty)
+                Assert.Equal(oSaved.Themes(0).Legends.Count, oForm.Map.Themes(0).Legends.Count)
+                Assert.NotEmpty(CType(oForm.DI5_ToolBar1.Controls(0), ToolStrip).Items)
+                oForm.DI5_NavBar.diprop_SelectedItem = "5"
+                CallForm(oForm, "DI5_NavBar_DINav_Finish_Clicked")
+                Assert.True(File.Exists(Path.Combine(sGallery, "Edit.xls")))
+            Finally
+                oForm.Dispose()
+            End Try
+        End Sub
+
+        <Fact>
+        Public Sub DeletingTheShownInsetShowsTheMapAgain()
+            Dim oForm As frmMap = OpenWindow()
+            Try
+                oForm.Map.Insets.Add(New GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map.Inset With {.Name = "North", .Extent = oForm.Map.CurrentExtent})
+                oForm.Map.Insets.SelIndex = 0
+                oForm.picMap.Image = New Bitmap(1, 1)
+                Gallery.GalleryFormTests.Answer(Of GaltaRio.UC.DI_UCMessageBoxControl.MessageBoxForm)(Sub(f) f.Controls(0).Controls.OfType(Of FlowLayoutPanel)().Single().Controls.OfType(Of Button)().Last().PerformClick(),
+                    Sub() CallForm(oForm, "tbInset_ButtonClick", oForm.tbInsets, New ToolBarButtonClickEventArgs(oForm.tbtnDelInset)))
+                Assert.Empty(oForm.Map.Insets)
+                Assert.Equal(-1, oForm.Map.Insets.SelIndex)
             Finally
                 oForm.Dispose()
             End Try

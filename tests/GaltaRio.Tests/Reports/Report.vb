@@ -9,8 +9,9 @@ Imports SpreadsheetGear
 Namespace Reports
 
     ''' <summary>
-    ''' Reports and presentations for the reports tests, made with the calls the table window makes:
-    ''' infant mortality total (IUS 4) in the sample's twelve areas, as a table presentation
+    ''' Reports and presentations for the reports tests, made on the program's open database with
+    ''' the calls the table window makes: infant mortality total (IUS 4) in the sample's twelve
+    ''' areas, as a table presentation
     ''' ("... - Table.xls", with its thumbnail) or as a standard report (the serialized table with its
     ''' report layout, as frmTable1 saves it after the layout wizard).
     ''' </summary>
@@ -37,22 +38,18 @@ Namespace Reports
 
         ''' <summary>A standard report reading the primary area level and the levels included.</summary>
         Public Sub WriteStandardReport(ByVal file As String, ByVal primaryLevel As String, ByVal levels As String)
-            Using oConnection As New DIConnection(DIServerType.MSAccess, "", "", Path.Combine(Adaptation, "Data", "Sample.mdb"), "", "")
-                Dim oTable As TablePresentation = NewTable(oConnection)
-                oTable.TableReport.ReportFileName = Path.GetFileName(file)
-                oTable.TableReport.ReportCategory = "Health"
-                oTable.TableReport.ReportDescription = "Infant mortality by area"
-                oTable.TableReport.AreaSelection.PrimaryAreaLevel = primaryLevel
-                oTable.TableReport.AreaSelection.SecondryAreaLevels = levels
-                oTable.Save(file, True)
-            End Using
+            Dim oTable As TablePresentation = NewTable(DI_UserInterface.Global.goDIConnection)
+            oTable.TableReport.ReportFileName = Path.GetFileName(file)
+            oTable.TableReport.ReportCategory = "Health"
+            oTable.TableReport.ReportDescription = "Infant mortality by area"
+            oTable.TableReport.AreaSelection.PrimaryAreaLevel = primaryLevel
+            oTable.TableReport.AreaSelection.SecondryAreaLevels = levels
+            oTable.Save(file, True)
         End Sub
 
         ''' <summary>Writes "&lt;name&gt; - Table.xls" and its thumbnail "&lt;name&gt; - Table.jpg" into the folder.</summary>
         Public Function WritePresentation(ByVal folder As String, ByVal name As String) As String
-            Using oConnection As New DIConnection(DIServerType.MSAccess, "", "", Path.Combine(Adaptation, "Data", "Sample.mdb"), "", "")
-                NewTable(oConnection).GeneratePresentation(folder, name & " - Table.xls")
-            End Using
+            NewTable(DI_UserInterface.Global.goDIConnection).GeneratePresentation(folder, name & " - Table.xls")
             Using oThumbnail As New Bitmap(75, 75)
                 oThumbnail.Save(Path.Combine(folder, name & " - Table.jpg"), Imaging.ImageFormat.Jpeg)
             End Using

@@ -55,6 +55,34 @@ Namespace Reports
         End Sub
 
         <Fact>
+        Public Sub EditOpensTheReportsLayoutAndRewritesTheReport()
+            Program.Start()
+            Dim sReport As String = Path.Combine([Global].gsFldrReports, "Layout edit.xml")
+            WriteStandardReport(sReport, "1", "1,2")
+            Try
+                Using oForm As New frmReports()
+                    oForm.Show()
+                    Pick(oForm.dgvStandardReport, "Layout edit")
+                    ' The table window opens the layout wizard on the report; the table, closed after it, asks to save (No).
+                    Dim bLaidOut As Boolean = False
+                    Gallery.GalleryFormTests.Answer(Of frmTable1)(
+                        Sub(f) If bLaidOut Then Gallery.GalleryFormTests.Answer(Of GaltaRio.UC.DI_UCMessageBoxControl.MessageBoxForm)(Sub(m) m.Controls(0).Controls.OfType(Of FlowLayoutPanel)().Single().Controls.OfType(Of Button)()(1).PerformClick(), Sub() f.Close()),
+                        Sub() Gallery.GalleryFormTests.Answer(Of frmReportLayout)(Sub(f)
+                                                                                       For i As Integer = 1 To 3
+                                                                                           f.btnNext.PerformClick()
+                                                                                       Next
+                                                                                       f.txtReportDescription.Text = "Edited"
+                                                                                       f.btnFinish.PerformClick()
+                                                                                       bLaidOut = True
+                                                                                   End Sub, Sub() Click(oForm, GaltaRio.UC.DI_UCToolbarControl.ButtonTypes.bbEdit)))
+                End Using
+                Assert.Equal("Edited", TablePresentation.Load(sReport).TableReport.ReportDescription)
+            Finally
+                File.Delete(sReport)
+            End Try
+        End Sub
+
+        <Fact>
         Public Sub LayoutWizardWritesTheLevelsAndSaveAsRefusesAnExistingName()
             Program.Start()
             Dim oInfo As TableReportInfo
@@ -89,6 +117,25 @@ Namespace Reports
                 End Using
             Finally
                 File.Delete(sExisting)
+            End Try
+        End Sub
+
+        <Fact>
+        Public Sub NewAdvancedReportIsSavedUnderTheTypedName()
+            Program.Start()
+            Dim sSaved As String = Path.Combine([Global].gsFldrReports, "New book.xls")
+            Try
+                Using oForm As New frmAdvanceReport()
+                    oForm.Show()
+                    ' The report sheet starts as an empty workbook the user types into.
+                    oForm.moPreviewSpreadsheet.ActiveWorksheet.Cells(0, 0).Value = "Mortality report"
+                    oForm.DI5_NavigationBar1.diprop_SelectedItem = "3"
+                    oForm.txtReportName.Text = "New book"
+                    GetType(frmAdvanceReport).GetMethod("DI5_NavigationBar1_DINav_Finish_Clicked", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(oForm, Nothing)
+                End Using
+                Assert.Equal("Mortality report", SpreadsheetGear.Factory.GetWorkbook(sSaved).Worksheets(0).Cells(0, 0).Value)
+            Finally
+                File.Delete(sSaved)
             End Try
         End Sub
 
@@ -129,6 +176,21 @@ Namespace Reports
         End Sub
 
         <Fact>
+        Public Sub DeleteRemovesTheSelectedReportOnceTheUserSaysYes()
+            Program.Start()
+            Dim sReport As String = WriteAdvancedReport(Path.Combine([Global].gsFldrReports, "Old book.xls"), WritePresentation(NewFolder(), "Mortality"))
+            Using oForm As New frmReports()
+                oForm.Show()
+                oForm.RtlTCReports.SelectedIndex = 1
+                Pick(oForm.dgvAdvancedReport, "Old book")
+                ' The confirmation's last button is Yes.
+                Assert.Equal(1, Gallery.GalleryFormTests.Answer(Of GaltaRio.UC.DI_UCMessageBoxControl.MessageBoxForm)(Sub(f) f.Controls(0).Controls.OfType(Of FlowLayoutPanel)().Single().Controls.OfType(Of Button)().Last().PerformClick(), Sub() Click(oForm, GaltaRio.UC.DI_UCToolbarControl.ButtonTypes.bbDelete)))
+                Assert.False(File.Exists(sReport))
+                Assert.DoesNotContain("Old book", ListOf(oForm.dgvAdvancedReport).Items.Cast(Of ListViewItem)().Select(Function(i) i.Text))
+            End Using
+        End Sub
+
+        <Fact>
         Public Sub ReportViewShowsTheWorkbookWithItsPictures()
             Program.Start()
             Dim sReport As String = WriteAdvancedReport(Path.Combine(NewFolder(), "Book.xls"), WritePresentation(NewFolder(), "Mortality"))
@@ -138,6 +200,14 @@ Namespace Reports
                 Assert.Equal("Advanced Reports - Book", oForm.Text)
                 Assert.Equal(1, oForm.moSpreadSheet.ActiveWorkbook.Worksheets(0).Shapes.Count)
             End Using
+        End Sub
+
+        Private Shared Sub Pick(ByVal list As Control, ByVal name As String)
+            ListOf(list).Items.Cast(Of ListViewItem)().Single(Function(i) i.Text = name).Selected = True
+        End Sub
+
+        Private Shared Sub Click(ByVal form As frmReports, ByVal button As GaltaRio.UC.DI_UCToolbarControl.ButtonTypes)
+            GetType(frmReports).GetMethod("DI5_ToolBar1_ButtonClicked", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(form, {button})
         End Sub
 
     End Class

@@ -85,6 +85,9 @@ Namespace Selection
             oControl.SetSearchResults("8")
             Assert.Equal("Riverbend", Tree(oControl).Nodes(0).Nodes(0).Nodes(0).Text)
             Assert.Equal(1, Tree(oControl).Nodes(0).Nodes.Count)
+            ' A new search (Global.NewSearch clears the selection) lists every area again.
+            oControl.ClearAllSelectedItems()
+            Assert.Equal(3, Tree(oControl).Nodes(0).Nodes.Count)
         End Sub
 
         <Fact>

@@ -1,12 +1,13 @@
 Imports System.IO
 Imports GaltaRio.DI_UserInterface
 Imports GaltaRio.Lib.DI_LibDAL.Connection
+Imports GaltaRio.Lib.DI_LibDAL.UserSelection
 Imports GaltaRio.UC.DI_UCLiveUpdate
 Imports Xunit
 
 Namespace Shell
 
-    ''' <summary>The small dialogs of the shell and the portable copy (A-J2, A-J18, A-J20, A-J24, A-J25).</summary>
+    ''' <summary>The small dialogs of the shell and the portable copy (A-J2, A-J16, A-J17, A-J18, A-J20, A-J23, A-J24, A-J25).</summary>
     Public Class DialogTests
 
         <Fact>
@@ -29,6 +30,27 @@ Namespace Shell
         Public Sub PresentationStartOnAPathWithSlashTKeepsItsType()
             Dim sArgs As String() = [Global].GetCommandLineArgs("DI_UserInterface.exe /a /tmp/Adapt /p /tmp/Infant mortality - Table.xls /pt Table")
             Assert.Equal({"/tmp/Adapt", "/tmp/Infant mortality - Table.xls", "Table"}, sArgs)
+        End Sub
+
+        ''' <summary>
+        ''' The bottom panel's About (A-J16) opens About (A-J17): the tests run the portable copy,
+        ''' which About names and which offers its content files but no registration.
+        ''' </summary>
+        <Fact>
+        Public Sub BottomPanelAboutNamesThePortableCopy()
+            Dim oMain As frmMain = MainWindow()
+            Dim sName As String = Nothing
+            Dim bProduct, bRegister As Boolean
+            Dim iShown As Integer = Gallery.GalleryFormTests.Answer(Of frmAbout)(
+                Sub(f)
+                    sName = f.lblAppName.Text : bProduct = f.btnProduct.Visible : bRegister = f.btnRegister.Visible
+                    f.Close()
+                End Sub,
+                Sub() Click(Controls(Of Button)(oMain.BottomPanelControl).Single(Function(b) "diAbout".Equals(b.Tag))))
+            Assert.Equal(1, iShown)
+            Assert.Equal("GaltaRio Lite", sName)
+            Assert.True(bProduct)
+            Assert.False(bRegister)
         End Sub
 
         <Fact>
@@ -60,6 +82,30 @@ Namespace Shell
                 Assert.True(bDownloaded)
             End Using
             Assert.Equal("new", File.ReadAllText(Path.Combine(sUpdates, "Notes.txt")))
+        End Sub
+
+        ''' <summary>A saved selection moved to the import's selected list becomes the program's selection, the parts it holds only.</summary>
+        <Fact>
+        Public Sub ImportedSelectionFileBecomesTheSelection()
+            Program.Start()
+            Dim oSaved As New UserSelection With {.IndicatorNIds = "4", .AreaNIds = "2,3"}
+            oSaved.UpdateGIdsFromNIds([Global].goDIConnection, [Global].goDIQueries)
+            Dim sFile As String = Path.Combine([Global].gsFldrSelection, "Shell import.xml")
+            oSaved.Save(sFile)
+            [Global].goUserPreference.UserSelection.TimePeriodNIds = "3"
+            Try
+                Using oForm As New frmImport
+                    oForm.Show()
+                    Controls(Of ListBox)(oForm.DI5_SelectionList1)(0).SelectedItem = "Shell import.xml"
+                    Click(Controls(Of Button)(oForm.DI5_SelectionList1)(0))
+                    oForm.cmdOK.PerformClick()
+                End Using
+            Finally
+                File.Delete(sFile)
+            End Try
+            Assert.Equal("4", [Global].goUserPreference.UserSelection.IndicatorNIds)
+            Assert.Equal("2,3", [Global].goUserPreference.UserSelection.AreaNIds)
+            Assert.Equal("", [Global].goUserPreference.UserSelection.TimePeriodNIds)
         End Sub
 
         <Fact>

@@ -8,7 +8,7 @@ Imports Xunit
 
 Namespace Shell
 
-    ''' <summary>The pages of the main window and what leads to them (A-J3, A-J9, A-J12, A-J13).</summary>
+    ''' <summary>The pages of the main window and what leads to them (A-J3, A-J9, A-J10, A-J11, A-J12, A-J13).</summary>
     Public Class NavigationTests
 
         Private Shared Sub ClickPage(ByVal main As frmMain, ByVal page As TopPanelBAL.ButtonType)
@@ -23,6 +23,22 @@ Namespace Shell
             Assert.Equal(TopPanelBAL.ButtonType.Area, oMain.TopPanelControl.SelectedButtonType)
             ClickPage(oMain, TopPanelBAL.ButtonType.Database)
             Assert.Equal("frmHome", oMain.ActiveMdiChild.Name)
+        End Sub
+
+        ''' <summary>The home page's Images link fills the images folder from the adaptation.</summary>
+        <Fact>
+        Public Sub HomeImagesLinkFillsTheImagesFolder()
+            Dim oHome As frmHome = MainWindow().MdiChildren.OfType(Of frmHome)().Single()
+            Dim sImages As String = Path.Combine([Global].gsFldrStock, "Images")
+            If Directory.Exists(sImages) Then Directory.Delete(sImages, True)
+            ' The folder then goes to the desktop's opener; here its browser fallback does nothing.
+            Environment.SetEnvironmentVariable("BROWSER", "true")
+            Try
+                Click(oHome.lblImages)
+            Finally
+                Environment.SetEnvironmentVariable("BROWSER", Nothing)
+            End Try
+            Assert.True(File.Exists(Path.Combine(sImages, "blue.jpg")))
         End Sub
 
         ''' <summary>The search finds indicators; the selection, which shows IUS, gets their IUS.</summary>

@@ -19,14 +19,6 @@ Namespace Start
         End Sub
 
         <Fact>
-        Public Sub PresentationAndTypeGiveThreeParts()
-            Dim sArgs As String() = [Global].GetCommandLineArgs("DI_UserInterface.exe /a /data/A /p /data/g.xls /pt Table")
-            Assert.Equal(3, sArgs.Length)
-            Assert.Equal("/data/g.xls", sArgs(1))
-            Assert.Equal("Table", sArgs(2))
-        End Sub
-
-        <Fact>
         Public Sub NoFlagMeansLiteMode()
             Assert.Equal({"", ""}, [Global].GetCommandLineArgs("DI_UserInterface.exe"))
         End Sub

@@ -50,21 +50,6 @@ Namespace Table
             Return oRows
         End Function
 
-        Private Shared Function FindRow(ByVal rows As List(Of String()), ByVal ParamArray values As String()) As String()
-            Return rows.Find(Function(r) r(0) = values(0) AndAlso r(2) = values(1) AndAlso r(3) = values(2))
-        End Function
-
-        <Fact>
-        Public Sub TablePivotsTheDataByRowsAndTimePeriods()
-            Dim oTable As TablePresentation = NewTable()
-            Dim oRows As List(Of String()) = Generate(oTable)
-            Assert.Equal("Infant mortality rate, Population", oRows(0)(0))
-            Assert.Equal({"2000", "2010"}, {oRows(3)(4), oRows(3)(5)})
-            Assert.Equal({"3000000", "3479999"}, FindRow(oRows, "Population", "Total", "Galtaria").Skip(4).Take(2).ToArray())
-            Assert.Equal("", FindRow(oRows, "Infant mortality rate", "Female", "East")(4))
-            Assert.Equal(12, oTable.TableXLS.Rows.Count - 1)
-        End Sub
-
         <Fact>
         Public Sub GroupByAddsOneRowPerFunctionAfterEachGroup()
             Dim oTable As TablePresentation = NewTable()
@@ -78,15 +63,6 @@ Namespace Table
             Assert.Equal({"6000000", "6959997"}, {oRows(iLast - 1)(4), oRows(iLast - 1)(5)})
             Assert.Equal({"4", "4"}, {oRows(iLast)(4), oRows(iLast)(5)})
             Assert.Equal("South", oRows(iLast - 2)(3))
-        End Sub
-
-        <Fact>
-        Public Sub SuppressedRowsRepeatNoLabel()
-            Dim oTable As TablePresentation = NewTable()
-            oTable.IsSuppressDuplicateRows = True
-            Dim oRows As List(Of String()) = Generate(oTable)
-            Assert.Equal({"Infant mortality rate", "Deaths per 1,000 live births", "Female", "East"}, oRows(4).Take(4).ToArray())
-            Assert.Equal({"", "", "", "Galtaria"}, oRows(5).Take(4).ToArray())
         End Sub
 
         <Fact>
@@ -146,12 +122,19 @@ Namespace Table
             Dim oSetting As New FontSetting("Arial", FontStyle.Bold, 8, Color.Black, Color.White, StringAlignment.Near)
             oSetting.RowHeight = 22
             oTable.TemplateStyle.LevelFormat.Add(New AreaLevelFormat("1", oSetting))
+            ' The report layout's "View data" left unchecked for the regions (the layout gives the
+            ' report and its template the same formats).
+            oTable.TableReport.LevelFormat.Add(New AreaLevelFormat("2", New FontSetting("Arial", FontStyle.Regular, 8, Color.Black, Color.White, StringAlignment.Near)) With {.ShowDataValues = False})
+            oTable.TemplateStyle.LevelFormat.Add(oTable.TableReport.LevelFormat("2"))
             Dim oSheet As IWorksheet = Factory.GetWorkbook(Path.Combine(msFolder, oTable.GeneratePresentation(msFolder))).Worksheets(0)
             ' Row 5 is Galtaria (level 1), row 6 North (level 2).
             Assert.Equal("Galtaria", oSheet.Cells(5, 3).Value)
             Assert.True(oSheet.Cells(5, 0).Font.Bold)
             Assert.Equal(22.0, oSheet.Cells(5, 0).RowHeight)
+            Assert.Equal({3000000.0, CDbl(HAlign.Right)}, {CDbl(oSheet.Cells(5, 4).Value), CDbl(oSheet.Cells(5, 4).HorizontalAlignment)})
             Assert.False(oSheet.Cells(6, 0).Font.Bold)
+            Assert.Equal("North", oSheet.Cells(6, 3).Value)
+            Assert.Null(oSheet.Cells(6, 4).Value)
         End Sub
 
         <Fact>

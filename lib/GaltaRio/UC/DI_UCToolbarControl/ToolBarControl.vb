@@ -131,8 +131,8 @@ Namespace GaltaRio.UC.DI_UCToolbarControl
             tsButtons.BackColor = Me.BackColor
         End Sub
 
-        ''' <summary>Map buttons that stay pressed: a click flips their state before the page reads it.</summary>
-        Private Shared ReadOnly CheckOnClick() As ButtonTypes = {ButtonTypes.ToolButton_MA_HideShowLabel, ButtonTypes.ToolButton_TP_Clock, ButtonTypes.ToolButton_TP_TAT, ButtonTypes.ToolButton_BaseMap_ChooseImageName}
+        ''' <summary>Buttons that stay pressed (map tools, the data view's Most Recent Data): a click flips their state before the page reads it.</summary>
+        Private Shared ReadOnly CheckOnClick() As ButtonTypes = {ButtonTypes.ToolButton_MA_HideShowLabel, ButtonTypes.ToolButton_TP_Clock, ButtonTypes.ToolButton_TP_TAT, ButtonTypes.ToolButton_BaseMap_ChooseImageName, ButtonTypes.MostRecentData}
 
         Private Sub Button_Click(ByVal sender As Object, ByVal e As EventArgs)
             Dim eButton As ButtonTypes = CType(CType(sender, ToolStripItem).Tag, ButtonTypes)

@@ -273,8 +273,13 @@ Namespace GaltaRio.UC.DI_UCTreeSelectionControl
             End If
         End Sub
 
+        ''' <summary>Empties the selection and lists the whole tree again (a new search starts from all elements).</summary>
         Public Sub ClearAllSelectedItems()
             moSelectedNIds.Clear()
+            If moTree.SearchNIds IsNot Nothing Then
+                moTree.SearchNIds = Nothing
+                ReloadTree()
+            End If
             SelectionChanged()
         End Sub
 

@@ -27,7 +27,6 @@ Namespace GaltaRio.UC.DI_UCWaitControl
             oForm.FormBorderStyle = FormBorderStyle.FixedSingle
             oForm.ControlBox = False
             oForm.ShowInTaskbar = False
-            oForm.TopMost = True
             oForm.StartPosition = FormStartPosition.CenterScreen
             oForm.ClientSize = New Size(220, 40)
             oForm.UseWaitCursor = True

@@ -150,7 +150,7 @@ Namespace GaltaRio.Lib.DI_LibDAL.UserSelection
             SubgroupValNIds = oCopy.SubgroupValNIds
             SubgroupValGIds = oCopy.SubgroupValGIds
             ShowIUS = oCopy.ShowIUS
-            UserSelectionChanged = oCopy.UserSelectionChanged
+            UserSelectionChanged = True
             DataViewFilters = oCopy.DataViewFilters
         End Sub
 

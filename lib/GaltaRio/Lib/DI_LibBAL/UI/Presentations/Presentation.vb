@@ -114,7 +114,8 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations
 
         ''' <summary>
         ''' Writes the serialized presentation (table, graph or map) into the "Selections" sheet of
-        ''' the saved workbook, so that GetSerializedPresentationText can read it back.
+        ''' the saved workbook, so that GetSerializedPresentationText can read it back; a table also
+        ''' gets its data sheet before it.
         ''' </summary>
         Public Shared Sub InsertSelectionSheet(ByVal presentation As Object, ByVal presentationFileNameWPath As String, ByVal presentationType As PresentationType)
             Dim sText As String
@@ -124,6 +125,7 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations
             End Using
             Dim oWorkbook As IWorkbook = Factory.GetWorkbook(presentationFileNameWPath)
             Try
+                If TypeOf presentation Is Table.TablePresentation Then CType(presentation, Table.TablePresentation).WriteDataSheet(oWorkbook)
                 Dim oSheet As IWorksheet = oWorkbook.Worksheets(SELECTION_SHEET)
                 If oSheet Is Nothing Then
                     oSheet = oWorkbook.Worksheets.Add()

@@ -14,6 +14,16 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map
             End Get
         End Property
 
+        ''' <summary>Removes an inset; the inset shown stays shown, and the main map comes back when the one shown is removed.</summary>
+        Public Shadows Sub RemoveAt(ByVal index As Integer)
+            MyBase.RemoveAt(index)
+            If index = SelIndex Then
+                SelIndex = -1
+            ElseIf index < SelIndex Then
+                SelIndex -= 1
+            End If
+        End Sub
+
     End Class
 
 End Namespace

@@ -84,7 +84,7 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map
                                 Using oBrush As Brush = GetFillBrush(oLayer, oTheme, oShape.AreaId)
                                     If oBrush IsNot Nothing Then
                                         g.FillPath(oBrush, oPath)
-                                        context.Filled.Add(New KeyValuePair(Of Integer, Shape)(layerIndex, oShape))
+                                        If oLayer.LayerType <> ShapeType.PolygonBuffer Then context.Filled.Add(New KeyValuePair(Of Integer, Shape)(layerIndex, oShape))
                                     End If
                                 End Using
                                 If bSelected Then
@@ -131,11 +131,12 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map
         End Function
 
         ''' <summary>Per area, the shape of the topmost shown layer whose centre no filled polygon of a
-        ''' layer above covers: the one seen, which gets the symbols, charts and labels.</summary>
+        ''' layer above covers: the one seen, which gets the symbols, charts and labels. A buffer (its
+        ''' circles keep the IDs of the areas they surround) lies over the areas and takes none.</summary>
         Private Sub SetShownShapes(ByVal context As DrawContext)
             For iLayer As Integer = moLayers.Count - 1 To 0 Step -1
                 Dim oLayer As Layer = moLayers(iLayer)
-                If Not IsLayerShown(oLayer) Then Continue For
+                If Not IsLayerShown(oLayer) OrElse oLayer.LayerType = ShapeType.PolygonBuffer Then Continue For
                 For Each oShape As Shape In oLayer.Records.Values
                     If context.Shown.ContainsKey(oShape.AreaId) OrElse IsCovered(context, iLayer, oShape.Centroid) Then Continue For
                     context.Shown.Add(oShape.AreaId, New KeyValuePair(Of Layer, Shape)(oLayer, oShape))

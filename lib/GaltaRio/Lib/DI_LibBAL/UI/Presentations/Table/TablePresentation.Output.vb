@@ -67,6 +67,29 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Table
             Return fileName
         End Function
 
+        ''' <summary>
+        ''' Adds the sheet a saved table keeps after the table for the gallery's import, named as
+        ''' the language text DATA, unless the workbook has it: the presentation's rows by their
+        ''' row and column fields and data value (Presentation.InsertSelectionSheet).
+        ''' </summary>
+        Friend Sub WriteDataSheet(ByVal book As IWorkbook)
+            Dim sName As String = DILanguage.GetLanguageString("DATA")
+            If String.IsNullOrEmpty(sName) Then sName = "Data"
+            If moPresentationData Is Nothing OrElse book.Worksheets(sName) IsNot Nothing Then Exit Sub
+            Dim sheet As IWorksheet = book.Worksheets.Add()
+            sheet.Name = sName
+            Dim dtData As DataTable = moPresentationData.ToTable()
+            Dim sIds As List(Of String) = FieldIdsIn(moFields.Rows, dtData)
+            sIds.AddRange(FieldIdsIn(moFields.Columns, dtData))
+            sIds.Add(DATA_VALUE)
+            For c As Integer = 0 To sIds.Count - 1
+                sheet.Cells(0, c).Value = dtData.Columns(sIds(c)).Caption
+                For r As Integer = 0 To dtData.Rows.Count - 1
+                    sheet.Cells(r + 1, c).Value = Convert.ToString(dtData.Rows(r)(sIds(c)), CultureInfo.InvariantCulture)
+                Next
+            Next
+        End Sub
+
         Private Sub WriteTable(ByVal sheet As IWorksheet)
             Dim dtData As DataTable = moPresentationData.ToTable()
             Dim sRowIds As List(Of String) = FieldIdsIn(moFields.Rows, dtData)
@@ -170,7 +193,7 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Table
                         WriteCell(sheet, iBodyRow, iEndColumn + i, sText, EndColumnFont(oEndColumns(i)), True, StringAlignment.Near)
                         oTableRow(iEndColumn + i) = sText
                     Next
-                    ApplyLevelFormat(sheet, iBodyRow, oRow, iColumnCount)
+                    ApplyLevelFormat(sheet, iBodyRow, oRow, iFirstData, iColumnCount)
                     oPrevious = oRow
                     iDataRowIndex += 1
                 End If
@@ -571,8 +594,11 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Table
             End Select
         End Function
 
-        ''' <summary>The format of the row's area level (reports), over the whole row.</summary>
-        Private Sub ApplyLevelFormat(ByVal sheet As IWorksheet, ByVal sheetRow As Integer, ByVal row As TableRow, ByVal columnCount As Integer)
+        ''' <summary>
+        ''' The format of the row's area level over the whole row, the data keeping their own
+        ''' alignment; a level whose data the report's layout does not view shows none.
+        ''' </summary>
+        Private Sub ApplyLevelFormat(ByVal sheet As IWorksheet, ByVal sheetRow As Integer, ByVal row As TableRow, ByVal firstData As Integer, ByVal columnCount As Integer)
             If TemplateStyle.LevelFormat.Count = 0 Then Exit Sub
             Dim oCell As DataRowView = FirstCell(row)
             If oCell Is Nothing OrElse Not oCell.Row.Table.Columns.Contains(AREA_LEVEL) OrElse IsDBNull(oCell(AREA_LEVEL)) Then Exit Sub
@@ -581,6 +607,10 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Table
             Dim oSetting As FontSetting = oFormat.FontSetting
             Dim oRange As IRange = sheet.Cells(sheetRow, 0, sheetRow, columnCount - 1)
             ApplyFont(oRange, oSetting, True, oSetting.TextAlignment, Color.Empty)
+            Dim oData As IRange = sheet.Cells(sheetRow, firstData, sheetRow, columnCount - 1)
+            oData.HorizontalAlignment = If(TemplateStyle.ContentSetting.FontTemplate.TextAlignment = StringAlignment.Near, HAlign.Left, If(TemplateStyle.ContentSetting.FontTemplate.TextAlignment = StringAlignment.Far, HAlign.Right, HAlign.Center))
+            Dim oReportLevel As AreaLevelFormat = TableReport.LevelFormat(oFormat.LevelName)
+            If oReportLevel IsNot Nothing AndAlso Not oReportLevel.ShowDataValues Then oData.Value = Nothing
             If oSetting.BorderStyle <> FontSetting.CellBorderStyle.None Then
                 oRange.Borders.LineStyle = LineStyle.Continuous
                 oRange.Borders.Weight = If(oSetting.BorderSize >= 3, BorderWeight.Thick, If(oSetting.BorderSize = 2, BorderWeight.Medium, BorderWeight.Thin))
