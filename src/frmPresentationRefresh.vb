@@ -1085,6 +1085,10 @@ Public Class frmPresentationRefresh
                     refreshedPresentationPath = GenerateIUSReport(ImageInfo, basePresentation)
 
                 End If
+                ' The single refresh swaps the pictures in the open report, which is saved over it.
+                moAdvanceReportSpreadSheet.GetLock()
+                moAdvanceReportSpreadSheet.ActiveWorkbook.SaveAs(_FilePath, FileFormat.Excel8)
+                moAdvanceReportSpreadSheet.ReleaseLock()
 
 
             End If

@@ -191,6 +191,27 @@ Namespace Reports
         End Sub
 
         <Fact>
+        Public Sub RefreshRewritesTheReportWithTheRegeneratedPresentation()
+            Program.Start()
+            ' A gallery table of the program's database, as the table window saves it.
+            Dim sPresentation As String = Gallery.SamplePresentation.WriteTable([Global].goDIConnection.ConnectionStringParameters, NewFolder(), "Mortality", 4, "1,2,3,4", 4)
+            Dim sReport As String = WriteAdvancedReport(Path.Combine([Global].gsFldrReports, "Refreshed book.xls"), sPresentation)
+            Try
+                Using oForm As New frmReports()
+                    oForm.Show()
+                    oForm.RtlTCReports.SelectedIndex = 1
+                    Pick(oForm.dgvAdvancedReport, "Refreshed book")
+                    Assert.Equal(1, Gallery.GalleryFormTests.Answer(Of frmPresentationRefresh)(Sub(f) f.btnSave.PerformClick(), Sub() Click(oForm, GaltaRio.UC.DI_UCToolbarControl.ButtonTypes.bbRefresh)))
+                End Using
+                ' The report's picture now stands for the presentation made again beside the first.
+                Dim sNames As String() = SpreadsheetGear.Factory.GetWorkbook(sReport).Worksheets(0).Shapes.Cast(Of SpreadsheetGear.Shapes.IShape)().Select(Function(s) s.Name).ToArray()
+                Assert.Contains(sNames, Function(n) n <> sPresentation AndAlso Path.GetDirectoryName(n) = Path.GetDirectoryName(sPresentation) AndAlso File.Exists(n))
+            Finally
+                File.Delete(sReport)
+            End Try
+        End Sub
+
+        <Fact>
         Public Sub ReportViewShowsTheWorkbookWithItsPictures()
             Program.Start()
             Dim sReport As String = WriteAdvancedReport(Path.Combine(NewFolder(), "Book.xls"), WritePresentation(NewFolder(), "Mortality"))
