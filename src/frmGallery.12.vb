@@ -21,7 +21,7 @@ Partial Public Class frmGallery
                 ' video, and otherwise nothing happens.
                 If (PresPath.EndsWith(".xls")) Then
                     Dim obj_frm As New frmGalleryOpenPresentation(PresPath, GalleryPresentaions)
-                    obj_frm.Show()
+                    obj_frm.Show(Me)
                     obj_frm.BringToFront()
                 Else
                     If IsDIBook(PresPath) Then
