@@ -152,6 +152,17 @@ Public Class frmMapCFL
         olanguage = Nothing
     End Sub
 
+    ''' <summary>
+    ''' A copy of the column with a header cell and a cell style of its own, as Clone gives on .NET;
+    ''' Mono's Clone shares both with the original, so every copy would show the last header text.
+    ''' </summary>
+    Private Shared Function CloneColumn(ByVal column As DataGridViewColumn) As DataGridViewColumn
+        Dim oColumn As DataGridViewColumn = CType(column.Clone, DataGridViewColumn)
+        oColumn.HeaderCell = CType(column.HeaderCell.Clone, DataGridViewColumnHeaderCell)
+        oColumn.DefaultCellStyle = column.DefaultCellStyle.Clone
+        Return oColumn
+    End Function
+
     Private Sub SetDataGrid()
         ' mbFormLoad is cleared while the grid is rebuilt so the selection and cell handlers do
         ' not react to a half-built grid. It is set again at the end.
@@ -164,21 +175,21 @@ Public Class frmMapCFL
         oTextColTemp.Visible = False
         ' Column 0 holds the hidden FeatureCol key, 1 the caption, 2 the symbol, 3 the label and 4
         ' the fill. The click and Delete-key handlers depend on these positions.
-        dgvCFL.Columns.Add(oTextColTemp.Clone)
+        dgvCFL.Columns.Add(CloneColumn(oTextColTemp))
         oTextColTemp.Visible = True
         ' The three fixed columns take 90 pixels each (270), and 20 more are left free. With the
         ' designer width of 501, the caption column gets 211.
         oTextColTemp.Width = dgvCFL.Width - 270 - 20
-        dgvCFL.Columns.Add(oTextColTemp.Clone)
+        dgvCFL.Columns.Add(CloneColumn(oTextColTemp))
         oImgColTemp.HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
         ' The alignment is set after the caption column was cloned, so only the label column is
         ' centred.
         oTextColTemp.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
         oImgColTemp.Width = 90
         oTextColTemp.Width = 90
-        dgvCFL.Columns.Add(oImgColTemp.Clone)
-        dgvCFL.Columns.Add(oTextColTemp.Clone)
-        dgvCFL.Columns.Add(oImgColTemp.Clone)
+        dgvCFL.Columns.Add(CloneColumn(oImgColTemp))
+        dgvCFL.Columns.Add(CloneColumn(oTextColTemp))
+        dgvCFL.Columns.Add(CloneColumn(oImgColTemp))
         dgvCFL.Columns(1).HeaderText = cboCriteria.Text
         dgvCFL.Columns(2).HeaderText = oColHeader.Symbol
         dgvCFL.Columns(3).HeaderText = oColHeader.Label
