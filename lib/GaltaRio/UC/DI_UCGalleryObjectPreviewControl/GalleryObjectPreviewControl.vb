@@ -66,6 +66,7 @@ Namespace GaltaRio.UC.DI_UCGalleryObjectPreviewControl
             If picPreview.Image IsNot Nothing Then picPreview.Image.Dispose()
             picPreview.Image = Nothing
             Dim sThumbnail As String = Path.ChangeExtension(msPresentationPath, ".jpg")
+            If sType = GalleryCatalogue.TYPE_BOOK AndAlso Directory.Exists(msPresentationPath) Then sThumbnail = Path.Combine(msPresentationPath, New Search.DIBookInfo(msPresentationPath).CoverPagePath)
             If File.Exists(sThumbnail) Then
                 Using oStream As New MemoryStream(File.ReadAllBytes(sThumbnail))
                     picPreview.Image = New Bitmap(Image.FromStream(oStream))

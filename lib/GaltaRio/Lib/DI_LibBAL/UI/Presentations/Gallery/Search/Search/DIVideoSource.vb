@@ -17,9 +17,14 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Gallery.Search.Search
             End Get
         End Property
 
-        ''' <summary>Writes the video's first frame as a picture and returns the picture's path.</summary>
+        ''' <summary>
+        ''' Writes the video's first frame as a picture beside the video, named as the video with
+        ''' ".jpg" as a workbook's thumbnail is, unless that picture is there already; returns its path.
+        ''' </summary>
         Public Function GetFirstVideoFrame() As String
-            Throw New NotImplementedException()
+            Dim sFrame As String = IO.Path.ChangeExtension(msVideoFile, ".jpg")
+            If Not IO.File.Exists(sFrame) Then VideoDecoder.FrameGrabber.SaveFirstFrame(msVideoFile, sFrame)
+            Return sFrame
         End Function
 
     End Class
