@@ -162,12 +162,16 @@ Namespace GaltaRio.UC.DI_UCTreeControl
             If TreeType = TreeType.ListDataFilterTree Then Exit Sub
 
             Dim bIUS As Boolean = ShowIUS OrElse TreeType = TreeType.IUS
+            ' Without "show indicators with missing data" only the indicators (IUS) that have data are listed.
+            Dim oWithData As List(Of String) = Nothing
+            If DIUserPreference IsNot Nothing AndAlso DIUserPreference.Indicator.ShowIndicatorWithData Then oWithData = NIdsWithData(If(bIUS, "D.IUSNId", "IUS.Indicator_NId"), New UserSelection)
             For Each oRow As DataRow In DBConnection.ExecuteDataTable(DBQueries.IUS.GetIUSOfICType(IndicatorClassificationType)).Rows
                 Dim oParent As TreeNode = Nothing
                 If Not oICNodes.TryGetValue(oRow("IC_NId").ToString(), oParent) Then Continue For
                 Dim sIndicator As String = oRow("Indicator_NId").ToString()
                 If SearchNIds IsNot Nothing AndAlso Not SearchNIds.Contains(sIndicator) Then Continue For
                 Dim sNId As String = If(bIUS, oRow("IUSNId").ToString(), sIndicator)
+                If oWithData IsNot Nothing AndAlso Not oWithData.Contains(sNId) Then Continue For
                 If oParent.Nodes.ContainsKey(ELEMENT_NODE & sNId) Then Continue For
                 Dim sName As String = oRow("Indicator_Name").ToString()
                 If bIUS Then sName &= ", " & oRow("Unit_Name").ToString() & ", " & oRow("Subgroup_Val").ToString()
@@ -249,6 +253,18 @@ Namespace GaltaRio.UC.DI_UCTreeControl
         Private Shared Sub AddNode(ByVal nodes As TreeNodeCollection, ByVal key As String, ByVal name As String, ByVal nid As Integer, ByVal parentNId As Integer)
             nodes.Add(NewNode(key, name, nid, parentNId))
         End Sub
+
+        ''' <summary>
+        ''' The distinct values of a column of the data (D.Area_NId, D.IUSNId, IUS.Indicator_NId,
+        ''' D.Source_NId) that the selection given holds.
+        ''' </summary>
+        Friend Function NIdsWithData(ByVal column As String, ByVal selection As UserSelection) As List(Of String)
+            Dim oNIds As New List(Of String)
+            For Each oRow As DataRow In DBConnection.ExecuteDataTable("SELECT DISTINCT " & column & DBQueries.DataIUSFrom() & " WHERE " & DBQueries.SelectionFilter(selection)).Rows
+                oNIds.Add(oRow(0).ToString())
+            Next
+            Return oNIds
+        End Function
 
         Friend Shared Function SplitNIds(ByVal nids As String) As List(Of String)
             Dim oResult As New List(Of String)

@@ -25,7 +25,6 @@ Namespace GaltaRio.UC.DI_UCTreeSelectionControl
         Public Property IsRTL As Boolean
         Public Property LinesPerPage As Integer = 50
         Public Property Paging As Boolean
-        Public Property ShowAutoSelector As Boolean
         Public Property ShowSearchIcon As Boolean
         Public Property TempFolderPath As String
         Public Property UserPrefences As UserPreference
@@ -49,6 +48,7 @@ Namespace GaltaRio.UC.DI_UCTreeSelectionControl
         Private WithEvents lvwSelected As New ListView
         Private WithEvents btnRemove As New Button
         Private WithEvents btnRemoveAll As New Button
+        Private WithEvents btnAutoSelect As New Button
         Private WithEvents tvTree As TreeView
         Private moConnection As DIConnection
         Private moQueries As DIQueries
@@ -58,6 +58,7 @@ Namespace GaltaRio.UC.DI_UCTreeSelectionControl
         Private mbDockToHorizontal As Boolean
         Private mbShowAreaLevelSelector As Boolean
         Private mbShowAreaMap As Boolean
+        Private mbShowAutoSelector As Boolean
         ' Set while the code itself checks tree nodes or fills the level list.
         Private mbUpdating As Boolean
 
@@ -79,7 +80,9 @@ Namespace GaltaRio.UC.DI_UCTreeSelectionControl
             cboAreaLevel.DropDownStyle = ComboBoxStyle.DropDownList
             cboAreaLevel.Width = 160
             cboAreaLevel.Visible = False
-            pnlAvailableTop.Controls.AddRange(New Control() {lblAvailable, chkIUS, cboAreaLevel})
+            btnAutoSelect.AutoSize = True
+            btnAutoSelect.Visible = False
+            pnlAvailableTop.Controls.AddRange(New Control() {lblAvailable, chkIUS, cboAreaLevel, btnAutoSelect})
             scMain.Panel1.Controls.Add(moTree)
             scMain.Panel1.Controls.Add(moMap)
             scMain.Panel1.Controls.Add(pnlAvailableTop)
@@ -202,6 +205,17 @@ Namespace GaltaRio.UC.DI_UCTreeSelectionControl
             Set(ByVal value As Boolean)
                 mbShowAreaLevelSelector = value
                 cboAreaLevel.Visible = value AndAlso IsAreaTree()
+            End Set
+        End Property
+
+        ''' <summary>Shows the auto-select button, which selects the listed elements that have data for the rest of the user selection.</summary>
+        Public Property ShowAutoSelector() As Boolean
+            Get
+                Return mbShowAutoSelector
+            End Get
+            Set(ByVal value As Boolean)
+                mbShowAutoSelector = value
+                btnAutoSelect.Visible = value
             End Set
         End Property
 
@@ -338,6 +352,7 @@ Namespace GaltaRio.UC.DI_UCTreeSelectionControl
             btnRemove.Text = CommonUtility.LanguageText("REMOVEHIGHLIGHTED", "Remove highlighted")
             btnRemoveAll.Text = CommonUtility.LanguageText("REMOVEALL", "Remove all")
             chkIUS.Text = CommonUtility.LanguageText("IUS", "IUS")
+            btnAutoSelect.Text = CommonUtility.LanguageText("AUTO_SELECT", "Auto select")
         End Sub
 
 #End Region
@@ -507,6 +522,34 @@ Namespace GaltaRio.UC.DI_UCTreeSelectionControl
 
         Private Sub btnRemoveAll_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnRemoveAll.Click
             ClearAllSelectedItems()
+        End Sub
+
+        ''' <summary>
+        ''' Selects the listed elements that have data for the rest of the user selection: the
+        ''' areas with data of the selected indicators, time periods and sources, and so on.
+        ''' </summary>
+        Private Sub btnAutoSelect_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnAutoSelect.Click
+            If moConnection Is Nothing OrElse UserPrefences Is Nothing Then Exit Sub
+            Dim oRest As Global.GaltaRio.Lib.DI_LibDAL.UserSelection.UserSelection = CType(UserPrefences.UserSelection.Clone(), Global.GaltaRio.Lib.DI_LibDAL.UserSelection.UserSelection)
+            Dim sColumn As String
+            If IsIndicatorTree() Then
+                oRest.IndicatorNIds = String.Empty
+                sColumn = If(mbShowIUS OrElse meTreeType = TreeType.IUS, "D.IUSNId", "IUS.Indicator_NId")
+            ElseIf IsAreaTree() Then
+                oRest.AreaNIds = String.Empty
+                sColumn = "D.Area_NId"
+            Else
+                oRest.SourceNIds = String.Empty
+                sColumn = "D.Source_NId"
+            End If
+            Dim oWithData As List(Of String) = moTree.NIdsWithData(sColumn, oRest)
+            moSelectedNIds.Clear()
+            For Each oNode As TreeNode In TreeControl.AllNodes(tvTree.Nodes)
+                If Not oNode.Name.StartsWith(TreeControl.ELEMENT_NODE) Then Continue For
+                Dim sNId As String = CType(oNode.Tag, NodeInfo).NId.ToString()
+                If oWithData.Contains(sNId) AndAlso Not moSelectedNIds.Contains(sNId) Then moSelectedNIds.Add(sNId)
+            Next
+            SelectionChanged()
         End Sub
 
         Private Sub chkIUS_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles chkIUS.CheckedChanged
