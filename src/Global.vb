@@ -714,7 +714,9 @@ Public Module [Global]
             End Try
 
             ' Exceptions above are shown and then shutdown continues, so the message loop
-            ' still ends.
+            ' still ends. Under Mono, Exit from inside a modal dialog (the About box's live update)
+            ' ends only the dialog's loop; the main loop then ends when it next runs idle.
+            AddHandler Application.Idle, Sub(sender As Object, e As EventArgs) Application.Exit()
             Application.Exit()
         End If
 

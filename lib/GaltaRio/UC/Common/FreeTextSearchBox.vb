@@ -52,16 +52,18 @@ Namespace GaltaRio.UC.Common
             txtSearch.Text = String.Empty
         End Sub
 
-        ''' <summary>Loads the words searched before (an XML list of Item elements).</summary>
+        ''' <summary>
+        ''' Adds the words searched before (an XML list of Item elements) to the list; the words
+        ''' searched in this session stay (the file is written at exit).
+        ''' </summary>
         Public Sub LoadAutoComplete(ByVal fileName As String)
             msAutoCompleteFile = fileName
-            txtSearch.AutoCompleteCustomSource.Clear()
             If String.IsNullOrEmpty(fileName) OrElse Not File.Exists(fileName) Then Exit Sub
             Try
                 Dim oDoc As New XmlDocument
                 oDoc.Load(fileName)
                 For Each oNode As XmlNode In oDoc.SelectNodes("/AutoComplete/Item")
-                    txtSearch.AutoCompleteCustomSource.Add(oNode.InnerText)
+                    If Not txtSearch.AutoCompleteCustomSource.Contains(oNode.InnerText) Then txtSearch.AutoCompleteCustomSource.Add(oNode.InnerText)
                 Next
             Catch ex As XmlException
                 ' An unreadable list starts empty and is written anew on save.
