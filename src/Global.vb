@@ -71,12 +71,6 @@ Public Module [Global]
     Public Const SndPurge As Integer = 64
     Public Const SndSync As Integer = 0
 
-    Public Declare Auto Function PlaySound Lib "winmm.dll" (ByVal name As String, ByVal hmod As Integer, ByVal flags As Integer) As Integer
-    ''' <summary>
-    ''' This overload passes a byte array in place of a file name.
-    ''' </summary>
-    Public Declare Auto Function PlaySound Lib "winmm.dll" (ByVal name() As Byte, ByVal hmod As Integer, ByVal flags As Integer) As Integer
-
     <DllImport("User32.dll", EntryPoint:="SendMessage")>
     Public Function SendMessage(ByVal hWnd As IntPtr, ByVal Msg As Integer, ByVal wParam As Integer, ByVal lParam As Integer) As IntPtr
     End Function
