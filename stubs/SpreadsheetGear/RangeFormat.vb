@@ -1,6 +1,6 @@
 ' Stand-in for SpreadsheetGear (the in-memory workbook engine): the format of a range (font,
-' fill, alignment, wrapping, number format, borders, column width) and merging. Setting a format
-' sets it on every cell of the range; reading it gives the top left cell's.
+' fill, alignment, wrapping, number format, borders, column width), merging and clearing. Setting
+' a format sets it on every cell of the range; reading it gives the top left cell's.
 Namespace SpreadsheetGear
 
     Partial Public Interface IRange
@@ -15,6 +15,7 @@ Namespace SpreadsheetGear
         Property NumberFormat As String
         Property ColumnWidth As Double
         Sub Merge()
+        Sub Clear()
     End Interface
 
     Public Interface IFont
@@ -129,6 +130,13 @@ Namespace SpreadsheetGear
             Dim loArea As Rectangle = Rectangle.FromLTRB(miColumn1, miRow1, miColumn2 + 1, miRow2 + 1)
             moSheet.Merges.RemoveAll(Function(m) m.IntersectsWith(loArea))
             moSheet.Merges.Add(loArea)
+        End Sub
+
+        ''' <summary>Empties the range: the values and formats of its cells, and the merged areas it overlaps.</summary>
+        Public Sub Clear() Implements IRange.Clear
+            Dim loArea As Rectangle = Rectangle.FromLTRB(miColumn1, miRow1, miColumn2 + 1, miRow2 + 1)
+            moSheet.RemoveCells(loArea)
+            moSheet.Merges.RemoveAll(Function(m) m.IntersectsWith(loArea))
         End Sub
 
 #Region " Font "

@@ -279,6 +279,13 @@ Namespace SpreadsheetGear
             Return loCell
         End Function
 
+        ''' <summary>Drops the written cells inside an area (X column, Y row).</summary>
+        Friend Sub RemoveCells(ByVal area As Rectangle)
+            For Each loCell As Cell In New List(Of Cell)(moCells.Values)
+                If area.Contains(loCell.Column, loCell.Row) Then moCells.Remove(Key(loCell.Row, loCell.Column))
+            Next
+        End Sub
+
         Friend ReadOnly Property AllCells As IEnumerable(Of Cell)
             Get
                 Return moCells.Values

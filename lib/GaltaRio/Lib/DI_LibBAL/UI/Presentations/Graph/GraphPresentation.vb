@@ -107,14 +107,13 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Graph
         ''' <summary>
         ''' Writes the table into the workbook folder\fileName (a copy of the graph template), adds
         ''' the chart over it, applies GraphAppearence and returns the workbook's file name ("" when
-        ''' no table was written).
+        ''' there is no data).
         ''' </summary>
         Public Function GenerateGraph(ByVal folder As String, ByVal fileName As String) As String
-            Dim sFileName As String = TablePresentation.GeneratePresentation(folder, fileName)
-            If String.IsNullOrEmpty(sFileName) Then Return String.Empty
-            CreateChartAndSetDataRange(Path.Combine(folder, sFileName))
-            ApplyTemplate(Path.Combine(folder, sFileName))
-            Return sFileName
+            If TablePresentation.PresentationDataRowCount = 0 Then Return String.Empty
+            CreateChartAndSetDataRange(Path.Combine(folder, fileName))
+            ApplyTemplate(Path.Combine(folder, fileName))
+            Return fileName
         End Function
 
         ''' <summary>Writes the chart picture (PNG, Width by Height) into the folder and returns the picture's file name.</summary>
@@ -142,19 +141,25 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Graph
         End Sub
 
         ''' <summary>
-        ''' Puts a new chart of SpreadsheetGearChartType, Width by Height (600 by 400 at least, so
-        ''' that smaller pictures are the chart shrunk), over the table of a saved workbook.
+        ''' Writes the table of the presentation's data anew on sheet TablePresentation.XLSSheetIndex
+        ''' of a saved workbook and sets the chart of SpreadsheetGearChartType over it: the chart the
+        ''' workbook has (a copy of a saved graph, refreshed, keeps its format), else a new one,
+        ''' Width by Height (600 by 400 at least, so that smaller pictures are the chart shrunk).
         ''' </summary>
         Public Sub CreateChartAndSetDataRange(ByVal workbookFileNameWPath As String)
             Dim oWorkbook As IWorkbook = Factory.GetWorkbook(workbookFileNameWPath)
             Try
+                Do While oWorkbook.Worksheets.Count <= TablePresentation.XLSSheetIndex
+                    oWorkbook.Worksheets.Add()
+                Loop
+                Dim oTable As IWorksheet = oWorkbook.Worksheets(TablePresentation.XLSSheetIndex)
+                oTable.Cells.Clear()
+                TablePresentation.WriteTable(oTable)
                 Dim oSheet As IWorksheet = oWorkbook.Worksheets(CHART_SHEET_INDEX)
-                For Each oShape As IShape In oSheet.Shapes
-                    oShape.Delete()
-                Next
-                Dim oChart As IChart = oSheet.Shapes.AddChart(10, 10, Math.Max(Width, 600) * 0.75, Math.Max(Height, 400) * 0.75).Chart
-                oChart.SetSourceData(oWorkbook.Worksheets(TablePresentation.XLSSheetIndex).UsedRange, RowCol.Columns)
-                oChart.ChartType = SpreadsheetGearChartType
+                Dim oShape As IShape = FirstChart(oWorkbook)
+                If oShape Is Nothing Then oShape = oSheet.Shapes.AddChart(10, 10, Math.Max(Width, 600) * 0.75, Math.Max(Height, 400) * 0.75)
+                oShape.Chart.SetSourceData(oTable.UsedRange, RowCol.Columns)
+                oShape.Chart.ChartType = SpreadsheetGearChartType
                 oSheet.Select()
                 oWorkbook.Save()
             Finally

@@ -90,7 +90,7 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Table
             Next
         End Sub
 
-        Private Sub WriteTable(ByVal sheet As IWorksheet)
+        Friend Sub WriteTable(ByVal sheet As IWorksheet)
             Dim dtData As DataTable = moPresentationData.ToTable()
             Dim sRowIds As List(Of String) = FieldIdsIn(moFields.Rows, dtData)
             Dim sColumnIds As List(Of String) = FieldIdsIn(moFields.Columns, dtData)
