@@ -253,10 +253,10 @@ Partial Public Class frmGraphWizard
             Dim templateFileWithPath As String
             templateFileWithPath = presentationFileWithPath
             ' For a file that is not a graph presentation, the existence check uses a sibling name
-            ' instead. For example, "Pop.xls" is checked as "Pop - graph.xls" in
+            ' instead. For example, "Pop.xls" is checked as "Pop - Graph.xls" in
             ' _PresentationPath. Duplicate checking is then turned off.
             If Presentation.GetPresentationType(presentationFileWithPath) <> GaltaRio.Lib.DI_LibBAL.UI.Presentations.Presentation.PresentationType.Graph Then
-                templateFileWithPath = Path.Combine(_PresentationPath, Path.GetFileNameWithoutExtension(presentationFileWithPath) & " - graph" & Path.GetExtension(presentationFileWithPath))
+                templateFileWithPath = Path.Combine(_PresentationPath, Path.GetFileNameWithoutExtension(presentationFileWithPath) & " - Graph" & Path.GetExtension(presentationFileWithPath))
                 checkDuplicacy = False
             End If
             If _WizardMode <> Presentation.WizardMode.Default Then
