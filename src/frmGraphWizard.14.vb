@@ -253,7 +253,7 @@ Partial Public Class frmGraphWizard
                         ' A new file is built from the graph template in stock Temp\Graph. The
                         ' chart range starts at row 0 and ends at DataTableRowCount.
                         clsExcel.LoadTemplate([Global].goExcel, [Global].gsFldrGraphTemplate, Path.Combine(Path.Combine([Global].gsFldrStock, "Temp\Graph\"), _ExcelFileName))
-                        clsExcel.DefineChartRange([Global].goExcel, [Global].gsFldrStock + "temp\Graph\" + _ExcelFileName, _DbUserPreference.Chart.ChartType, GraphPresentation.TablePresentation.Title, GraphPresentation.TablePresentation.Subtitle, 0, GraphPresentation.TablePresentation.DataTableRowCount, [Global].GetLngStringValue([Global].GetLanguageFile(), "GRAPH"), "")
+                        clsExcel.DefineChartRange([Global].goExcel, [Global].gsFldrStock + "Temp\Graph\" + _ExcelFileName, _DbUserPreference.Chart.ChartType, GraphPresentation.TablePresentation.Title, GraphPresentation.TablePresentation.Subtitle, 0, GraphPresentation.TablePresentation.DataTableRowCount, [Global].GetLngStringValue([Global].GetLanguageFile(), "GRAPH"), "")
                         clsExcel.LegendFormatting([Global].goExcel, GraphPresentation)
                         clsExcel.SetLegendColor([Global].goExcel, _DbUserPreference.Chart.ChartType)
                     End If
@@ -284,7 +284,7 @@ Partial Public Class frmGraphWizard
                         mxlBook = [Global].goExcel.ExcelApp.ActiveWorkbook
                     Else
                         [Global].goExcel.CloseWorkbook()
-                        mxlBook = [Global].goExcel.ExcelApp.Workbooks.Open([Global].gsFldrStock + "temp\Graph\" + _ExcelFileName)
+                        mxlBook = [Global].goExcel.ExcelApp.Workbooks.Open([Global].gsFldrStock + "Temp\Graph\" + _ExcelFileName)
                     End If
 
                     ' Select the first sheet and then the first chart so the chart is what appears

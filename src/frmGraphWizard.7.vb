@@ -26,7 +26,7 @@ Partial Public Class frmGraphWizard
 
     Friend Const GRAPH_CACHE As String = "Graph.xls"
     Private AvoidGraphGeneration As Boolean
-    Private IsGenerateNewExcelFile As Boolean
+    Private IsGenerateNewExcelFile As Boolean = True
     Private _ExcelFileName As String
 
     Private Sub SortDown(ByVal lst As ListView)

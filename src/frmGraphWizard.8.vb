@@ -151,7 +151,7 @@ Partial Public Class frmGraphWizard
 
                     If _DbUserPreference.General.ShowExcel Then
                         If IsGenerateNewExcelFile Then
-                            goExcel.DefineChartRange(gsFldrStock + "temp\Graph\" + _ExcelFileName, _DbUserPreference.Chart.ChartType, GraphPresentation.TablePresentation.Title, GraphPresentation.TablePresentation.Subtitle, 0, GraphPresentation.TablePresentation.DataTableRowCount, GetLngStringValue(GetLanguageFile(), "GRAPH"), "")
+                            goExcel.DefineChartRange(gsFldrStock + "Temp\Graph\" + _ExcelFileName, _DbUserPreference.Chart.ChartType, GraphPresentation.TablePresentation.Title, GraphPresentation.TablePresentation.Subtitle, 0, GraphPresentation.TablePresentation.DataTableRowCount, GetLngStringValue(GetLanguageFile(), "GRAPH"), "")
                             goExcel.LoadTemplate(gsFldrGraphTemplate, Path.Combine(Path.Combine(gsFldrStock, "Temp\Graph\"), _ExcelFileName))
 
                             goExcel.LegendFormatting(GraphPresentation)
@@ -213,7 +213,7 @@ Partial Public Class frmGraphWizard
                     ' A bare file name is resolved against the temp Graph folder. A name that
                     ' includes a folder is opened as given.
                     If String.IsNullOrEmpty(Path.GetDirectoryName(_ExcelFileName)) Then
-                        mxlBook = goExcel.ExcelApp.Workbooks.Open(gsFldrStock + "temp\Graph\" + _ExcelFileName)
+                        mxlBook = goExcel.ExcelApp.Workbooks.Open(gsFldrStock + "Temp\Graph\" + _ExcelFileName)
                     Else
                         mxlBook = goExcel.ExcelApp.Workbooks.Open(_ExcelFileName)
                     End If

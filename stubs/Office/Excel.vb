@@ -333,6 +333,13 @@ Namespace Microsoft.Office.Interop.Excel
             Book.Save()
         End Sub
 
+        ''' <summary>An entry of the workbook's colour palette, counted from 1, as an OLE colour.</summary>
+        Public ReadOnly Property Colors(ByVal Index As Object) As Object
+            Get
+                Return ColorTranslator.ToOle(Book.Colors(CInt(Index) - 1))
+            End Get
+        End Property
+
         ''' <summary>Saves as .xls, or as a web archive (.mht) for xlWebArchive.</summary>
         Public Sub SaveAs(ByVal Filename As Object, Optional ByVal FileFormat As Object = Nothing)
             If FileFormat IsNot Nothing AndAlso CInt(FileFormat) = XL_WEB_ARCHIVE Then

@@ -1,6 +1,7 @@
 ' Stand-in for SpreadsheetGear (the in-memory workbook engine): charts over a range of a
 ' worksheet, drawn with System.Drawing (columns, bars, lines, pie, radar) with a title, a legend,
-' axes, gridlines and data labels, each formatted by the caller.
+' axes, gridlines and data labels, each formatted by the caller, and in the palette's colours or
+' the series colours the caller gives.
 Imports System.Drawing.Drawing2D
 Imports System.Globalization
 
@@ -324,6 +325,9 @@ Namespace SpreadsheetGear.Charts
         Private ReadOnly moPlotArea As New ChartElement(Color.Empty, Color.Empty)
         Private ReadOnly moDataLabelFont As New ChartFont()
 
+        ''' <summary>Colours given to series (to a pie's slices) by their index, in place of the palette's.</summary>
+        Friend ReadOnly SeriesColors As New Dictionary(Of Integer, Color)()
+
         Public Sub New(ByVal sheet As Worksheet)
             moSheet = sheet
         End Sub
@@ -394,6 +398,9 @@ Namespace SpreadsheetGear.Charts
                 New XAttribute("hasTitle", HasTitle), New XAttribute("hasLegend", HasLegend), New XAttribute("hasDataLabels", HasDataLabels),
                 moTitle.ToXml("title"), moLegend.ToXml("legend"), moChartArea.ToXml("chartArea"), moPlotArea.ToXml("plotArea"),
                 moCategoryAxis.ToXml("categoryAxis"), moValueAxis.ToXml("valueAxis"), moDataLabelFont.ToXml("dataLabels"))
+            For Each loPair As KeyValuePair(Of Integer, Color) In SeriesColors
+                loElement.Add(New XElement("seriesColor", New XAttribute("index", loPair.Key), New XAttribute("color", ChartFont.ColorText(loPair.Value))))
+            Next
             If moSourceSheet IsNot Nothing Then
                 loElement.Add(New XAttribute("sourceSheet", moSourceSheet.Name),
                               New XAttribute("source", New Range(moSourceSheet, moSource.Top, moSource.Left, moSource.Bottom - 1, moSource.Right - 1).Address))
@@ -418,6 +425,10 @@ Namespace SpreadsheetGear.Charts
             moCategoryAxis.FromXml(loElement.<categoryAxis>.FirstOrDefault())
             moValueAxis.FromXml(loElement.<valueAxis>.FirstOrDefault())
             moDataLabelFont.FromXml(loElement.<dataLabels>.FirstOrDefault())
+            SeriesColors.Clear()
+            For Each loColor As XElement In loElement.<seriesColor>
+                SeriesColors(CInt(loColor.@index)) = ChartFont.ParseColor(loColor.@color)
+            Next
             If loElement.@sourceSheet IsNot Nothing Then
                 Dim loSheet As IWorksheet = moSheet.Book.Worksheets(loElement.@sourceSheet)
                 If loSheet IsNot Nothing Then SetSourceData(loSheet.Cells(loElement.@source), mePlotBy)
@@ -512,8 +523,18 @@ Namespace SpreadsheetGear.Charts
 
 #Region " Drawing "
 
-        Private Function SeriesColor(ByVal index As Integer) As Color
-            ' The workbook palette's chart fill entries, 24 to 31; past the eighth series they
+        ''' <summary>How many series the chart plots, and how many points (categories) each has.</summary>
+        Friend Sub CountData(ByRef seriesCount As Integer, ByRef pointCount As Integer)
+            Dim loCategories As List(Of String) = Nothing
+            Dim loSeries As List(Of SeriesData) = Nothing
+            ReadData(loCategories, loSeries)
+            seriesCount = loSeries.Count
+            pointCount = loCategories.Count
+        End Sub
+
+        Friend Function SeriesColor(ByVal index As Integer) As Color
+            If SeriesColors.ContainsKey(index) Then Return SeriesColors(index)
+            ' Else the workbook palette's chart fill entries, 24 to 31; past the eighth series they
             ' come back lighter, then darker, by turns.
             Dim loColor As Color = moSheet.Book.Colors(24 + index Mod 8)
             Dim liRound As Integer = index \ 8
