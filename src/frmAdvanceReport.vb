@@ -808,10 +808,11 @@ Public Class frmAdvanceReport
     End Sub
 
     Private Sub picThumbnail_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs)
-        ' The chosen size is used for the picture placed in the report sheet.
+        ' The dialog opens with the picture's size; the chosen size is used for the picture placed
+        ' in the report sheet.
         oImageInfo = New frmPresentationImageSize
         oImageInfo.MapPresentation = (Presentation.GetPresentationType(sender.Tag) = Presentation.PresentationType.Map)
-        oImageInfo.PresentationImageSize = FormThumbnailSize
+        oImageInfo.PresentationImageSize = CType(sender, PictureBox).BackgroundImage.Size
         If oImageInfo.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
             FormThumbnailSize = oImageInfo.PresentationImageSize
             MapThumbnailSize = oImageInfo.PresentationImageSize

@@ -212,6 +212,9 @@ Partial Public Class frmCalculates
                 oView.AllowNew = False
                 oView.AllowDelete = False
                 .DataSource = oView
+                ' Mono's check-box column starts as if it were editing row 0, unticked, and would
+                ' show and write that; ending the edit leaves the row its own value.
+                .EndEdit(.TableStyles("tblWeight").GridColumnStyles("HighIsGood"), 0, True)
             End With
 
         ElseIf meWizardType = WizardType.TransformUnit Then

@@ -2393,6 +2393,10 @@ Partial Public Class frmCalculates
         'frmCalculates
         '
         Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
+        ' Mono scales the controls by this base size against its own font (plus 0.08) on Load,
+        ' and PageFormatting sets the form's size back, so the steps' lower rows would sit under
+        ' the navigation bar; the designed sizes are kept, as .NET keeps them at this font.
+        Me.AutoScale = False
         Me.ClientSize = New System.Drawing.Size(740, 526)
         Me.Controls.Add(Me.pnlCalculate)
         Me.Controls.Add(Me.pnl4)

@@ -752,7 +752,7 @@ Public Class frmReportSettings
             ' If the query throws, the catch leaves this empty table in place. AddSourceData then
             ' reports no data instead of showing rows from an earlier query.
             dtIUSSource = New DataTable
-            dtIUSSource = _DbConnection.ExecuteDataTable(_DbQuery.RecommendedSources.GetForRecommendedSourceEntries(TablePresentation.UserPreference.UserSelection.IndicatorNIds, TablePresentation.UserPreference.UserSelection.TimePeriodNIds, TablePresentation.UserPreference.UserSelection.AreaNIds, TablePresentation.UserPreference.UserSelection.SourceNIds))
+            dtIUSSource = _DbConnection.ExecuteDataTable(_DbQuery.RecommendedSources.GetForRecommendedSourceEntries(IndicatorCommaSeparatedNIds, TablePresentation.UserPreference.UserSelection.TimePeriodNIds, TablePresentation.UserPreference.UserSelection.AreaNIds, TablePresentation.UserPreference.UserSelection.SourceNIds))
             ' Merge adds a Boolean "Selected" column, defaulting to True, to the query result.
             ' AcceptChanges then marks the rows as unchanged.
             dtRecSrcNIdColumns.Columns.Add("Selected", Type.GetType("System.Boolean"))

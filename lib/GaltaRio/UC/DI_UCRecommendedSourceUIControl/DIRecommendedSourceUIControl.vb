@@ -53,19 +53,19 @@ Namespace GaltaRio.UC.DI_UCRecommendedSourceUIControl
         ''' data; the ones in the selection's DeletedRanks are unticked.
         ''' </summary>
         Public Sub LoadDIRecommendedSourceUIControl(ByVal userSelection As GaltaRio.Lib.DI_LibDAL.UserSelection.UserSelection, ByVal dbConnection As DIConnection, ByVal dbQueries As DIQueries)
-            Dim sIndicatorNIds As String = userSelection.IndicatorNIds
-            If userSelection.ShowIUS AndAlso Not String.IsNullOrEmpty(sIndicatorNIds) Then
-                ' The query takes indicators: those of the selected IUS.
-                Dim oIndicators As New List(Of String)
-                For Each oRow As DataRow In dbConnection.ExecuteDataTable(dbQueries.IUS.GetIUS(FilterFieldType.NId, sIndicatorNIds, FieldSelection.Minimum)).Rows
-                    If Not oIndicators.Contains(oRow("Indicator_NId").ToString()) Then oIndicators.Add(oRow("Indicator_NId").ToString())
+            Dim sIUSNIds As String = userSelection.IndicatorNIds
+            If Not userSelection.ShowIUS AndAlso Not String.IsNullOrEmpty(sIUSNIds) Then
+                ' The query takes IUS: those of the selected indicators.
+                Dim oIUS As New List(Of String)
+                For Each oRow As DataRow In dbConnection.ExecuteDataTable(dbQueries.IUS.GetIUSFromIndicator(sIUSNIds)).Rows
+                    oIUS.Add(oRow("IUSNId").ToString())
                 Next
-                sIndicatorNIds = String.Join(",", oIndicators.ToArray())
+                sIUSNIds = String.Join(",", oIUS.ToArray())
             End If
             moRanks.Clear()
             moLabels.Clear()
             With userSelection
-                For Each oRow As DataRow In dbConnection.ExecuteDataTable(dbQueries.RecommendedSources.GetForRecommendedSourceEntries(sIndicatorNIds, .TimePeriodNIds, .AreaNIds, .SourceNIds)).Rows
+                For Each oRow As DataRow In dbConnection.ExecuteDataTable(dbQueries.RecommendedSources.GetForRecommendedSourceEntries(sIUSNIds, .TimePeriodNIds, .AreaNIds, .SourceNIds)).Rows
                     If Not IsDBNull(oRow("IC_IUS_Order")) AndAlso Not moRanks.Contains(oRow("IC_IUS_Order").ToString()) Then moRanks.Add(oRow("IC_IUS_Order").ToString())
                     If Not IsDBNull(oRow("IC_IUS_Label")) AndAlso Not moLabels.Contains(oRow("IC_IUS_Label").ToString()) Then moLabels.Add(oRow("IC_IUS_Label").ToString())
                 Next

@@ -54,6 +54,7 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Table
         Private moDBQueries As DIQueries
         Private moPresentationData As DataView
         Private msLanguageFile As String = String.Empty
+        Private msTemplateFileName As String = "None"
 
 #End Region
 
@@ -80,7 +81,22 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Table
         Public Property Subtitle As String = String.Empty
         Public Property PresentationType As Presentation.PresentationType = Presentation.PresentationType.Table
         Public Property PresentationOutputType As PresentationOutputType = PresentationOutputType.XLS
-        Public Property TemplateFileName As String = "None"
+
+        ''' <summary>
+        ''' The style template's name in the Format folder. A standard report's table keeps its own,
+        ''' named after the report's file, so its level formats never reach the data view's template.
+        ''' </summary>
+        Public Property TemplateFileName As String
+            Get
+                Dim sReport As String = If(TableReport Is Nothing, String.Empty, Path.GetFileNameWithoutExtension(TableReport.ReportFileName))
+                If sReport.Length > 0 Then Return sReport
+                Return msTemplateFileName
+            End Get
+            Set(ByVal value As String)
+                msTemplateFileName = value
+            End Set
+        End Property
+
         Public Property TemplateStyle As StyleTemplate = New StyleTemplate()
         Public Property TableReport As TableReportInfo = New TableReportInfo()
         Public Property UserPreference As Global.GaltaRio.Lib.DI_LibBAL.UI.UserPreference.UserPreference

@@ -90,9 +90,11 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Table
 
         ''' <summary>
         ''' Takes the excluded periods out of the selection's periods (all the database's when it
-        ''' names none): NIds and period names; "-1" when none is left (or none was: "-1").
+        ''' names none): NIds and period names; "-1" when none is left (or none was: "-1"). With
+        ''' MRD the selection's data keep each area's most recent period only.
         ''' </summary>
         Public Sub ExcludeTimePeriodsFromUserSelection(ByVal dbConnection As DIConnection, ByVal dbQueries As DIQueries, ByVal userSelection As UserSelection)
+            userSelection.DataViewFilters.MostRecentData = MRD
             If String.IsNullOrEmpty(ExcludeTimePeriods) OrElse userSelection.TimePeriodNIds.Trim() = "-1" Then Exit Sub
             Dim oExcluded As New List(Of String)(ExcludeTimePeriods.Split(","c))
             Dim bSelected As Boolean = userSelection.TimePeriodNIds.Replace(",", String.Empty).Trim().Length > 0
