@@ -297,7 +297,7 @@ Partial Public Class frmGraphWizard
                 ' Removing indicator_name also sends the MD_IND_ fields in the same list back
                 ' to Available. ic_name does the same with MD_SRC_.
                 If boolIndicatorExist Then
-                    For Each item As ListViewItem In CType(sender, GaltaRio.UC.DI_UCRTLControl.RTLListView).Items
+                    For Each item As ListViewItem In CType(sender, GaltaRio.UC.DI_UCRTLControl.RTLListView).Items.Cast(Of ListViewItem)().ToArray()
                         If item.Tag IsNot Nothing Then
                             If item.Tag.ToString.ToUpper.StartsWith("MD_IND_") Then
                                 Me.lstAvl.Items.Add(item.Text).Tag = item.Tag
@@ -308,7 +308,7 @@ Partial Public Class frmGraphWizard
                 End If
 
                 If boolICExist Then
-                    For Each item As ListViewItem In CType(sender, GaltaRio.UC.DI_UCRTLControl.RTLListView).Items
+                    For Each item As ListViewItem In CType(sender, GaltaRio.UC.DI_UCRTLControl.RTLListView).Items.Cast(Of ListViewItem)().ToArray()
                         If item.Tag IsNot Nothing Then
                             If item.Tag.ToString.ToUpper.StartsWith("MD_SRC_") Then
                                 Me.lstAvl.Items.Add(item.Text).Tag = item.Tag
@@ -333,7 +333,7 @@ Partial Public Class frmGraphWizard
                     Next
 
                     If blnRemoveAreas = True Then
-                        For Each item As ListViewItem In CType(sender, GaltaRio.UC.DI_UCRTLControl.RTLListView).Items
+                        For Each item As ListViewItem In CType(sender, GaltaRio.UC.DI_UCRTLControl.RTLListView).Items.Cast(Of ListViewItem)().ToArray()
                             If item.Tag IsNot Nothing Then
                                 If item.Tag.ToString.ToUpper.StartsWith("MD_AREA_") Then
                                     Me.lstAvl.Items.Add(item.Text).Tag = item.Tag

@@ -265,7 +265,7 @@ Partial Public Class frmGraphWizard
                 End If
             Next
             If bIndicatorType = True Then
-                For Each lstItem As ListViewItem In sourceList.Items
+                For Each lstItem As ListViewItem In sourceList.Items.Cast(Of ListViewItem)().ToArray()
                     If Not (lstItem.Tag Is Nothing) Then
                         If (lstItem.Tag.ToString.ToUpper.StartsWith("MD_IND_")) Then
                             lstAvl.Items.Add(lstItem.Text).Tag = lstItem.Tag
@@ -276,7 +276,7 @@ Partial Public Class frmGraphWizard
                 Next
             End If
             If bIcType = True Then
-                For Each lstItem As ListViewItem In sourceList.Items
+                For Each lstItem As ListViewItem In sourceList.Items.Cast(Of ListViewItem)().ToArray()
                     If Not (lstItem.Tag Is Nothing) Then
                         If (lstItem.Tag.ToString.ToUpper.StartsWith("MD_SRC_")) Then
                             lstAvl.Items.Add(lstItem.Text).Tag = lstItem.Tag
@@ -300,7 +300,7 @@ Partial Public Class frmGraphWizard
                 ' Area metadata is returned only when every area_name or area_id in the list is
                 ' being dragged out. If another area field remains, the metadata stays.
                 If bAreaOnly = True Then
-                    For Each lstItem As ListViewItem In sourceList.Items
+                    For Each lstItem As ListViewItem In sourceList.Items.Cast(Of ListViewItem)().ToArray()
                         If Not (lstItem.Tag Is Nothing) Then
                             If (lstItem.Tag.ToString.ToUpper.StartsWith("MD_AREA_")) Then
                                 lstAvl.Items.Add(lstItem.Text).Tag = lstItem.Tag

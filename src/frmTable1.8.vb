@@ -19,7 +19,7 @@ Partial Public Class frmTable1
     Private Sub btnRowRemoveAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRowRemoveAll.Click
         Dim lsv As ListView
         lsv = lstRows
-        For Each lsvItem As ListViewItem In lsv.Items
+        For Each lsvItem As ListViewItem In lsv.Items.Cast(Of ListViewItem)().ToArray()
             ' The item Tag is the key into Fields.All. The model and the Available list view gain
             ' the field together so they stay in step.
             Me.TablePresentation.Fields.Available.Add(Me.TablePresentation.Fields.All.Item(lsvItem.Tag))
@@ -77,7 +77,7 @@ Partial Public Class frmTable1
     Private Sub btnColRemoveAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnColRemoveAll.Click
         Dim lsv As ListView
         lsv = lstColumns
-        For Each lsvItem As ListViewItem In lsv.Items
+        For Each lsvItem As ListViewItem In lsv.Items.Cast(Of ListViewItem)().ToArray()
             Me.TablePresentation.Fields.Available.Add(Me.TablePresentation.Fields.All.Item(lsvItem.Tag))
             Me.lstAvl.Items.Add(lsvItem.Text).Tag = lsvItem.Tag
             lsv.Items.Remove(lsvItem)
