@@ -372,10 +372,16 @@ Partial Public Class frmData
         frmAdvancepivoting.WizardMode = Presentation.WizardMode.BarGraph
         frmAdvancepivoting.ApplyCustomSize = True
         frmAdvancepivoting.miPgNumber = 1
+        ' The dialog's Apply shows the change here at once (the dialog has no table window to
+        ' update; without a row field it refuses, as OK does); closing it shows it again,
+        ' however it was closed.
+        AddHandler frmAdvancepivoting.btnApply.Click, Sub() If TablePresentation.Fields.Rows.Count > 0 Then ShowAdvancePivot()
         frmAdvancepivoting.ShowDialog()
+        ShowAdvancePivot()
+    End Sub
 
-        ' The sort list is rebuilt to match the row fields in their new order. The view is
-        ' regenerated however the dialog was closed.
+    Private Sub ShowAdvancePivot()
+        ' The sort list is rebuilt to match the row fields in their new order.
         TablePresentation.Fields.Sort.Clear()
         For iCount As Integer = 0 To TablePresentation.Fields.Rows.Count - 1 Step 1
             TablePresentation.Fields.Sort.Add(TablePresentation.Fields.Rows.Item(iCount))

@@ -45,7 +45,10 @@ Partial Public Class frmTable1
          End If
 
          If SortStatus = True Then
-            ColumnIndex = HitTestInfo.Item.SubItems.IndexOf(HitTestInfo.SubItem)
+            ' Under Mono a click on the order icon neither selects the item nor gives its sub-item;
+            ' the list has one column.
+            HitTestInfo.Item.Selected = True
+            ColumnIndex = If(HitTestInfo.SubItem Is Nothing, 0, HitTestInfo.Item.SubItems.IndexOf(HitTestInfo.SubItem))
             SetElementSortOrder(ColumnIndex, e.X)
          End If
 
@@ -320,10 +323,10 @@ Partial Public Class frmTable1
 
          DiPresentationPageSetupControl1.FitToPage = moSpreadsheet.ActiveWorksheet.PageSetup.FitToPages
          With moSpreadsheet.ActiveWorksheet.PageSetup
-            ' The page size is always Custom, taken from the thumbnail image size rather than the
-            ' worksheet.
+            ' The page size is always Custom. Its size, which pictures saved as PNG or JPEG take,
+            ' starts at the table's own size (points at 96 pixels to the inch).
             DiPresentationPageSetupControl1.PageSize = DI_UCPresentationPageSetupControl.DIPageSize.Custom
-            DiPresentationPageSetupControl1.CustomSize = goAdaptation.Presentation.ThumbnailImageSize
+            DiPresentationPageSetupControl1.CustomSize = New Size(CInt(moSpreadsheet.ActiveWorksheet.UsedRange.Width * 96 / 72), CInt(moSpreadsheet.ActiveWorksheet.UsedRange.Height * 96 / 72))
             If .Orientation = SpreadsheetGear.PageOrientation.Landscape Then
                DiPresentationPageSetupControl1.PageOrientation = DI_UCPresentationPageSetupControl.Orientation.Landscape
             Else

@@ -47,7 +47,8 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations
         ''' <summary>
         ''' How a wizard was opened. Callers spell one mode several ways; those names share a value:
         ''' 0 = a new presentation built from the data view (the default), saved as a new file (SaveAs),
-        ''' 1 = an existing presentation edited (gallery edit, sidebar), saved again (Save),
+        ''' 1 = an existing presentation edited (gallery edit, sidebar), saved again (Save) where the
+        ''' caller keeps it (Automatic, as against Manual: the user picks the file),
         ''' 2 = an existing presentation or report opened.
         ''' The other modes are used by one form each.
         ''' </summary>
@@ -75,6 +76,7 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations
             GalleryMode = 1
             SidebarMode = 1
             Save = 1
+            Automatic = 1
             Open = 2
             OpenMode = 2
             OpenPresentation = 2
@@ -86,7 +88,6 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations
             Quick = 7
             ImportMode = 8
             ExcelMode = 9
-            Automatic = 10
             ViewMode = 11
         End Enum
 

@@ -29,6 +29,7 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Table
         Private miDecimal As Integer = 2
         Private mbHighIsGood As Boolean = True
         Private moValues As List(Of Double)
+        Private msColouring As String
 
         Public Property IndicatorNId As Integer
         Public Property IndicatorName As String
@@ -127,11 +128,16 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Table
         End Sub
 
         ''' <summary>
-        ''' Cuts the ranges (DefineRange keeps the user's ranges), counts the values in each and
-        ''' colours them; captions already set are kept. Nothing happens until the values are known.
+        ''' Cuts the ranges (DefineRange keeps the user's ranges) and counts the values in each;
+        ''' captions already set are kept. The legends are coloured again only when the colours,
+        ''' the number of ranges or high-is-good change, so a colour given to one legend (or loaded
+        ''' with it) stays. Nothing happens until the values are known.
         ''' </summary>
         Private Sub MakeLegends()
             If moValues Is Nothing OrElse miBreakCount < 1 Then Exit Sub
+            Dim sColouring As String = String.Join(",", Colors.ToArray()) & "|" & miBreakCount & "|" & mbHighIsGood
+            Dim bRecolour As Boolean = sColouring <> msColouring AndAlso Not (msColouring Is Nothing AndAlso Legends.Count = miBreakCount)
+            msColouring = sColouring
             Do While Legends.Count > miBreakCount
                 Legends.RemoveAt(Legends.Count - 1)
             Loop
@@ -155,7 +161,7 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Table
                 End Select
                 Dim oLegend As Legend = Legends(i)
                 oLegend.Count = moValues.FindAll(Function(v) v >= oLegend.RangeFrom AndAlso v <= oLegend.RangeTo).Count
-                If Colors.Count > 0 Then
+                If bRecolour AndAlso Colors.Count > 0 Then
                     Dim dPosition As Double = If(miBreakCount = 1, 0, i / (miBreakCount - 1))
                     If mbHighIsGood Then dPosition = 1 - dPosition
                     oLegend.Color = ColorAt(dPosition)

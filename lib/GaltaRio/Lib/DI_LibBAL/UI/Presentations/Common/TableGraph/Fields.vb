@@ -26,9 +26,10 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.Presentations.Common.TableGraph
         Public ReadOnly Property Columns As FieldCollection
         Public ReadOnly Property Sort As FieldCollection
 
-        ''' <summary>A field added to one axis leaves the other two.</summary>
+        ''' <summary>A field added to one axis leaves the other two; one that leaves the rows leaves the sort order too.</summary>
         Friend Sub OnFieldAdded(ByVal target As FieldCollection, ByVal field As Field)
             If target.Kind <> FieldCollection.AxisKind.Axis Then Exit Sub
+            If target IsNot Rows AndAlso Rows(field.FieldID) IsNot Nothing Then Sort.RemoveSilently(field.FieldID)
             For Each oAxis As FieldCollection In New FieldCollection() {Available, Rows, Columns}
                 If oAxis IsNot target Then oAxis.RemoveSilently(field.FieldID)
             Next
