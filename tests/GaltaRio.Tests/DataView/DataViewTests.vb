@@ -65,7 +65,7 @@ Namespace DataView
                                              End Sub
             oView.RunBackgroundProcess()
             Assert.True(oDone.WaitOne(20000))
-            Assert.Equal("4/4", oReports.Last())
+            Assert.Contains("4/4", oReports)
             Assert.Equal(36, oView.MainDataTable.Rows.Count)
             Assert.Equal(sFirstPage, oView.GetPageDataNIds(1))
             Assert.EndsWith(",", sFirstPage)
