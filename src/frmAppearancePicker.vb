@@ -36,6 +36,9 @@ Public Class frmAppearancePicker
 
     Private Sub frmAppearancePicker_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.TopMost = True
+        ' Mono scales the dialog for its font before Load: the form first, then the controls the
+        ' Resize below had already placed, which pushes OK below the bottom edge. Place them again.
+        frmAppearancePicker_Resize(Me, EventArgs.Empty)
     End Sub
 
     Private Sub frmAppearancePicker_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize

@@ -255,6 +255,8 @@ Partial Public Class frmData
 
             HandlePaging()
 
+            ' The layout saved from the grid-format dialog, under the style the selection gives.
+            ApplyGridSelections()
             ApplyGridStyle(dgdata)
 
             ' Set the Data_NId for the first visible cell there by managing the FNA comments

@@ -300,6 +300,12 @@ Partial Public Class frmData
 		goDIDataView.ApplyLanguageSettings()
 		bShowComments = goUserPreference.General.ShowComments
 		If bShowComments = True Then
+			' Turned on after the page was made: the pane opens as at load and reads its notes.
+			If SplitContainerData.Panel2Collapsed Then
+				SplitContainerData.Panel2Collapsed = False
+				SplitContainerData.SplitterDistance = Math.Min(508, SplitContainerData.Height - SplitContainerData.Panel2MinSize)
+				CommentsControl1.LoadCommentsControl(goDIConnection, goDIQueries, UC.DI_UCCommentsControl.Mode.FirstRow)
+			End If
 			SplitContainerData.Panel2Collapsed = False
 		Else
 			SplitContainerData.Panel2Collapsed = True

@@ -3,7 +3,8 @@
 ' captions, widths, order and formats; sorting by header click; group-by rows made by dragging a
 ' header into the group-by box; a filter list in the headers of filterable columns; selection,
 ' the active row and cell, editing with BeforeCellUpdate and CellDataError; and the row, cell,
-' header and alternate-row appearances. Child bands are not shown.
+' header and alternate-row appearances. A row with child rows (the bound table's first child
+' relation, band 1) shows them under itself when its +/- sign is clicked.
 Imports System.ComponentModel
 Imports System.Globalization
 
@@ -32,6 +33,7 @@ Namespace Infragistics.Win.UltraWinGrid
         Private ReadOnly moLayout As UltraGridLayout
         Private ReadOnly moFilterMenu As New ContextMenuStrip()
         Private moDataSource As Object
+        Private moChildRelation As DataRelation
 
         ' The model: every bound row, the top-level rows after filter, sort and grouping, and the
         ' rows on screen (the view's row i shows moDisplay(i)).
@@ -112,6 +114,8 @@ Namespace Infragistics.Win.UltraWinGrid
             End If
 
             band.Bind(If(view Is Nothing, Nothing, view.Table))
+            moChildRelation = If(view Is Nothing OrElse view.Table.ChildRelations.Count = 0, Nothing, view.Table.ChildRelations(0))
+            moLayout.Bands.BindChild(If(moChildRelation Is Nothing, Nothing, moChildRelation.ChildTable))
             moAllRows = New List(Of UltraGridRow)
             If view IsNot Nothing Then
                 For Each rowView As DataRowView In view
@@ -258,8 +262,18 @@ Namespace Infragistics.Win.UltraWinGrid
                 moDisplay.Add(row)
                 Dim oGroup As UltraGridGroupByRow = TryCast(row, UltraGridGroupByRow)
                 If oGroup IsNot Nothing AndAlso oGroup.Expanded Then AddDisplayRows(oGroup.Rows)
+                If oGroup Is Nothing AndAlso row.Expanded AndAlso HasChildRows(row) Then moDisplay.Add(New ChildBandRow(Me, moLayout.Bands(1), row.DataRow.GetChildRows(moChildRelation)))
             Next
         End Sub
+
+        Private Function HasChildRows(ByVal row As UltraGridRow) As Boolean
+            Return moChildRelation IsNot Nothing AndAlso row.DataRow IsNot Nothing AndAlso row.DataRow.RowState <> DataRowState.Deleted AndAlso row.DataRow.GetChildRows(moChildRelation).Length > 0
+        End Function
+
+        ''' <summary>The first cell on screen of a row with child rows holds the row's +/- sign.</summary>
+        Private Function IsExpanderCell(ByVal row As UltraGridRow, ByVal columnIndex As Integer) As Boolean
+            Return row IsNot Nothing AndAlso moView.Columns(columnIndex) Is FirstVisibleColumn() AndAlso HasChildRows(row)
+        End Function
 
         Private Function DisplayRow(ByVal index As Integer) As UltraGridRow
             If index < 0 OrElse index >= moDisplay.Count Then Return Nothing
@@ -369,6 +383,10 @@ Namespace Infragistics.Win.UltraWinGrid
                     BuildDisplay()
                     moView.RowCount = 0
                     If moView.Columns.Count > 0 Then moView.RowCount = moDisplay.Count
+                    For i As Integer = 0 To moView.RowCount - 1
+                        Dim oChildren As ChildBandRow = TryCast(moDisplay(i), ChildBandRow)
+                        If oChildren IsNot Nothing Then moView.Rows(i).Height = (oChildren.DataRows.Length + 1) * moView.RowTemplate.Height
+                    Next
                     Dim index As Integer = moDisplay.IndexOf(active)
                     Dim column As DataGridViewColumn = FirstVisibleColumn()
                     If index >= 0 AndAlso column IsNot Nothing Then moView.CurrentCell = moView.Rows(index).Cells(column.Index)
@@ -376,6 +394,7 @@ Namespace Infragistics.Win.UltraWinGrid
                     ShowSelection()
                 End If
 
+                ExtendLastColumn()
                 SyncGroupBox()
                 moView.Invalidate()
             Finally
@@ -409,7 +428,6 @@ Namespace Infragistics.Win.UltraWinGrid
 
         Private Sub SyncColumns()
             Dim band As UltraGridBand = moLayout.Bands(0)
-            Dim lastVisible As DataGridViewColumn = Nothing
             If Not band.Columns.Positions.SequenceEqual(moView.Columns.Cast(Of DataGridViewColumn)().Select(Function(c) CType(c.Tag, UltraGridColumn))) Then BuildViewColumns()
             For Each column As UltraGridColumn In band.Columns.Positions
                 Dim viewColumn As DataGridViewColumn = GetViewColumn(column)
@@ -428,11 +446,19 @@ Namespace Infragistics.Win.UltraWinGrid
                     Case Else
                         viewColumn.HeaderCell.SortGlyphDirection = SortOrder.None
                 End Select
-                If viewColumn.Visible Then lastVisible = viewColumn
             Next
-            If lastVisible IsNot Nothing AndAlso moLayout.AutoFitStyle = AutoFitStyle.ExtendLastColumn Then
-                lastVisible.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
-            End If
+        End Sub
+
+        ''' <summary>
+        ''' ExtendLastColumn: the last column on screen takes the room the others leave, never less
+        ''' than its own width (a fill column shrinks to nothing when the others overflow).
+        ''' </summary>
+        Private Sub ExtendLastColumn()
+            Dim visible As List(Of DataGridViewColumn) = moView.Columns.Cast(Of DataGridViewColumn)().Where(Function(c) c.Visible).ToList()
+            If visible.Count = 0 OrElse moLayout.AutoFitStyle <> AutoFitStyle.ExtendLastColumn Then Return
+            Dim room As Integer = moView.ClientSize.Width - If(moView.RowHeadersVisible, moView.RowHeadersWidth, 0) - visible.Take(visible.Count - 1).Sum(Function(c) c.Width)
+            If moView.Controls.OfType(Of VScrollBar)().Any(Function(b) b.Visible) Then room -= SystemInformation.VerticalScrollBarWidth
+            visible.Last().Width = Math.Max(visible.Last().Width, room)
         End Sub
 
         Private Sub SyncGroupBox()
@@ -611,7 +637,9 @@ Namespace Infragistics.Win.UltraWinGrid
                 e.Value = String.Empty
                 e.FormattingApplied = True
             End If
-            If CellImage(row, column) IsNot Nothing Then
+            If IsExpanderCell(row, e.ColumnIndex) Then
+                e.CellStyle.Padding = New Padding(GROUP_INDENT, 0, 0, 0)
+            ElseIf CellImage(row, column) IsNot Nothing Then
                 If FirstImageAlign(row, column) = HAlign.Right Then
                     e.CellStyle.Padding = New Padding(0, 0, 18, 0)
                 Else
@@ -640,6 +668,19 @@ Namespace Infragistics.Win.UltraWinGrid
             Dim oGroup As UltraGridGroupByRow = TryCast(row, UltraGridGroupByRow)
             If oGroup IsNot Nothing Then
                 PaintGroupRow(e, oGroup)
+                Return
+            End If
+            If TypeOf row Is ChildBandRow Then
+                PaintChildBand(e, CType(row, ChildBandRow))
+                Return
+            End If
+            If IsExpanderCell(row, e.ColumnIndex) Then
+                e.Paint(e.ClipBounds, DataGridViewPaintParts.All)
+                Dim box As New Rectangle(e.CellBounds.Left + 4, e.CellBounds.Top + (e.CellBounds.Height - 9) \ 2, 8, 8)
+                e.Graphics.DrawRectangle(SystemPens.ControlDark, box)
+                e.Graphics.DrawLine(SystemPens.ControlText, box.Left + 2, box.Top + 4, box.Right - 2, box.Top + 4)
+                If Not row.Expanded Then e.Graphics.DrawLine(SystemPens.ControlText, box.Left + 4, box.Top + 2, box.Left + 4, box.Bottom - 2)
+                e.Handled = True
                 Return
             End If
             Dim column As UltraGridColumn = CType(moView.Columns(e.ColumnIndex).Tag, UltraGridColumn)
@@ -700,6 +741,34 @@ Namespace Infragistics.Win.UltraWinGrid
             e.Handled = True
         End Sub
 
+        ''' <summary>
+        ''' The child band's header and rows, indented under their row, with band 1's visible
+        ''' columns; the text runs across the whole row and each cell draws the part on it.
+        ''' </summary>
+        Private Sub PaintChildBand(ByVal e As DataGridViewCellPaintingEventArgs, ByVal oChildren As ChildBandRow)
+            Dim x As Integer = e.CellBounds.Left - moView.Columns.Cast(Of DataGridViewColumn)().Take(e.ColumnIndex).Where(Function(c) c.Visible).Sum(Function(c) c.Width) + GROUP_INDENT
+            Dim iHeight As Integer = moView.RowTemplate.Height
+            Dim state As System.Drawing.Drawing2D.GraphicsState = e.Graphics.Save()
+            e.Graphics.SetClip(e.CellBounds)
+            e.Graphics.FillRectangle(SystemBrushes.Window, e.CellBounds)
+            For Each column As UltraGridColumn In oChildren.Band.Columns.Positions.Where(Function(c) Not c.Hidden)
+                Dim header As New Rectangle(x, e.CellBounds.Top, column.Width, iHeight)
+                e.Graphics.FillRectangle(SystemBrushes.Control, header)
+                e.Graphics.DrawRectangle(SystemPens.ControlDark, header)
+                Dim flags As TextFormatFlags = TextFormatFlags.SingleLine Or TextFormatFlags.VerticalCenter Or TextFormatFlags.EndEllipsis
+                TextRenderer.DrawText(e.Graphics, column.Header.Caption, moView.Font, header, SystemColors.ControlText, flags)
+                If column.CellAppearance.TextHAlign = HAlign.Right Then flags = flags Or TextFormatFlags.Right
+                For i As Integer = 0 To oChildren.DataRows.Length - 1
+                    Dim cell As New Rectangle(x, e.CellBounds.Top + (i + 1) * iHeight, column.Width, iHeight)
+                    e.Graphics.DrawRectangle(SystemPens.ControlLight, cell)
+                    TextRenderer.DrawText(e.Graphics, column.FormatValue(oChildren.DataRows(i)(column.DataColumn)), moView.Font, cell, SystemColors.ControlText, flags)
+                Next
+                x += column.Width
+            Next
+            e.Graphics.Restore(state)
+            e.Handled = True
+        End Sub
+
         Private Sub moView_ColumnHeaderMouseClick(ByVal sender As Object, ByVal e As DataGridViewCellMouseEventArgs) Handles moView.ColumnHeaderMouseClick
             If e.ColumnIndex < 0 OrElse e.Button <> MouseButtons.Left Then Return
             Dim column As UltraGridColumn = CType(moView.Columns(e.ColumnIndex).Tag, UltraGridColumn)
@@ -717,6 +786,10 @@ Namespace Infragistics.Win.UltraWinGrid
             Dim oGroup As UltraGridGroupByRow = TryCast(DisplayRow(e.RowIndex), UltraGridGroupByRow)
             If oGroup IsNot Nothing Then
                 oGroup.Expanded = Not oGroup.Expanded
+                mbDisplayDirty = True
+                RequestSync()
+            ElseIf IsExpanderCell(DisplayRow(e.RowIndex), e.ColumnIndex) AndAlso e.X < GROUP_INDENT Then
+                DisplayRow(e.RowIndex).Expanded = Not DisplayRow(e.RowIndex).Expanded
                 mbDisplayDirty = True
                 RequestSync()
             ElseIf ModelColumn(e.ColumnIndex).DataType Is GetType(Color) Then
@@ -868,8 +941,12 @@ Namespace Infragistics.Win.UltraWinGrid
             cell.StoreValue(moPushValue)
         End Sub
 
+        Private Sub moView_SizeChanged(ByVal sender As Object, ByVal e As EventArgs) Handles moView.SizeChanged
+            RequestSync()
+        End Sub
+
         Private Sub moView_ColumnWidthChanged(ByVal sender As Object, ByVal e As DataGridViewColumnEventArgs) Handles moView.ColumnWidthChanged
-            If mbSyncing OrElse e.Column.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill Then Return
+            If mbSyncing Then Return
             CType(e.Column.Tag, UltraGridColumn).SetWidthFromView(e.Column.Width)
         End Sub
 
@@ -908,8 +985,26 @@ Namespace Infragistics.Win.UltraWinGrid
         Private Class GridView
             Inherits DataGridView
 
+            ' Mono's DataGridView (its field first_col_index) shows whole columns from the one that
+            ' holds the scroll bar's value, so at the bar's end the last columns stay cut off.
+            Private Shared ReadOnly FirstColumnField As Reflection.FieldInfo = GetType(DataGridView).GetField("first_col_index", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+
             Public Sub New()
                 DoubleBuffered = True
+                AddHandler HorizontalScrollBar.Scroll, AddressOf HorizontalScrollBar_Scroll
+            End Sub
+
+            ''' <summary>At the bar's end the first column shown is the first from which all the rest fit.</summary>
+            Private Sub HorizontalScrollBar_Scroll(ByVal sender As Object, ByVal e As ScrollEventArgs)
+                If FirstColumnField Is Nothing OrElse e.NewValue < HorizontalScrollBar.Maximum - HorizontalScrollBar.LargeChange Then Return
+                Dim room As Integer = ClientSize.Width - If(RowHeadersVisible, RowHeadersWidth, 0) - If(VerticalScrollBar.Visible, VerticalScrollBar.Width, 0)
+                Dim first As Integer = Columns.Count
+                While first > 0 AndAlso (Not Columns(first - 1).Visible OrElse Columns(first - 1).Width <= room)
+                    first -= 1
+                    If Columns(first).Visible Then room -= Columns(first).Width
+                End While
+                FirstColumnField.SetValue(Me, first)
+                Invalidate()
             End Sub
 
         End Class

@@ -127,7 +127,7 @@ Namespace Infragistics.Win.UltraWinGrid
             End Set
         End Property
 
-        ''' <summary>The stand-in shows band 0 only, which is what SingleBand asks for.</summary>
+        ''' <summary>Held only: the stand-in shows a child band whenever the bound table has a child relation.</summary>
         Public Property ViewStyle() As ViewStyle
             Get
                 Return moBag.GetValue("ViewStyle", ViewStyle.Default)
@@ -337,10 +337,17 @@ Namespace Infragistics.Win.UltraWinGrid
 
     Public Class BandsCollection
 
-        Private ReadOnly moBands As UltraGridBand()
+        Private ReadOnly moBands As New List(Of UltraGridBand)
 
-        Friend Sub New(ByVal ParamArray bands As UltraGridBand())
-            moBands = bands
+        Friend Sub New(ByVal band As UltraGridBand)
+            moBands.Add(band)
+        End Sub
+
+        ''' <summary>Band 1 holds the columns of the child table of the bound table's first relation.</summary>
+        Friend Sub BindChild(ByVal table As DataTable)
+            If table Is Nothing AndAlso moBands.Count = 1 Then Return
+            If moBands.Count = 1 Then moBands.Add(New UltraGridBand(moBands(0).Layout))
+            moBands(1).Bind(table)
         End Sub
 
         Default Public ReadOnly Property Item(ByVal index As Integer) As UltraGridBand

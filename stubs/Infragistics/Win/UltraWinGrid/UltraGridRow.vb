@@ -1,6 +1,6 @@
 ' Stand-in for the Infragistics grid rows and cells: UltraGridRow (a row of the bound table),
-' UltraGridGroupByRow (a group of rows sharing a group-by column value), their collections, the
-' cells, and the grid's selected rows.
+' UltraGridGroupByRow (a group of rows sharing a group-by column value), the child band's rows
+' under an expanded row, their collections, the cells, and the grid's selected rows.
 Namespace Infragistics.Win.UltraWinGrid
 
     Public Class UltraGridRow
@@ -54,6 +54,9 @@ Namespace Infragistics.Win.UltraWinGrid
         End Property
 
         Public Property Tag() As Object
+
+        ''' <summary>A group-by row's rows, or a row's child rows, are shown.</summary>
+        Friend Property Expanded() As Boolean
 
         ''' <summary>Nothing for a group-by row, which has no cells.</summary>
         Public ReadOnly Property Cells() As CellsCollection
@@ -140,13 +143,24 @@ Namespace Infragistics.Win.UltraWinGrid
             End Get
         End Property
 
-        Friend Property Expanded() As Boolean
-
         Friend ReadOnly Property Description() As String
             Get
                 Return moColumn.Header.Caption & ": " & moColumn.FormatValue(moValue) & " (" & moRows.Count & " items)"
             End Get
         End Property
+
+    End Class
+
+    ''' <summary>The child band's rows of an expanded row, shown together as one tall row of the grid.</summary>
+    Friend Class ChildBandRow
+        Inherits UltraGridRow
+
+        Friend ReadOnly DataRows As DataRow()
+
+        Friend Sub New(ByVal grid As UltraGrid, ByVal band As UltraGridBand, ByVal dataRows As DataRow())
+            MyBase.New(grid, band, Nothing)
+            Me.DataRows = dataRows
+        End Sub
 
     End Class
 
