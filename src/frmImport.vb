@@ -96,14 +96,14 @@ Public Class frmImport
             .dimet_SetCaptions(UC.DI_UCSelectionListControl.DI_SelectionList.DI5_SelListCaptionFor.enuAvailable, GetLngStringValue(oLangDom, "Available"))
             .dimet_SetCaptions(UC.DI_UCSelectionListControl.DI_SelectionList.DI5_SelListCaptionFor.enuSelected, GetLngStringValue(oLangDom, "Selected"))
             .dimet_SetCaptions(UC.DI_UCSelectionListControl.DI_SelectionList.DI5_SelListCaptionFor.enuLastFiles, GetLngStringValue(oLangDom, "Files"))
-            .dimet_SetCaptions(UC.DI_UCSelectionListControl.DI_SelectionList.DI5_SelListCaptionFor.enuRemoveAll, GetLngStringValue(oLangDom, "Remove all"))
+            .dimet_SetCaptions(UC.DI_UCSelectionListControl.DI_SelectionList.DI5_SelListCaptionFor.enuRemoveAll, GetLngStringValue(oLangDom, "REMOVEALL"))
             ' Falls back to a fixed caption when the language file has no text for this key.
             If GetLngStringValue(oLangDom, "REMOVEHIGHLIGHTED").Length = 0 Then
                 .dimet_SetCaptions(UC.DI_UCSelectionListControl.DI_SelectionList.DI5_SelListCaptionFor.enuRemoveHighlighted, "#Remove highlighted")
             Else
                 .dimet_SetCaptions(UC.DI_UCSelectionListControl.DI_SelectionList.DI5_SelListCaptionFor.enuRemoveHighlighted, GetLngStringValue(oLangDom, "REMOVEHIGHLIGHTED"))
             End If
-            .dimet_SetCaptions(UC.DI_UCSelectionListControl.DI_SelectionList.DI5_SelListCaptionFor.enuSelectAll, GetLngStringValue(oLangDom, "Select all"))
+            .dimet_SetCaptions(UC.DI_UCSelectionListControl.DI_SelectionList.DI5_SelListCaptionFor.enuSelectAll, GetLngStringValue(oLangDom, "SELECTALL"))
             If GetLngStringValue(oLangDom, "SELECTHIGHLIGHTED").Length = 0 Then
                 .dimet_SetCaptions(UC.DI_UCSelectionListControl.DI_SelectionList.DI5_SelListCaptionFor.enuSelectHighlighted, "#Select highlighted")
             Else

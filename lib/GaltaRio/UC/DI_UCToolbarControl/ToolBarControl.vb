@@ -22,11 +22,17 @@ Namespace GaltaRio.UC.DI_UCToolbarControl
         Private meType As ToolBarType = ToolBarType.Normal
         Private miButtonSpacing As Integer
         Private mbShowIUS As Boolean
+        Private mbLayingOutAgain As Boolean
 
         Public Sub New()
             tsButtons.Dock = DockStyle.Fill
             tsButtons.GripStyle = ToolStripGripStyle.Hidden
             tsButtons.RenderMode = ToolStripRenderMode.System
+            ' Mono's overflow menu flows its items side by side and lays them out again as it
+            ' opens; one item a row keeps each where it is drawn.
+            CType(tsButtons.OverflowButton.DropDown.LayoutSettings, FlowLayoutSettings).FlowDirection = FlowDirection.TopDown
+            AddHandler tsButtons.LayoutCompleted, AddressOf tsButtons_LayoutCompleted
+            AddHandler tsButtons.OverflowButton.DropDown.LayoutCompleted, AddressOf tsButtons_LayoutCompleted
             Me.Controls.Add(tsButtons)
         End Sub
 
@@ -82,8 +88,10 @@ Namespace GaltaRio.UC.DI_UCToolbarControl
 
         Public Sub LoadToolBarControl()
             tsButtons.Items.Clear()
-            For Each eButton As ButtonTypes In ButtonsOf(meType)
-                Dim oItem As New ToolStripButton(Caption(eButton))
+            For Each sName As String In ButtonsOf(meType)
+                Dim eButton As ButtonTypes = CType([Enum].Parse(GetType(ButtonTypes), sName, True), ButtonTypes)
+                Dim oItem As New ToolStripButton(Caption(sName))
+                oItem.Name = sName
                 oItem.Tag = eButton
                 oItem.Margin = New Padding(miButtonSpacing \ 2, 1, miButtonSpacing \ 2, 2)
                 AddHandler oItem.Click, AddressOf Button_Click
@@ -115,7 +123,7 @@ Namespace GaltaRio.UC.DI_UCToolbarControl
 
         Public Sub ApplyLanguageSettings()
             For Each oItem As ToolStripItem In tsButtons.Items
-                If TypeOf oItem.Tag Is ButtonTypes Then oItem.Text = Caption(CType(oItem.Tag, ButtonTypes))
+                If TypeOf oItem.Tag Is ButtonTypes Then oItem.Text = Caption(oItem.Name)
             Next
             If ftsSearch IsNot Nothing Then ftsSearch.ApplyLanguageSettings()
             tsButtons.RightToLeft = If(GaltaRio.Lib.DI_LibBAL.Utility.DILanguage.IsRTL, System.Windows.Forms.RightToLeft.Yes, System.Windows.Forms.RightToLeft.No)
@@ -140,50 +148,61 @@ Namespace GaltaRio.UC.DI_UCToolbarControl
             RaiseEvent ButtonClicked(eButton)
         End Sub
 
+        ''' <summary>
+        ''' Mono gives an item that comes back from the overflow its place on the strip only on the
+        ''' next layout, and the overflow menu may lay it out again after the strip has: until the
+        ''' strip lays out again it is drawn, and clicked, over the first items.
+        ''' </summary>
+        Private Sub tsButtons_LayoutCompleted(ByVal sender As Object, ByVal e As EventArgs)
+            If mbLayingOutAgain OrElse Not tsButtons.IsHandleCreated Then Exit Sub
+            Dim oMain() As ToolStripItem = tsButtons.Items.Cast(Of ToolStripItem)().Where(Function(i) i.Placement = ToolStripItemPlacement.Main).ToArray()
+            If Not oMain.Any(Function(a) oMain.Any(Function(b) a IsNot b AndAlso a.Bounds.IntersectsWith(b.Bounds))) Then Exit Sub
+            mbLayingOutAgain = True
+            tsButtons.BeginInvoke(New MethodInvoker(Sub()
+                                                        mbLayingOutAgain = False
+                                                        tsButtons.PerformLayout()
+                                                    End Sub))
+        End Sub
+
         Private Sub ftsSearch_SearchChanged(ByVal indicatorNIds As String, ByVal areaNIds As String, ByVal timePeriodNIds As String, ByVal sourceNIds As String) Handles ftsSearch.SearchChanged
             RaiseEvent FreeTextSearchChanged(indicatorNIds, areaNIds, timePeriodNIds, sourceNIds)
         End Sub
 
         ''' <summary>
-        ''' The language text of a button, keyed by its name in capitals; else its name in words.
-        ''' Of the names a value has, the first declared is taken, or a page's own (btn..., bb...).
+        ''' The language text of a button, keyed by the name its toolbar shows it under, in
+        ''' capitals (names that share a value have each their own text); else the name in words.
         ''' </summary>
-        Private Shared Function Caption(ByVal button As ButtonTypes) As String
-            Dim sName As String = Nothing
-            For Each oField As Reflection.FieldInfo In GetType(ButtonTypes).GetFields(Reflection.BindingFlags.Public Or Reflection.BindingFlags.Static)
-                If CType(oField.GetValue(Nothing), ButtonTypes) <> button Then Continue For
-                If sName Is Nothing OrElse oField.Name.StartsWith("btn") OrElse oField.Name.StartsWith("bb") Then sName = oField.Name
-            Next
+        Private Shared Function Caption(ByVal sName As String) As String
             Dim sWords As String = Regex.Replace(sName, "^(ToolButton_[A-Za-z]+_|btn|bb)", String.Empty)
             sWords = Regex.Replace(sWords, "([a-z])([A-Z])", "$1 $2").Replace("_", " ")
             Return CommonUtility.LanguageText(sName.ToUpperInvariant(), sWords)
         End Function
 
-        ''' <summary>The buttons each type of toolbar shows, in order.</summary>
-        Private Shared Function ButtonsOf(ByVal type As ToolBarType) As ButtonTypes()
+        ''' <summary>The buttons each type of toolbar shows, in order, by the names it shows them under.</summary>
+        Private Shared Function ButtonsOf(ByVal type As ToolBarType) As String()
             Select Case type
                 Case ToolBarType.Indicator
-                    Return New ButtonTypes() {ButtonTypes.NEWSEARCH, ButtonTypes.DB, ButtonTypes.INDICATORORIENTATION, ButtonTypes.METADATA, ButtonTypes.IMPORTFILE, ButtonTypes.EXCELEXPORT, ButtonTypes.XMLEXPORT}
+                    Return New String() {NameOf(ButtonTypes.NEWSEARCH), NameOf(ButtonTypes.DB), NameOf(ButtonTypes.INDICATORORIENTATION), NameOf(ButtonTypes.METADATA), NameOf(ButtonTypes.IMPORTFILE), NameOf(ButtonTypes.EXCELEXPORT), NameOf(ButtonTypes.XMLEXPORT)}
                 Case ToolBarType.frmArea
-                    Return New ButtonTypes() {ButtonTypes.NewSearch, ButtonTypes.OpenDatabase, ButtonTypes.ToggleAreaTree, ButtonTypes.Metadata, ButtonTypes.ImportData, ButtonTypes.ExportData, ButtonTypes.ExportPDF}
+                    Return New String() {NameOf(ButtonTypes.NewSearch), NameOf(ButtonTypes.OpenDatabase), NameOf(ButtonTypes.ToggleAreaTree), NameOf(ButtonTypes.Metadata), NameOf(ButtonTypes.ImportData), NameOf(ButtonTypes.ExportData), NameOf(ButtonTypes.ExportPDF)}
                 Case ToolBarType.TimeScreen
-                    Return New ButtonTypes() {ButtonTypes.NewSearch, ButtonTypes.OpenDatabase, ButtonTypes.Import, ButtonTypes.Export, ButtonTypes.ExportToPDF}
+                    Return New String() {NameOf(ButtonTypes.NewSearch), NameOf(ButtonTypes.OpenDatabase), NameOf(ButtonTypes.Import), NameOf(ButtonTypes.Export), NameOf(ButtonTypes.ExportToPDF)}
                 Case ToolBarType.Normal
-                    Return New ButtonTypes() {ButtonTypes.Search, ButtonTypes.OpenDB, ButtonTypes.DockHorizontal, ButtonTypes.Metadata, ButtonTypes.Import, ButtonTypes.Export, ButtonTypes.Export_PDF}
+                    Return New String() {NameOf(ButtonTypes.Search), NameOf(ButtonTypes.OpenDB), NameOf(ButtonTypes.DockHorizontal), NameOf(ButtonTypes.Metadata), NameOf(ButtonTypes.Import), NameOf(ButtonTypes.Export), NameOf(ButtonTypes.Export_PDF)}
                 Case ToolBarType.DataView
-                    Return New ButtonTypes() {ButtonTypes.NewSearch, ButtonTypes.dataIndicator, ButtonTypes.Filter, ButtonTypes.Sort, ButtonTypes.MostRecentData, ButtonTypes.Statistics, ButtonTypes.Calculates, ButtonTypes.Information, ButtonTypes.AdvancedView, ButtonTypes.BIGSize, ButtonTypes.Print, ButtonTypes.Export}
+                    Return New String() {NameOf(ButtonTypes.NewSearch), NameOf(ButtonTypes.dataIndicator), NameOf(ButtonTypes.Filter), NameOf(ButtonTypes.Sort), NameOf(ButtonTypes.MostRecentData), NameOf(ButtonTypes.Statistics), NameOf(ButtonTypes.Calculates), NameOf(ButtonTypes.Information), NameOf(ButtonTypes.AdvancedView), NameOf(ButtonTypes.BIGSize), NameOf(ButtonTypes.Print), NameOf(ButtonTypes.Export)}
                 Case ToolBarType.ReportsView
-                    Return New ButtonTypes() {ButtonTypes.bbNew, ButtonTypes.bbEdit, ButtonTypes.bbSaveAs, ButtonTypes.bbDelete, ButtonTypes.bbRefresh, ButtonTypes.bbExportData}
+                    Return New String() {NameOf(ButtonTypes.bbNew), NameOf(ButtonTypes.bbEdit), NameOf(ButtonTypes.bbSaveAs), NameOf(ButtonTypes.bbDelete), NameOf(ButtonTypes.bbRefresh), NameOf(ButtonTypes.bbExportData)}
                 Case ToolBarType.Gallery
-                    Return New ButtonTypes() {ButtonTypes.btnTile, ButtonTypes.btnDetail, ButtonTypes.btnClassic, ButtonTypes.btnFolderExplorer, ButtonTypes.btnEdit, ButtonTypes.btnReplicate, ButtonTypes.btnSaveas, ButtonTypes.btnDelete, ButtonTypes.btnAdd, ButtonTypes.btnCopyToPPt, ButtonTypes.btnSidebar, ButtonTypes.btnPublish}
+                    Return New String() {NameOf(ButtonTypes.btnTile), NameOf(ButtonTypes.btnDetail), NameOf(ButtonTypes.btnClassic), NameOf(ButtonTypes.btnFolderExplorer), NameOf(ButtonTypes.btnEdit), NameOf(ButtonTypes.btnReplicate), NameOf(ButtonTypes.btnSaveas), NameOf(ButtonTypes.btnDelete), NameOf(ButtonTypes.btnAdd), NameOf(ButtonTypes.btnCopyToPPt), NameOf(ButtonTypes.btnSidebar), NameOf(ButtonTypes.btnPublish)}
                 Case ToolBarType.Graph_SlideShow, ToolBarType.All
-                    Return New ButtonTypes() {ButtonTypes.GraphColumn, ButtonTypes.GraphLine, ButtonTypes.GraphStrip, ButtonTypes.GraphPie, ButtonTypes.GraphDataLabels}
+                    Return New String() {NameOf(ButtonTypes.GraphColumn), NameOf(ButtonTypes.GraphLine), NameOf(ButtonTypes.GraphStrip), NameOf(ButtonTypes.GraphPie), NameOf(ButtonTypes.GraphDataLabels)}
                 Case ToolBarType.Presentation
-                    Return New ButtonTypes() {ButtonTypes.SuppresDuplicateRows, ButtonTypes.SuppressDuplicatesColumns, ButtonTypes.AutoFitColumns, ButtonTypes.RemoveNotesColumn, ButtonTypes.RemoveCommentsColumn, ButtonTypes.RemoveMultipliersColumn, ButtonTypes.ShowHideRowColumnHeaders, ButtonTypes.FlipColumns, ButtonTypes.RotateColumns, ButtonTypes.TitleBorderColor}
+                    Return New String() {NameOf(ButtonTypes.SuppresDuplicateRows), NameOf(ButtonTypes.SuppressDuplicatesColumns), NameOf(ButtonTypes.AutoFitColumns), NameOf(ButtonTypes.RemoveNotesColumn), NameOf(ButtonTypes.RemoveCommentsColumn), NameOf(ButtonTypes.RemoveMultipliersColumn), NameOf(ButtonTypes.ShowHideRowColumnHeaders), NameOf(ButtonTypes.FlipColumns), NameOf(ButtonTypes.RotateColumns), NameOf(ButtonTypes.TitleBorderColor)}
                 Case ToolBarType._Map
-                    Return New ButtonTypes() {ButtonTypes.ToolButton_MA_Default, ButtonTypes.ToolButton_MA_ZoomToFullExtent, ButtonTypes.ToolButton_MA_ZoomToRectangle, ButtonTypes.ToolButton_MA_ZoomIn, ButtonTypes.ToolButton_MA_ZoomOut, ButtonTypes.ToolButton_MA_Pan, ButtonTypes.ToolButton_MA_Info, ButtonTypes.ToolButton_MA_SelectShape, ButtonTypes.ToolButton_MA_UnselectShape, ButtonTypes.ToolButton_MA_ZoomToSelectedShapes, ButtonTypes.ToolButton_MA_HideShowLabel, ButtonTypes.ToolButton_MA_LabelNudge, ButtonTypes.ToolButton_VF_Label, ButtonTypes.ToolButton_VF_North, ButtonTypes.ToolButton_VF_Scale, ButtonTypes.ToolButton_EV_MapOverview, ButtonTypes.ToolButton_TP_Clock, ButtonTypes.ToolButton_TP_TAT, ButtonTypes.ToolButton_BaseMap_ChooseImageName, ButtonTypes.ToolButton_Export_VirtualEarth}
+                    Return New String() {NameOf(ButtonTypes.ToolButton_MA_Default), NameOf(ButtonTypes.ToolButton_MA_ZoomToFullExtent), NameOf(ButtonTypes.ToolButton_MA_ZoomToRectangle), NameOf(ButtonTypes.ToolButton_MA_ZoomIn), NameOf(ButtonTypes.ToolButton_MA_ZoomOut), NameOf(ButtonTypes.ToolButton_MA_Pan), NameOf(ButtonTypes.ToolButton_MA_Info), NameOf(ButtonTypes.ToolButton_MA_SelectShape), NameOf(ButtonTypes.ToolButton_MA_UnselectShape), NameOf(ButtonTypes.ToolButton_MA_ZoomToSelectedShapes), NameOf(ButtonTypes.ToolButton_MA_HideShowLabel), NameOf(ButtonTypes.ToolButton_MA_LabelNudge), NameOf(ButtonTypes.ToolButton_VF_Label), NameOf(ButtonTypes.ToolButton_VF_North), NameOf(ButtonTypes.ToolButton_VF_Scale), NameOf(ButtonTypes.ToolButton_EV_MapOverview), NameOf(ButtonTypes.ToolButton_TP_Clock), NameOf(ButtonTypes.ToolButton_TP_TAT), NameOf(ButtonTypes.ToolButton_BaseMap_ChooseImageName), NameOf(ButtonTypes.ToolButton_Export_VirtualEarth)}
                 Case Else
-                    Return New ButtonTypes() {}
+                    Return New String() {}
             End Select
         End Function
 

@@ -371,6 +371,8 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.DataViewPage
             oSet.Tables.Add(dtStats)
             oSet.Tables.Add(dtData)
             oSet.Relations.Add("Data", dtStats.Columns("IUSNId"), dtData.Columns("IUSNId"))
+            SetCaptions(dtStats)
+            SetCaptions(dtData)
             Return dtStats
         End Function
 
@@ -651,7 +653,9 @@ Namespace GaltaRio.Lib.DI_LibBAL.UI.DataViewPage
         Private Shared Sub SetCaptions(ByVal data As DataTable)
             Dim sKeys(,) As String = {{"TimePeriod", "TIMEPERIOD"}, {"Area_ID", "AREAID"}, {"Area_Name", "AREANAME"}, {"Indicator_Name", "INDICATOR"}, _
                 {"Data_Value", "DATAVALUE"}, {"Unit_Name", "UNIT"}, {"Subgroup_Val", "SUBGROUP"}, {"IC_Name", "SOURCE"}, _
-                {"Data_Denominator", "DENOMINATOR"}, {FOOTNOTE, "FOOTNOTES"}, {"TimePeriodStartDate", "STARTDATE"}, {"TimePeriodEndDate", "ENDDATE"}}
+                {"Data_Denominator", "DENOMINATOR"}, {FOOTNOTE, "FOOTNOTES"}, {"TimePeriodStartDate", "STARTDATE"}, {"TimePeriodEndDate", "ENDDATE"}, _
+                {"IC_IUS_Order", "RANK"}, {"IC_IUS_Label", "LABEL"}, {"Count", "COUNT"}, {"Minimum", "MIN"}, {"Maximum", "MAX"}, {"Mean", "MEAN"}, _
+                {"StandardDeviation", "STANDARD_DEVIATION"}, {"Variance", "VARIANCE"}}
             For i As Integer = 0 To sKeys.GetUpperBound(0)
                 Dim sCaption As String = DILanguage.GetLanguageString(sKeys(i, 1))
                 If data.Columns.Contains(sKeys(i, 0)) Then data.Columns(sKeys(i, 0)).Caption = If(String.IsNullOrEmpty(sCaption), sKeys(i, 0), sCaption)
