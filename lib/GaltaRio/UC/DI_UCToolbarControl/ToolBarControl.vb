@@ -154,14 +154,13 @@ Namespace GaltaRio.UC.DI_UCToolbarControl
         ''' strip lays out again it is drawn, and clicked, over the first items.
         ''' </summary>
         Private Sub tsButtons_LayoutCompleted(ByVal sender As Object, ByVal e As EventArgs)
-            If mbLayingOutAgain OrElse Not tsButtons.IsHandleCreated Then Exit Sub
-            Dim oMain() As ToolStripItem = tsButtons.Items.Cast(Of ToolStripItem)().Where(Function(i) i.Placement = ToolStripItemPlacement.Main).ToArray()
-            If Not oMain.Any(Function(a) oMain.Any(Function(b) a IsNot b AndAlso a.Bounds.IntersectsWith(b.Bounds))) Then Exit Sub
-            mbLayingOutAgain = True
-            tsButtons.BeginInvoke(New MethodInvoker(Sub()
-                                                        mbLayingOutAgain = False
-                                                        tsButtons.PerformLayout()
-                                                    End Sub))
+            Dim oShown() As ToolStripButton = tsButtons.Items.OfType(Of ToolStripButton)().Where(Function(i) i.Placement = ToolStripItemPlacement.Main).ToArray()
+            If Not oShown.Any(Function(a) oShown.Any(Function(b) a IsNot b AndAlso a.Bounds.IntersectsWith(b.Bounds))) Then
+                mbLayingOutAgain = False
+            ElseIf Not mbLayingOutAgain AndAlso tsButtons.IsHandleCreated Then
+                mbLayingOutAgain = True
+                tsButtons.BeginInvoke(New MethodInvoker(AddressOf tsButtons.PerformLayout))
+            End If
         End Sub
 
         Private Sub ftsSearch_SearchChanged(ByVal indicatorNIds As String, ByVal areaNIds As String, ByVal timePeriodNIds As String, ByVal sourceNIds As String) Handles ftsSearch.SearchChanged
