@@ -137,6 +137,16 @@ Partial Public Class frmMap
             End With
         End If
 
+        LoadTimePeriod_AreaLevel()
+
+        SetSplitters(Me)
+
+        tbLayers1.Visible = False
+        picMap.Refresh()
+    End Sub
+
+    ''' <summary>The time-period and area-level tabs of the map in hand, and the toolbar buttons that follow them.</summary>
+    Private Sub LoadTimePeriod_AreaLevel()
         If Not PopupMode Then
             If Not IsNothing(mo_Map) AndAlso mo_Map.Themes.Count > 0 Then
                 Set_TimePeriod_AreaLevel()
@@ -174,11 +184,6 @@ Partial Public Class frmMap
                     mo_Map.Themes(0).LabelVisible
             End If
         End If
-
-        SetSplitters(Me)
-
-        tbLayers1.Visible = False
-        picMap.Refresh()
     End Sub
 
     Private Sub frmMap_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
@@ -273,9 +278,10 @@ Partial Public Class frmMap
 
                 End Try
 
-                ' The toolbar set-up in Load ran before this map existed.
+                ' The toolbar and tab set-up in Load ran before this map existed.
                 DI5_ToolBar1.Type = UC.DI_UCToolbarControl.ToolBarType._Map
                 DI5_ToolBar1.LoadToolBarControl()
+                LoadTimePeriod_AreaLevel()
 
             Else
                 ' Set map's height and width

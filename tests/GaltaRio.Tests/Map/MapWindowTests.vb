@@ -82,6 +82,12 @@ Namespace Map
                 CallForm(oForm, "frmMap_Activated", oForm, EventArgs.Empty)
                 Assert.Equal(oSaved.Themes(0).Legends.Count, oForm.Map.Themes(0).Legends.Count)
                 Assert.NotEmpty(CType(oForm.DI5_ToolBar1.Controls(0), ToolStrip).Items)
+                Dim iAllAreas As Integer = oForm.Map.Themes(0).AreaIndexes.Count
+                oForm.DI5_ToolBar1.Buttons(GaltaRio.UC.DI_UCToolbarControl.ButtonTypes.ToolButton_TP_TAT).Checked = True
+                CallForm(oForm, "DI5_ToolBar1_ButtonClicked", GaltaRio.UC.DI_UCToolbarControl.ButtonTypes.ToolButton_TP_TAT)
+                Assert.True(oForm.tcAreaLevel.Visible)
+                oForm.tcAreaLevel.SelectedIndex = 2
+                Assert.InRange(oForm.Map.Themes(0).AreaIndexes.Count, 1, iAllAreas - 1)
                 oForm.DI5_NavBar.diprop_SelectedItem = "5"
                 CallForm(oForm, "DI5_NavBar_DINav_Finish_Clicked")
                 Assert.True(File.Exists(Path.Combine(sGallery, "Edit.xls")))
