@@ -805,8 +805,8 @@ Partial Class frmReportSettings
         '
         'tpSource
         '
-        Me.tpSource.Controls.Add(Me.DiRecommendedSourceUIControl1)
         Me.tpSource.Controls.Add(Me.dgvSource)
+        Me.tpSource.Controls.Add(Me.DiRecommendedSourceUIControl1)
         Me.tpSource.Controls.Add(Me.pnlSourceTop)
         Me.tpSource.Location = New System.Drawing.Point(4, 22)
         Me.tpSource.Name = "tpSource"

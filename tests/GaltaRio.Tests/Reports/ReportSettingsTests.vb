@@ -60,6 +60,30 @@ Namespace Reports
         End Sub
 
         <Fact>
+        Public Sub SourceStepShowsItsLastRowWhenScrolledToTheEnd()
+            Program.Start()
+            Dim sReport As String = Path.Combine(NewFolder(), "All sources.xml")
+            WriteStandardReport(sReport, "1", "1,2")
+            Dim oReport As TablePresentation = TablePresentation.Load(sReport)
+            oReport.TableReport.SourceSelection.UseRecommendedSources = False
+            oReport.UserPreference.UserSelection.IndicatorNIds = String.Join(",", Enumerable.Range(1, 17))
+            oReport.UserPreference.UserSelection.UpdateGIdsFromNIds([Global].goDIConnection, [Global].goDIQueries)
+            oReport.Save(sReport, True)
+            Using oForm As New frmReportSettings()
+                oForm.ReportFilenameWPath = sReport
+                oForm.Show()
+                oForm.btnNext.PerformClick()
+                oForm.btnNext.PerformClick()
+                ' Ctrl+End: the last row's tick box becomes current and is scrolled into view.
+                Dim oGrid As DataGridView = oForm.dgvSource
+                oGrid.CurrentCell = oGrid.Rows(oGrid.Rows.Count - 1).Cells("Selected")
+                Dim oCell As Rectangle = oGrid.GetCellDisplayRectangle(oGrid.CurrentCell.ColumnIndex, oGrid.CurrentCell.RowIndex, False)
+                Dim oCentre As Point = oForm.tpSource.PointToClient(oGrid.PointToScreen(New Point(oCell.X + oCell.Width \ 2, oCell.Y + oCell.Height \ 2)))
+                Assert.Same(oGrid, oForm.tpSource.GetChildAtPoint(oCentre))
+            End Using
+        End Sub
+
+        <Fact>
         Public Sub MostRecentReportShowsEachAreasLatestPeriod()
             Program.Start()
             Dim sFolder As String = NewFolder()
