@@ -31,6 +31,9 @@ Namespace GaltaRio.UC.DI_UCToolbarControl
             ' Mono's overflow menu flows its items side by side and lays them out again as it
             ' opens; one item a row keeps each where it is drawn.
             CType(tsButtons.OverflowButton.DropDown.LayoutSettings, FlowLayoutSettings).FlowDirection = FlowDirection.TopDown
+            ' Mono's overflow menu keeps the font the strip had when the menu was made: a button measured
+            ' in it is wider than on the strip, and the strip would take back fewer buttons than fit.
+            AddHandler tsButtons.FontChanged, Sub() tsButtons.OverflowButton.DropDown.Font = tsButtons.Font
             AddHandler tsButtons.LayoutCompleted, AddressOf tsButtons_LayoutCompleted
             AddHandler tsButtons.OverflowButton.DropDown.LayoutCompleted, AddressOf tsButtons_LayoutCompleted
             Me.Controls.Add(tsButtons)
