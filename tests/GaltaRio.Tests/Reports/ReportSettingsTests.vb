@@ -41,17 +41,7 @@ Namespace Reports
 
         <Fact>
         Public Sub SourceStepListsTheSourcesOfTheReportsIUS()
-            Program.Start()
-            Dim sReport As String = Path.Combine(NewFolder(), "Mortality sources.xml")
-            WriteStandardReport(sReport, "1", "1,2")
-            Dim oReport As TablePresentation = TablePresentation.Load(sReport)
-            oReport.TableReport.SourceSelection.UseRecommendedSources = False
-            oReport.Save(sReport, True)
-            Using oForm As New frmReportSettings()
-                oForm.ReportFilenameWPath = sReport
-                oForm.Show()
-                oForm.btnNext.PerformClick()
-                oForm.btnNext.PerformClick()
+            Using oForm As frmReportSettings = ShowSourceStep("Mortality sources.xml", "4")
                 ' IUS 4, not indicator 4 (safe drinking water): its three sources.
                 Dim oRows As DataRow() = CType(oForm.dgvSource.DataSource, DataTable).Rows.Cast(Of DataRow)().ToArray()
                 Assert.Equal({"4", "4", "4"}, oRows.Select(Function(r) r("IUSNId").ToString()).ToArray())
@@ -61,19 +51,7 @@ Namespace Reports
 
         <Fact>
         Public Sub SourceStepShowsItsLastRowWhenScrolledToTheEnd()
-            Program.Start()
-            Dim sReport As String = Path.Combine(NewFolder(), "All sources.xml")
-            WriteStandardReport(sReport, "1", "1,2")
-            Dim oReport As TablePresentation = TablePresentation.Load(sReport)
-            oReport.TableReport.SourceSelection.UseRecommendedSources = False
-            oReport.UserPreference.UserSelection.IndicatorNIds = String.Join(",", Enumerable.Range(1, 17))
-            oReport.UserPreference.UserSelection.UpdateGIdsFromNIds([Global].goDIConnection, [Global].goDIQueries)
-            oReport.Save(sReport, True)
-            Using oForm As New frmReportSettings()
-                oForm.ReportFilenameWPath = sReport
-                oForm.Show()
-                oForm.btnNext.PerformClick()
-                oForm.btnNext.PerformClick()
+            Using oForm As frmReportSettings = ShowSourceStep("All sources.xml", String.Join(",", Enumerable.Range(1, 17)))
                 ' Ctrl+End: the last row's tick box becomes current and is scrolled into view.
                 Dim oGrid As DataGridView = oForm.dgvSource
                 oGrid.CurrentCell = oGrid.Rows(oGrid.Rows.Count - 1).Cells("Selected")
@@ -82,6 +60,24 @@ Namespace Reports
                 Assert.Same(oGrid, oForm.tpSource.GetChildAtPoint(oCentre))
             End Using
         End Sub
+
+        ''' <summary>The settings dialog of a standard report over the IUS (comma list), without recommended sources, on its Source step.</summary>
+        Private Shared Function ShowSourceStep(ByVal name As String, ByVal iusNIds As String) As frmReportSettings
+            Program.Start()
+            Dim sReport As String = Path.Combine(NewFolder(), name)
+            WriteStandardReport(sReport, "1", "1,2")
+            Dim oReport As TablePresentation = TablePresentation.Load(sReport)
+            oReport.TableReport.SourceSelection.UseRecommendedSources = False
+            oReport.UserPreference.UserSelection.IndicatorNIds = iusNIds
+            oReport.UserPreference.UserSelection.UpdateGIdsFromNIds([Global].goDIConnection, [Global].goDIQueries)
+            oReport.Save(sReport, True)
+            Dim oForm As New frmReportSettings()
+            oForm.ReportFilenameWPath = sReport
+            oForm.Show()
+            oForm.btnNext.PerformClick()
+            oForm.btnNext.PerformClick()
+            Return oForm
+        End Function
 
         <Fact>
         Public Sub MostRecentReportShowsEachAreasLatestPeriod()
