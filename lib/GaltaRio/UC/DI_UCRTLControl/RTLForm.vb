@@ -44,6 +44,20 @@ Namespace GaltaRio.UC.DI_UCRTLControl
             mbCreatingHandle = False
         End Sub
 
+        ''' <summary>
+        ''' A form that ShowDialog shows and that disposes itself, as a wizard does in its Load when
+        ''' there is nothing to show, is only closed: Mono's modal loop still needs its window and
+        ''' would otherwise leave the other windows disabled. ShowDialog then returns Cancel, and the
+        ''' caller's Dispose disposes it.
+        ''' </summary>
+        Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+            If disposing AndAlso Modal Then
+                Close()
+            Else
+                MyBase.Dispose(disposing)
+            End If
+        End Sub
+
     End Class
 
 End Namespace
