@@ -6,6 +6,7 @@ Namespace GaltaRio.UC.DI_UCRTLControl
 
         Private mbMirrored As Boolean
         Private mbCreatingHandle As Boolean
+        Private mbDisposedWhileModal As Boolean
 
         Public Property Mirrored() As Boolean
             Get
@@ -45,17 +46,26 @@ Namespace GaltaRio.UC.DI_UCRTLControl
         End Sub
 
         ''' <summary>
-        ''' A form that ShowDialog shows and that disposes itself, as a wizard does in its Load when
+        ''' A form that disposes itself while ShowDialog shows it, as the wizards do in their Load when
         ''' there is nothing to show, is only closed: Mono's modal loop still needs its window and
-        ''' would otherwise leave the other windows disabled. ShowDialog then returns Cancel, and the
-        ''' caller's Dispose disposes it.
+        ''' would otherwise leave the other windows disabled. Like a disposed form, it raises no
+        ''' closing events. ShowDialog then returns Cancel, and the caller's Dispose disposes it.
         ''' </summary>
         Protected Overrides Sub Dispose(ByVal disposing As Boolean)
             If disposing AndAlso Modal Then
+                mbDisposedWhileModal = True
                 Close()
             Else
                 MyBase.Dispose(disposing)
             End If
+        End Sub
+
+        Protected Overrides Sub OnClosing(ByVal e As System.ComponentModel.CancelEventArgs)
+            If Not mbDisposedWhileModal Then MyBase.OnClosing(e)
+        End Sub
+
+        Protected Overrides Sub OnFormClosing(ByVal e As FormClosingEventArgs)
+            If Not mbDisposedWhileModal Then MyBase.OnFormClosing(e)
         End Sub
 
     End Class
