@@ -47,6 +47,16 @@ Namespace Reports
             oTable.Save(file, True)
         End Sub
 
+        ''' <summary>A standard report over the IUS (comma list) without recommended sources: its settings dialog has a Source step.</summary>
+        Public Sub WriteReportWithoutRecommendedSources(ByVal file As String, ByVal iusNIds As String)
+            WriteStandardReport(file, "1", "1,2")
+            Dim oReport As TablePresentation = TablePresentation.Load(file)
+            oReport.TableReport.SourceSelection.UseRecommendedSources = False
+            oReport.UserPreference.UserSelection.IndicatorNIds = iusNIds
+            oReport.UserPreference.UserSelection.UpdateGIdsFromNIds(DI_UserInterface.Global.goDIConnection, DI_UserInterface.Global.goDIQueries)
+            oReport.Save(file, True)
+        End Sub
+
         ''' <summary>Writes "&lt;name&gt; - Table.xls" and its thumbnail "&lt;name&gt; - Table.jpg" into the folder.</summary>
         Public Function WritePresentation(ByVal folder As String, ByVal name As String) As String
             NewTable(DI_UserInterface.Global.goDIConnection).GeneratePresentation(folder, name & " - Table.xls")

@@ -65,12 +65,7 @@ Namespace Reports
         Private Shared Function ShowSourceStep(ByVal name As String, ByVal iusNIds As String) As frmReportSettings
             Program.Start()
             Dim sReport As String = Path.Combine(NewFolder(), name)
-            WriteStandardReport(sReport, "1", "1,2")
-            Dim oReport As TablePresentation = TablePresentation.Load(sReport)
-            oReport.TableReport.SourceSelection.UseRecommendedSources = False
-            oReport.UserPreference.UserSelection.IndicatorNIds = iusNIds
-            oReport.UserPreference.UserSelection.UpdateGIdsFromNIds([Global].goDIConnection, [Global].goDIQueries)
-            oReport.Save(sReport, True)
+            WriteReportWithoutRecommendedSources(sReport, iusNIds)
             Dim oForm As New frmReportSettings()
             oForm.ReportFilenameWPath = sReport
             oForm.Show()

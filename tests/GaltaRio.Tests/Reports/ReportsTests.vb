@@ -54,6 +54,39 @@ Namespace Reports
             Assert.Equal("4", TablePresentation.Load(sReport).UserPreference.UserSelection.TimePeriodNIds)
         End Sub
 
+        ''' <summary>Issue 17: the table window ends in its Load ("There is no data for the selection."), and the main window takes clicks again.</summary>
+        <Fact>
+        Public Sub ReportWithEverySourceUntickedEndsAtItsMessageAndLeavesTheMainWindowEnabled()
+            Dim oMain As frmMain = Shell.MainWindow()
+            Dim sReport As String = Path.Combine([Global].gsFldrReports, "No sources.xml")
+            WriteReportWithoutRecommendedSources(sReport, "4")
+            Dim iMessages As Integer = -1
+            Try
+                ' Reports (over the main window) → the report → OK; its settings: Source step, every source unticked, Finish.
+                Gallery.GalleryFormTests.Answer(Of frmReports)(
+                    Sub(f)
+                        ' Once: the idle handler runs again inside the dialogs it opens.
+                        If iMessages >= 0 Then Return
+                        iMessages = 0
+                        Pick(f.dgvStandardReport, "No sources")
+                        Gallery.GalleryFormTests.Answer(Of frmReportSettings)(
+                            Sub(s)
+                                s.btnNext.PerformClick()
+                                s.btnNext.PerformClick()
+                                For Each oRow As DataRow In CType(s.dgvSource.DataSource, DataTable).Rows
+                                    oRow("Selected") = False
+                                Next
+                                s.btnFinish.PerformClick()
+                            End Sub, Sub() iMessages = Gallery.GalleryFormTests.AnswerMessages(Sub() f.btnOk.PerformClick()))
+                        If f.Visible Then f.Close()
+                    End Sub, Sub() [Global].ShowReports())
+            Finally
+                File.Delete(sReport)
+            End Try
+            Assert.Equal(1, iMessages)
+            Assert.True(oMain.Enabled)
+        End Sub
+
         <Fact>
         Public Sub EditOpensTheReportsLayoutAndRewritesTheReport()
             Program.Start()
