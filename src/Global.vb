@@ -3481,6 +3481,12 @@ Public Module [Global]
                     graphForm.DbUserPreference = goUserPreference
                     graphForm.DbDataview = goDIDataView
                     graphForm.ShowDialog()
+                    ' A wizard that ended in its Load (too many records, no data) made no graph,
+                    ' and the preview keeps its own.
+                    If IsNothing(graphForm.GraphPresentation) Then
+                        graphForm.Dispose()
+                        Exit Sub
+                    End If
                     GraphPreviewControl.Graph = graphForm.GraphPresentation
 
                     ' At or under GraphPreviewLimit the preview takes the new graph. Without

@@ -144,6 +144,25 @@ Namespace Graph
         End Sub
 
         <Fact>
+        Public Sub DataViewGraphThatTheWizardRefusesLeavesThePreviewItsGraph()
+            ' The data view counts the rows left in it, the wizard all of them: a data view brought
+            ' to the limit by deleting a row opens a wizard that ends in its Load.
+            Dim oPreview As New GaltaRio.UC.DI_UCGraphPreviewControl.GraphPreviewControl()
+            Dim oGraph As New GraphPresentation()
+            oPreview.Graph = oGraph
+            moPreference.UserSelection.DataViewFilters.DeletedDataNIds = moView.GetPageData(1)(0)("Data_NId").ToString()
+            moPreference.DataView.GraphPresentationLimit = moView.PresentationRecordCount
+            Dim iLimit As Integer = [Global].goUserPreference.DataView.GraphPresentationLimit
+            [Global].goUserPreference.DataView.GraphPresentationLimit = moView.PresentationRecordCount
+            Try
+                Assert.Equal(1, Answer(Sub() [Global].LaunchGraphWizard([Global].goDIConnection, [Global].goDIQueries, moView, moPreference, oPreview, False), Sub(f) Assert.Null(f.GraphPresentation)))
+            Finally
+                [Global].goUserPreference.DataView.GraphPresentationLimit = iLimit
+            End Try
+            Assert.Same(oGraph, oPreview.Graph)
+        End Sub
+
+        <Fact>
         Public Sub StepOneAxisFieldsRebuildTheChartAndTheXAxisCannotBeLeftEmpty()
             Dim oWizard As frmGraphWizard = Open()
             oWizard.NvBar.diprop_SelectedItem = "1"
