@@ -226,7 +226,7 @@ Public Class clsPowerPoint
 
 
         'close the powerpoint
-        mPPTApp.DisplayAlerts = 0
+        mPPTApp.DisplayAlerts = PowerPoint.PpAlertLevel.ppAlertsNone
         ' Alerts are already off at this point, so Quit is not held up by a prompt.
         mPPTApp.Quit()
 

@@ -24,6 +24,11 @@ Namespace Microsoft.Office.Interop.PowerPoint
         ppSaveAsPresentation = 1
     End Enum
 
+    Public Enum PpAlertLevel
+        ppAlertsNone = 1
+        ppAlertsAll = 2
+    End Enum
+
     <ComVisible(True), ProgId("PowerPoint.Application")>
     Public Class Application
 
@@ -46,7 +51,7 @@ Namespace Microsoft.Office.Interop.PowerPoint
         Public Property Visible As MsoTriState = MsoTriState.msoFalse
         Public Property Caption As String = "Microsoft PowerPoint"
         Public Property WindowState As PpWindowState = PpWindowState.ppWindowNormal
-        Public Property DisplayAlerts As Integer
+        Public Property DisplayAlerts As PpAlertLevel = PpAlertLevel.ppAlertsAll
 
         Public ReadOnly Property CommandBars(ByVal name As String) As CommandBar
             Get
