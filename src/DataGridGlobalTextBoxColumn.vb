@@ -83,6 +83,7 @@ Public Class DataGridGlobalTextBoxColumn
         End Try
         Dim gbEnableV As Boolean = True
         Dim myForeBrush As SolidBrush
+        Dim myBackBrush As SolidBrush = Nothing
         myForeBrush = New SolidBrush(ColorTranslator.FromHtml(goUserPreference.General.GlobalColor))
 
         Dim dEnableArgs As New DataGridEnableEventArgs(rowNum, _col, gbEnableV)
@@ -95,7 +96,6 @@ Public Class DataGridGlobalTextBoxColumn
         If Not dEnableArgs.EnableValue AndAlso dEnableArgs.ClrGlobal Then foreBrush = myForeBrush
 
         If dEnableArgs.ApplyBGClr Then
-            Dim myBackBrush As SolidBrush
             myBackBrush = New SolidBrush(ColorTranslator.FromHtml(dEnableArgs.BackClr))
             backBrush = myBackBrush
             ' The fore brush matches the back brush, so text painted by the base draws in the
@@ -104,6 +104,7 @@ Public Class DataGridGlobalTextBoxColumn
         End If
 
         If dEnableArgs.ApplyForeClr Then
+            myForeBrush.Dispose()
             myForeBrush = New SolidBrush(ColorTranslator.FromHtml(dEnableArgs.ForeClr))
             foreBrush = myForeBrush
         End If
@@ -120,6 +121,7 @@ Public Class DataGridGlobalTextBoxColumn
             Dim imgRect As New Rectangle(bounds.X + bounds.Width - icon1.Size.Width, bounds.Y, icon1.Size.Width, icon1.Size.Height)
             g.FillRectangle(backBrush, imgRect)
             g.DrawImage(icon1, imgRect)
+            icon1.Dispose()
 
             bounds.X = bounds.X + imgRect.Width
             bounds.Width = bounds.Width - imgRect.Width
@@ -132,6 +134,8 @@ Public Class DataGridGlobalTextBoxColumn
         Else
             g.DrawString(sText, TextBox.Font, foreBrush, dSize, mDrawTxt)
         End If
+        myForeBrush.Dispose()
+        If myBackBrush IsNot Nothing Then myBackBrush.Dispose()
         bFirst = False
     End Sub
 
