@@ -127,6 +127,8 @@ Module ExportData
                     'save the export data view to the XML format
                     exportDataView.ToTable.WriteXml(sFileWPath)
 
+                Case DIExportType.DES
+
                 Case Else
                     'export the data to the specified output format
                     DIExport.ExportDataView(exportDataView, gbRTL, Nothing, Nothing, System.Drawing.ColorTranslator.FromHtml(goUserPreference.General.GlobalColor), enExportType, sFileWPath)
@@ -289,12 +291,14 @@ Module ExportData
                 ' Global ids are refreshed from the remaining NIds before saving, so both lists
                 ' agree in the file.
                 oUserSel.Save(Path.Combine(gsFldrSelection, sSelectionFile))
+                bExportDone = True
 
             End If
 
         Catch ex As Exception
             ShowErrorMessage(ex)
         End Try
+        Export_XML = bExportDone
     End Function
     ''' --------------------------------------------------------------------------------
     ''' <summary> 
