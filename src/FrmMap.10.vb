@@ -65,10 +65,11 @@ Partial Public Class frmMap
         subGroupVal = CurrentTheme.SubgroupNId(0)
         subgroupTypeVal = CurrentTheme.Type
 
-        ' Sized from the key count even when MultiLegend is off. A count of zero gives an empty
-        ' array, which sends the reset down the single-legend branch.
-        Dim multiLegendKeys(CurrentTheme.MultiLegendCol.Keys.Count - 1) As Object
+        ' Sized from the key count only when MultiLegend is on. An empty array sends the reset
+        ' down the single-legend branch.
+        Dim multiLegendKeys(-1) As Object
         If CurrentTheme.MultiLegend Then
+            ReDim multiLegendKeys(CurrentTheme.MultiLegendCol.Keys.Count - 1)
             CurrentTheme.MultiLegendCol.Keys.CopyTo(multiLegendKeys, 0)
             multiLegendCriteria = CurrentTheme.MultiLegendCriteria
         End If
