@@ -14,10 +14,12 @@ Partial Public Class frmMap
             If UC.DI_UCMessageBoxControl.MessageBoxControl.ShowMsg(UC.DI_UCMessageBoxControl.DIMessage.Delete, UC.DI_UCMessageBoxControl.Msg_IconType.Warning, UC.DI_UCMessageBoxControl.Msg_ButtonType.YesNo) = UC.DI_UCMessageBoxControl.Msg_Buttons.Yes Then
                 Try
                     ' The file is removed before the layer entry. If deletion throws, the error is
-                    ' swallowed and the layer stays in the list.
+                    ' shown and the layer stays in the list.
                     If File.Exists(gsFldrStock & "Map\Custom Feature Layers\" & mo_Map.CFL(mi_ActiveLayer).Name) Then File.Delete(gsFldrStock & "Map\Custom Feature Layers\" & mo_Map.CFL(mi_ActiveLayer).Name)
                     mo_Map.CFL.RemoveAt(mi_ActiveLayer)
                 Catch ex As System.Exception
+                    MessageBox.Show(ex.Message)
+                    Return
                 End Try
             End If
         Else
@@ -142,6 +144,7 @@ Partial Public Class frmMap
 
     Private Sub tcAreaLevel_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles tcAreaLevel.SelectedIndexChanged
         Dim tabSelected As Integer = tcAreaLevel.SelectedIndex
+        If tabSelected = -1 Then Return
 
         If tabSelected = 1 Then 'if selected Tab Took as map animation then Generate animate map for all Areas
             For LoopIndex2 As Integer = 2 To tcAreaLevel.TabCount - 1
@@ -262,10 +265,12 @@ Partial Public Class frmMap
                     ' The process is not waited on, so this method returns while diVideo runs.
                     Dim sProcess As Process = Process.Start(prcWatch)
                 End If
+                mapAnimator.Dispose()
             End If
         Catch ex As Exception
+            MessageBox.Show(ex.Message)
         Finally
-            ' This runs on success, cancel and swallowed errors alike, so the wait animator is
+            ' This runs on success, cancel and errors alike, so the wait animator is
             ' always hidden and the layers cloned before the animator dialog are put back.
             goWaitControl.HideWaitAnimator()
             If Not IsNothing(orgLayers) Then
