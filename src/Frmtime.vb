@@ -109,14 +109,15 @@ Public Class frmTime
                             Try
                                 ExportData.ExportDataValue(GETDataViewForExport(), mExportOptions.GetExportOption)
                             Catch ex As Exception
+                                MessageBox.Show(ex.Message)
                             End Try
                         Else
                             Exit Sub
                         End If
                     End If
                     Me.Cursor = Cursors.Default
-                    mExportOptions.Dispose()
                 End If
+                mExportOptions.Dispose()
             Case ButtonTypes.NewSearch
                 [Global].NewSearch()
         End Select
