@@ -177,11 +177,11 @@ Public Class frmAbout
         Dim keyRef As Microsoft.Win32.RegistryKey
         keyRef = Microsoft.Win32.Registry.LocalMachine
         Try
-            Dim subKey As Microsoft.Win32.RegistryKey
-            subKey = keyRef.OpenSubKey(KeyName)
-            ' If the key is missing, OpenSubKey returns Nothing and the exception is only logged,
-            ' so the result then rests on KeyVal exactly as the caller passed it in.
-            KeyVal = CStr(subKey.GetValue(SubKeyRef, Chr(0)))
+            Using subKey As Microsoft.Win32.RegistryKey = keyRef.OpenSubKey(KeyName)
+                ' If the key is missing, OpenSubKey returns Nothing and the exception is only logged,
+                ' so the result then rests on KeyVal exactly as the caller passed it in.
+                KeyVal = CStr(subKey.GetValue(SubKeyRef, String.Empty))
+            End Using
         Catch ex As Exception
             Console.WriteLine("GetKeyValue - Error: " & ex.Message.ToString)
         End Try
@@ -224,7 +224,7 @@ Public Class frmAbout
                 End If
             End If
 
-            If exefolder.Length > 0 Then
+            If Not String.IsNullOrEmpty(exefolder) Then
                 If IO.File.Exists(exefolder) Then
                     Shell(exefolder, AppWinStyle.NormalFocus)
                     ' Leaving here skips the "unavailable" message below.
