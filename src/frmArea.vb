@@ -125,8 +125,8 @@ Public Class frmArea
 
                     End If
                     Me.Cursor = Cursors.Default
-                    objExportOption.Dispose()
                 End If
+                objExportOption.Dispose()
             Case UC.DI_UCToolbarControl.ButtonTypes.Metadata
                 TreeSelectionControlArea.ShowMetadataInfo()
             Case UC.DI_UCToolbarControl.ButtonTypes.ToggleAreaTree
