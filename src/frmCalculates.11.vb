@@ -14,8 +14,8 @@ Partial Public Class frmCalculates
 
     ''' <summary>
     ''' Builds the Summary and Log sheets for the first selected indicator in a local copy of the
-    ''' log workbook, shows Excel inside pnl2_3 and saves. Any error only goes to the console, and
-    ''' the cursor is reset in Finally either way.
+    ''' log workbook, shows Excel inside pnl2_3 and saves. Any error is shown to the user and hides
+    ''' the progress bar, and the cursor is reset in Finally either way.
     ''' </summary>
     Private Sub Fill100MinusSummaryLog_Old()
         '---Not in User Control because folder structure is different for DE
@@ -267,6 +267,9 @@ Partial Public Class frmCalculates
 
         Catch ex As Exception
             System.Console.Write(ex.Message)
+            moStatusBar.progressBar.Visible = False
+            moStatusBar.progressBar1.Visible = False
+            MessageBox.Show(ex.Message)
         Finally
             Me.Cursor = Cursors.Default
         End Try
