@@ -34,6 +34,7 @@ Partial Public Class frmCalculates
             moDESheetInfo.Subgroup = Calculate.DESheetInformation.Subgroup
 
         Catch ex As ApplicationException
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 
@@ -292,6 +293,7 @@ Partial Public Class frmCalculates
             Calculate.FillCompositeIndexSummaryLog(otableWeight, nud3_3_Min.Value, nud3_3_Max.Value, mbShowSubgroup, cbo3_3_Subgroup.Text)
 
         Catch ex As ApplicationException
+            MessageBox.Show(ex.Message)
         End Try
 
 
