@@ -120,9 +120,9 @@ Partial Public Class frmCalculates
 
                         End If
                     Next
-                    ' This is the same DataView object, so the filter and sort set here stay on
-                    ' mdvPresentationData.
-                    dvAreaData = mdvPresentationData
+                    ' This is a separate DataView over the same table, so the filter and sort set
+                    ' here do not change mdvPresentationData.
+                    dvAreaData = New DataView(mdvPresentationData.Table, mdvPresentationData.RowFilter, mdvPresentationData.Sort, mdvPresentationData.RowStateFilter)
 
                     If mbShowSubgroup Then
                         strDataRange = "Indicator_NId IN (" & strSelectedIndicators & ") AND Subgroup_Val_NId IN (" & strSelectedSubgroups & ")"
@@ -391,6 +391,9 @@ Partial Public Class frmCalculates
 
             Catch oExcepn As Exception
                 Console.Write(oExcepn.Message)
+                moStatusBar.progressBar.Visible = False
+                moStatusBar.progressBar1.Visible = False
+                MessageBox.Show(oExcepn.Message)
             End Try
         Finally
             Me.Cursor = Cursors.Default
