@@ -67,6 +67,7 @@ Partial Public Class frmCalculates
             moDESheetInfo.Subgroup = Calculate.DESheetInformation.Subgroup
 
         Catch Ex As Exception
+            MessageBox.Show(Ex.Message)
 
         Finally
             ' Restores the cursor even when filling fails.
