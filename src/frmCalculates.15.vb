@@ -34,6 +34,7 @@ Partial Public Class frmCalculates
     ''' shown in pnl4_3.
     ''' </summary>
     Private Sub FillSubtotalSummaryLog_OLD()
+        Dim mwb As Object = Nothing
         Try
             Cursor = Cursors.WaitCursor
             SetLocalProgressbar(moStatusBar.progressBar, 1, 100)
@@ -65,7 +66,7 @@ Partial Public Class frmCalculates
             End If
 
             goExcel.ExcelApp.Workbooks.Open(msTempLogFile)
-            Dim mwb As Object = goExcel.ExcelApp.ActiveWorkbook
+            mwb = goExcel.ExcelApp.ActiveWorkbook
             Dim lstSummary As Object = mwb.Sheets(1)
             Dim lstLog As Object = mwb.Sheets(2)
             lstSummary.Name = msLangugeString.SUMMARY
@@ -478,7 +479,7 @@ Partial Public Class frmCalculates
             loExcelSheet1.Cells(4, 1) = msLangugeString.DATE_TIME
             loExcelSheet1.Cells(4, 2) = msTimeStamp
             loExcelSheet1.Cells(5, 1) = msLangugeString.LOG_FILE_NAME
-            loExcelSheet1.Cells(5, 2) = "Log_Subtotol (" & msTimeStamp & ").xls"
+            loExcelSheet1.Cells(5, 2) = "Log_Subtotal (" & msTimeStamp & ").xls"
             liSrcRow = 9
             ' Eight columns, to match mTempAOHArray.
             lRange = loExcelSheet1.Application.Range(loExcelSheet1.Cells(liSrcRow, 1), _
@@ -527,6 +528,10 @@ Partial Public Class frmCalculates
             Exit Sub
         Catch ex As Exception
             Console.Write(ex.Message)
+            If mwb IsNot Nothing Then
+                mwb.Close(False)
+                mwb = Nothing
+            End If
         Finally
             Cursor = Cursors.Default
         End Try
