@@ -197,8 +197,8 @@ Partial Public Class frmCalculates
 
                 mdvSubgroupvals = goDIConnection.ExecuteDataTable(sql).DefaultView
 
-                moDESheetInfo.Subgroup(i) = mdvSubgroupvals(0)("Subgroup_Val")
                 If mdvSubgroupvals.Count > 0 Then
+                    moDESheetInfo.Subgroup(i) = mdvSubgroupvals(0)("Subgroup_Val")
                     moDESheetInfo.SubgroupGUID(i) = mdvSubgroupvals(0)("Subgroup_Val_GId")
                 Else
                     moDESheetInfo.SubgroupGUID(i) = Guid.NewGuid.ToString
