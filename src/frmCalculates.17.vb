@@ -120,7 +120,7 @@ Partial Public Class frmCalculates
         Dim sOperant() As Char
         If txt6_1_Formula.Text.Trim = "" Then Return True
         sOperant = txt6_1_Formula.Text.Trim.ToCharArray
-        If Index = -1 Then Index = sOperant.Length - 1
+        If Index = -1 OrElse Index > sOperant.Length - 1 Then Index = sOperant.Length - 1
         Dim OldString As String
         For i = Index To 0 Step -1
             If sOperant(i) <> " " Then
@@ -229,6 +229,7 @@ Partial Public Class frmCalculates
                                                        msIdentifierChar)
         Catch objEx As Exception
             Console.Write(objEx.Message)
+            MessageBox.Show(objEx.Message)
         Finally
             Me.Cursor = Cursors.Default
         End Try
