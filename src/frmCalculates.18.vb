@@ -13,6 +13,8 @@ Partial Public Class frmCalculates
 
     Private Sub FillUserDefinedFormulaSummaryLog_old()
 
+        Dim sOrigFilter As String = Nothing, sOrigSort As String = Nothing
+
         Try
             Me.Cursor = Cursors.WaitCursor
 
@@ -120,6 +122,8 @@ Partial Public Class frmCalculates
 
             ' ------------ Rows ---------------
 
+            sOrigFilter = mdvCalculateDataLog.RowFilter
+            sOrigSort = mdvCalculateDataLog.Sort
             mdvCalculateDataLog.Sort = " Area_ID ASC"
 
             DataWhouseStrtRow = 12
@@ -351,6 +355,10 @@ Partial Public Class frmCalculates
             ' A failure skips everything after it, including the save.
             Console.Write(ex.Message)
         Finally
+            If sOrigSort IsNot Nothing Then
+                mdvPresentationData.RowFilter = sOrigFilter
+                mdvPresentationData.Sort = sOrigSort
+            End If
             Me.Cursor = Cursors.Default
 
         End Try
