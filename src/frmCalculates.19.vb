@@ -100,7 +100,7 @@ Partial Public Class frmCalculates
         For i = 0 To selectionListview.Items.Count - 1
             dr = ldt.NewRow
             dr.Item("Area_Level") = selectionListview.Items(i).SubItems(0).Text
-            dr.Item("Area_Level_Name") = selectionListview.Items(i).SubItems(0).Text
+            dr.Item("Area_Level_Name") = selectionListview.Items(i).SubItems(1).Text
             ' Unchecked items leave the Boolean column DBNull, not False, so filters on Checked =
             ' False will not match them.
             If selectionListview.Items(i).Checked = True Then dr.Item(2) = True
@@ -266,12 +266,15 @@ Partial Public Class frmCalculates
                 moSpreadsheet.GetLock()
                 ' Saving as Excel8 rewrites the temp log in the .xls format, under the view's lock
                 ' so the workbook set is not touched elsewhere during the save.
-                moSpreadsheet.ActiveWorkbook.SaveAs(msTempLogFile, SpreadsheetGear.FileFormat.Excel8)
-                moSpreadsheet.ReleaseLock()
+                Try
+                    moSpreadsheet.ActiveWorkbook.SaveAs(msTempLogFile, SpreadsheetGear.FileFormat.Excel8)
+                Finally
+                    moSpreadsheet.ReleaseLock()
+                End Try
             End If
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
         ' The culture saved on entry is put back after the Try block, so it is restored whether or
         ' not the workbook step throws.
@@ -348,12 +351,15 @@ Partial Public Class frmCalculates
                 moSpreadsheet.BringToFront()
                 moSpreadsheet.Visible = True
                 moSpreadsheet.GetLock()
-                moSpreadsheet.ActiveWorkbook.SaveAs(msTempDEFile, SpreadsheetGear.FileFormat.Excel8)
-                moSpreadsheet.ReleaseLock()
+                Try
+                    moSpreadsheet.ActiveWorkbook.SaveAs(msTempDEFile, SpreadsheetGear.FileFormat.Excel8)
+                Finally
+                    moSpreadsheet.ReleaseLock()
+                End Try
             End If
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
         ' The culture saved on entry is put back after the Try block, so it is restored even when
         ' a workbook step throws.
