@@ -130,7 +130,7 @@ Partial Public Class frmCalculates
                     lbl1_3_Subgroup.Text = [Global].GetLngStringValue(xmlLanguageFile, "SUBGROUP")
                     lbl1_3_Decimals.Text = [Global].GetLngStringValue(xmlLanguageFile, "DECIMALPLACES")
                     ' For Error writing in De_sheet, when cell value blank.
-                    moDESheetInfo.Unit = txt3_3_Unit.Text
+                    moDESheetInfo.Unit = txt1_3_Unit.Text
 
 
                 Case WizardType.HUNDREDMINUS
