@@ -138,6 +138,7 @@ Partial Public Class frmCalculates
                 Call System.IO.File.SetAttributes(goFolder, System.IO.FileAttributes.Normal)
                 moStatusBar.progressBar.Visible = True
                 If goFolder.Length > 0 Then
+                    Dim bInsertOk As Boolean = False
                     Try
                         ' The workbook is saved before InsertNewRecords runs, so pending sheet
                         ' edits are on disk. With ShowExcel the save goes through Excel.
@@ -154,10 +155,12 @@ Partial Public Class frmCalculates
                             End If
                         End If
                         Call InsertNewRecords(msTempDEFile, goFolder, "<database-password>")
+                        bInsertOk = True
 
                     Catch ex As Exception
                         MessageBox.Show(ex.Message & ex.StackTrace)
                     End Try
+                    If bInsertOk Then
                     Try
                         ' The user already confirmed an overwrite in the dialog. The existing
                         ' file is deleted before the copy. An IOException on either step is
@@ -169,6 +172,7 @@ Partial Public Class frmCalculates
                     Catch exIO As IO.IOException
                         GaltaRio.UC.DI_UCMessageBoxControl.MessageBoxControl.ShowMsg(GaltaRio.UC.DI_UCMessageBoxControl.DIMessage.MsgUI_R5_DatabaseLocked, GaltaRio.UC.DI_UCMessageBoxControl.Msg_IconType.MsgIcon_Information, GaltaRio.UC.DI_UCMessageBoxControl.Msg_ButtonType.MsgBtn_OK)
                     End Try
+                    End If
 
                 End If
 
