@@ -397,8 +397,11 @@ Partial Public Class frmCalculates
 
         Catch ex As Exception
 
-            ' Errors are only written to the console. The Finally block still restores the cursor.
+            ' Errors are written to the console and shown to the user. The Finally block still restores the cursor.
             Console.Write(ex.Message)
+            moStatusBar.progressBar.Visible = False
+            moStatusBar.progressBar1.Visible = False
+            MessageBox.Show(ex.Message)
         Finally
             Me.Cursor = Cursors.Default
         End Try
