@@ -195,7 +195,7 @@ Partial Public Class frmData
                 lblRecordCount.RightToLeft = RightToLeft.No
             End If
 
-            Dim oToolTip As New ToolTip
+            Static oToolTip As New ToolTip
 
             With oToolTip
                 .SetToolTip(imgFirst, GetLngStringValue(oXML, "FIRST"))
@@ -249,10 +249,14 @@ Partial Public Class frmData
 
     Private Sub LoadImages()
         ' Image.FromFile throws if any of these files is missing from gsFldrCommonImages.
+        Dim oOldImages() As System.Drawing.Image = {Me.imgFirst.Image, Me.imgLast.Image, Me.imgNext.Image, Me.imgPrevious.Image}
         Me.imgFirst.Image = System.Drawing.Image.FromFile(gsFldrCommonImages & "arrow_first.gif")
         Me.imgLast.Image = System.Drawing.Image.FromFile(gsFldrCommonImages & "arrow_last.gif")
         Me.imgNext.Image = System.Drawing.Image.FromFile(gsFldrCommonImages & "arrow_next.gif")
         Me.imgPrevious.Image = System.Drawing.Image.FromFile(gsFldrCommonImages & "arrow_prev.gif")
+        For Each oOldImage As System.Drawing.Image In oOldImages
+            If oOldImage IsNot Nothing Then oOldImage.Dispose()
+        Next
 
         ' In right-to-left layouts each arrow is turned 180 degrees so that First, Previous,
         ' Next and Last point along the reading direction.
@@ -348,6 +352,7 @@ Partial Public Class frmData
                 If Me.dgdata.Rows.Count = 0 Then Exit Sub
                 Dim frmExportOptions As New frmExportOptions
                 Dim ofileName As String
+                Try
                 frmExportOptions.HideControls()
                 frmExportOptions.EnableDataOption = True
                 frmExportOptions.ShowDialog()
@@ -395,8 +400,10 @@ Partial Public Class frmData
                             ExportData.ExportDataValue(Me.GetDataViewForSDMXExport, ExportData.DIExportType.SDMX)
                     End Select
                     Me.Cursor = Cursors.Default
-                    frmExportOptions.Dispose()
                 End If
+                Finally
+                    frmExportOptions.Dispose()
+                End Try
             Case UC.DI_UCToolbarControl.ButtonTypes.Information
                 Me.ShowInformation() 'To show the information of datagrid
             Case UC.DI_UCToolbarControl.ButtonTypes.AdvancedView
