@@ -189,6 +189,7 @@ Partial Public Class frmData
                     scSort_Columns.Add(dgdata.DisplayLayout.Bands(0).Columns(arrGroupbyfields(i)), False, True)
                     scSort_Columns = Nothing
                 Next i
+                mbProcessing = False
                 ' Set the group by row expansion state
                 dgdata.DisplayLayout.Override.GroupByRowInitialExpansionState = Infragistics.Win.UltraWinGrid.GroupByRowInitialExpansionState.Expanded
 
