@@ -41,7 +41,7 @@ Partial Public Class frmData
 
     ''' <summary>
     ''' The dgdata parameter shadows the form's field, so every dgdata inside this method is the
-    ''' grid that was passed in. Any exception is swallowed and leaves the grid partly styled.
+    ''' grid that was passed in. Any exception is shown to the user and leaves the grid partly styled.
     ''' </summary>
     Public Sub ApplyGridStyle(ByRef dgdata As UltraGrid)
         Try
@@ -148,7 +148,7 @@ Partial Public Class frmData
                     Dim dr As DataRow
                     For Each dr In goDIDataView.SubgroupInfo.Rows
                         ' Every column named in SubgroupInfo must exist in band 0. Otherwise
-                        ' Item throws, and the empty Catch ends the method with the remaining
+                        ' Item throws, and the Catch ends the method with the remaining
                         ' styling not applied.
                         .Columns.Item(dr.Item("NId")).Hidden = True
                         .Columns.Item(dr.Item("Name")).Hidden = True
@@ -279,6 +279,7 @@ Partial Public Class frmData
                 End With
             End With
         Catch ex As Exception
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 
