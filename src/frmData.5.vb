@@ -41,6 +41,7 @@ Partial Public Class frmData
         Try
             ' With no data source there is no DataTable row to read colours and icons from.
             If IsNothing(dgdata.DataSource) Then Exit Sub
+            e.Row.Tag = e.Row.Cells("Data_NId").Value
             Dim oDataRow As DataRow
             Dim field As TableGraph.Field
             Dim sICFields As String()
@@ -206,13 +207,13 @@ Partial Public Class frmData
                 End If
             End If
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 
     Private Sub dgdata_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles dgdata.KeyDown
         ' Delete toggles the Selected state, the same as clicking the Selected column.
-        If e.KeyCode = Keys.Delete Then SetDeletedRecords()
+        If e.KeyCode = Keys.Delete AndAlso Not IsNothing(dgdata.ActiveRow) Then SetDeletedRecords()
     End Sub
 
     Private Sub dgdata_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dgdata.Click
@@ -255,7 +256,7 @@ Partial Public Class frmData
     End Sub
 
     Private Sub SetDeletedRecords()
-        ' The row Tag holds the row's Data_NId, set at the end of InitializeRow. A row with no tag
+        ' The row Tag holds the row's Data_NId, set in InitializeRow. A row with no tag
         ' skips the list update, but the refresh steps below still run.
         Dim vColName As String = CStr(dgdata.ActiveRow.Tag)
 
