@@ -310,6 +310,7 @@ Partial Public Class frmData
         ' Workbook changes on the view are made between GetLock and ReleaseLock. The previous
         ' workbook is closed before the new one is assigned.
         moSpreadsheet.GetLock()
+        Try
         If Not IsNothing(moSpreadsheet.ActiveWorkbook) Then moSpreadsheet.ActiveWorkbook.Close()
         moSpreadsheet.Visible = True
 
@@ -325,9 +326,11 @@ Partial Public Class frmData
         moSpreadsheet.ActiveWorkbookWindowInfo.DisplayWorkbookTabs = False
         moSpreadsheet.ActiveWorksheetWindowInfo.DisplayHeadings = False
         moSpreadsheet.ActiveWorksheetWindowInfo.DisplayGridlines = False
-        moSpreadsheet.ReleaseLock()
+        Finally
+            moSpreadsheet.ReleaseLock()
 
-        System.Threading.Thread.CurrentThread.CurrentCulture = oldCulture
+            System.Threading.Thread.CurrentThread.CurrentCulture = oldCulture
+        End Try
     End Sub
 
     Private Sub btnClockwiseAdvPivoting_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnClockwiseAdvPivoting.Click
@@ -387,7 +390,9 @@ Partial Public Class frmData
             TablePresentation.Fields.Sort.Add(TablePresentation.Fields.Rows.Item(iCount))
         Next
         GenerateAdvanceView()
-        LoadSpreadsheetGear(ExcelFileName)
+        If Not String.IsNullOrEmpty(ExcelFileName) Then
+            LoadSpreadsheetGear(ExcelFileName)
+        End If
 
     End Sub
 
@@ -541,7 +546,12 @@ Partial Public Class frmData
 
             'Is called from only when user clicks on Close button of Notes control.
 
-            If mbComments_IsDataView = True And mbComments_WithComments = False Then
+            If miComments_FilterCondition = 2 Then
+
+                'Get data for notes not related to data_nids of page
+                sNotesSQL = goDIQueries.Notes.GetNotes_Data(msComments_NotesNId, String.Empty, eCheckedStatus)
+
+            ElseIf mbComments_IsDataView = True And mbComments_WithComments = False Then
                 'Get data for only page data
                 sNotesSQL = goDIQueries.Notes.GetNotes_Data(String.Empty, msPageDataNIds, eCheckedStatus)
 
@@ -575,12 +585,6 @@ Partial Public Class frmData
                                                             IIf(msComments_ClassificationNId = "-1", String.Empty, msComments_ClassificationNId), _
                                                             eCheckedStatus)
 
-            ElseIf miComments_FilterCondition = 2 Then
-
-                'Get data for notes not related to data_nids of page
-                sNotesSQL = goDIQueries.Notes.GetNotes_Data(msComments_NotesNId, String.Empty, eCheckedStatus)
-
-
             End If
 
             dvComments = Nothing
@@ -594,7 +598,7 @@ Partial Public Class frmData
             If Not IsNothing(dvComments) Then
                 'Is called only from case Page Data only.
                 'This is the above condition
-                If mbComments_IsDataView = True And mbComments_WithComments = False Then
+                If mbComments_IsDataView = True And mbComments_WithComments = False And miComments_FilterCondition <> 2 Then
                     ' Page-only filtering just marks the rows already shown. Every other case
                     ' replaces the data with the rows that have notes.
                     DisplayFilteredImages(dvComments)
