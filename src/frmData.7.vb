@@ -159,7 +159,7 @@ Partial Public Class frmData
 			End If
 
 		Catch ex As Exception
-
+			ShowErrorMessage(ex)
 		End Try
 	End Sub
 
@@ -504,7 +504,9 @@ Partial Public Class frmData
 		' The slider images are optional; if a file is missing, the current background is
 		' kept.
 		If System.IO.File.Exists(sImage) Then
+			Dim oldImage As System.Drawing.Image = pnlPreviewSlider.BackgroundImage
 			pnlPreviewSlider.BackgroundImage = System.Drawing.Image.FromFile(sImage)
+			If oldImage IsNot Nothing Then oldImage.Dispose()
 		End If
 	End Sub
 
@@ -519,7 +521,9 @@ Partial Public Class frmData
 		End If
 
 		If System.IO.File.Exists(sImage) Then
+			Dim oldImage As System.Drawing.Image = pnlPreviewSlider.BackgroundImage
 			pnlPreviewSlider.BackgroundImage = System.Drawing.Image.FromFile(sImage)
+			If oldImage IsNot Nothing Then oldImage.Dispose()
 		End If
 	End Sub
 
