@@ -235,7 +235,9 @@ Partial Public Class frmData
 
             Return objTable.DefaultView
         Catch ex As Exception
-            ' Any failure while building the view makes the export get Nothing instead of a table.
+            ' Any failure while building the view is shown, and the export gets Nothing instead
+            ' of a table.
+            ShowErrorMessage(ex)
             Return Nothing
         End Try
     End Function
