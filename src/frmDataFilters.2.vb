@@ -254,9 +254,11 @@ Partial Public Class frmDataFilters
 
     Private Sub ShowSrcCount()
 
-        ' With no rows, the label keeps whatever it showed before.
+        ' With no rows, the label shows an empty count rather than zero.
         If dgvSource.Rows.Count > 0 Then
             SetLabelPanel(lblSourceAvl, "AVAILABLE", dgvSource.Rows.Count)
+        Else
+            SetLabelPanel(lblSourceAvl, "AVAILABLE", "")
         End If
 
     End Sub
@@ -283,6 +285,7 @@ Partial Public Class frmDataFilters
             ' both branches.
             moToolTip.SetToolTip(btnUnitIndicator, String.Empty)
             Cursor = Cursors.WaitCursor
+            Dim oOldImage As Drawing.Image = btnUnitIndicator.Image
             ' Tag must already hold SHOW or HIDE, as set by ActivateUnitFilter. If Tag were
             ' Nothing, ToString would throw and the catch below would show the message.
             If btnUnitIndicator.Tag.ToString = Button.SHOW.ToString Then
@@ -294,6 +297,7 @@ Partial Public Class frmDataFilters
                 btnUnitIndicator.Image = Drawing.Image.FromFile(gsFldrCommonImages & "IND_down.png")
                 moToolTip.SetToolTip(btnUnitIndicator, DILanguage.GetLanguageString("INDICATOR"))
             End If
+            If oOldImage IsNot Nothing Then oOldImage.Dispose()
 
             ' This runs while ShowUnitByIndicator still holds the old mode, so the deleted units
             ' are read and transformed against the layout being left. Flipping the flag first
