@@ -123,6 +123,7 @@ Partial Public Class frmDataFilters
     'Infra grid code converted to Dot net Data grid
     Private Sub dgvSubgroup_RowsAdded(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowsAddedEventArgs) Handles dgvSubgroup.RowsAdded
         Dim lOriginalStyle As DataGridViewCellStyle
+        Dim lnRow As Integer
         Try
             ' One style object is shared by the global cells of this row. Its fore color comes
             ' from the HTML color string in the user preferences.
@@ -130,23 +131,25 @@ Partial Public Class frmDataFilters
             'Forecolor
             lOriginalStyle.ForeColor = ColorTranslator.FromHtml(goUserPreference.General.GlobalColor)
 
+            For lnRow = e.RowIndex To e.RowIndex + e.RowCount - 1
             If moTempUserSelection.DataViewFilters.ShowSubgroupByIndicator Then
                 'Change the fore color of the indicator
-                If CBool(dgvSubgroup.Rows(e.RowIndex).Cells("Indicator_Global").Value) Then
-                    dgvSubgroup.Rows(e.RowIndex).Cells("Indicator_Name").Style = lOriginalStyle
+                If CBool(dgvSubgroup.Rows(lnRow).Cells("Indicator_Global").Value) Then
+                    dgvSubgroup.Rows(lnRow).Cells("Indicator_Name").Style = lOriginalStyle
                 End If
                 'check global property
                 'change the fore color of the subgroup
-                If CBool(dgvSubgroup.Rows(e.RowIndex).Cells("Subgroup_Val_Global").Value) Then
-                    dgvSubgroup.Rows(e.RowIndex).Cells("Subgroup_Val").Style = lOriginalStyle
+                If CBool(dgvSubgroup.Rows(lnRow).Cells("Subgroup_Val_Global").Value) Then
+                    dgvSubgroup.Rows(lnRow).Cells("Subgroup_Val").Style = lOriginalStyle
                 End If
 
 
             Else
-                If CBool(dgvSubgroup.Rows(e.RowIndex).Cells("Subgroup_Val_Global").Value) Then
-                    dgvSubgroup.Rows(e.RowIndex).Cells("Subgroup_Val").Style = lOriginalStyle
+                If CBool(dgvSubgroup.Rows(lnRow).Cells("Subgroup_Val_Global").Value) Then
+                    dgvSubgroup.Rows(lnRow).Cells("Subgroup_Val").Style = lOriginalStyle
                 End If
             End If
+            Next
             'Do not call AddSubgroupData here on row added event because we dont want to put ourself
             ' in an endless loop (due to rows added event.)
 
@@ -166,6 +169,7 @@ Partial Public Class frmDataFilters
         Try
             Me.Cursor = Cursors.WaitCursor
             moToolTip.SetToolTip(btnSubgroup, String.Empty)
+            Dim lOldImage As System.Drawing.Image = btnSubgroup.Image
             ' Tag holds the current state as text, so it is compared through ToString. The
             ' image and tooltip change before the data is rebuilt.
             If btnSubgroup.Tag.ToString() = Button.SHOW.ToString Then
@@ -177,6 +181,7 @@ Partial Public Class frmDataFilters
                 btnSubgroup.Image = System.Drawing.Image.FromFile(gsFldrCommonImages & "IND_down.png")
                 moToolTip.SetToolTip(btnSubgroup, DILanguage.GetLanguageString("INDICATOR"))
             End If
+            If lOldImage IsNot Nothing Then lOldImage.Dispose()
 
             'This function updates DeletedSUbgroupNIds collection in userselection
             UpdateDeletedSubgroupNIds()
@@ -416,6 +421,7 @@ Partial Public Class frmDataFilters
     Private Sub btnShowInd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnShowInd.Click
         Try
             moToolTip.SetToolTip(btnShowInd, String.Empty)
+            Dim lOldImage As System.Drawing.Image = btnShowInd.Image
             If btnShowInd.Tag.ToString() = Button.SHOW.ToString Then
                 btnShowInd.Tag = Button.HIDE
                 btnShowInd.Image = System.Drawing.Image.FromFile(gsFldrCommonImages & "IUS_normal.png")
@@ -425,6 +431,7 @@ Partial Public Class frmDataFilters
                 btnShowInd.Image = System.Drawing.Image.FromFile(gsFldrCommonImages & "IUS_down.png")
                 moToolTip.SetToolTip(btnShowInd, DILanguage.GetLanguageString("IUS"))
             End If
+            If lOldImage IsNot Nothing Then lOldImage.Dispose()
 
             'clear IUS collection including Indicator collection
             moTempUserSelection.DataViewFilters.IndicatorDataValueFilters.Clear()
@@ -434,6 +441,7 @@ Partial Public Class frmDataFilters
             SetIndicatorDataValueGrid()
 
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
 
