@@ -137,7 +137,7 @@ Partial Public Class frmDataFilters
             Me.btnUnitIndicator.Image = Image.FromFile([Global].gsFldrCommonImages & "IND_normal.png")
         End If
 
-        If [Global].goUserPreference.UserSelection.DataViewFilters.ShowUnitByIndicator = True Then
+        If [Global].goUserPreference.UserSelection.DataViewFilters.ShowSubgroupByIndicator = True Then
             Me.btnSubgroup.Tag = Button.SHOW
             Me.btnSubgroup.Image = Image.FromFile([Global].gsFldrCommonImages & "IND_down.png")
         Else
