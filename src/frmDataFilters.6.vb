@@ -266,9 +266,9 @@ Partial Public Class frmDataFilters
 
                 ' Reads the digits and dots before the first other character as a Real. For
                 ' example, '12.5%' becomes 12.5, and a purely numeric value is cast whole.
-                sSQL = "CASE WHEN (PATINDEX('%[^0-9.]%', Data_Value) > 0) THEN " &
-                            "(CAST(LEFT(Data_Value, PATINDEX('%[^0-9.]%', Data_Value) - 1) AS Real))" &
-                            " ELSE (CAST(Data_Value AS Real)) END"
+                sSQL = "CASE WHEN (PATINDEX('%[^0-9.]%', " & p_FieldName & ") > 0) THEN " &
+                            "(CAST(LEFT(" & p_FieldName & ", PATINDEX('%[^0-9.]%', " & p_FieldName & ") - 1) AS Real))" &
+                            " ELSE (CAST(" & p_FieldName & " AS Real)) END"
         End Select
 
         Return sSQL
