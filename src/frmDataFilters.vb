@@ -87,7 +87,7 @@ Partial Public Class frmDataFilters
         Try
             InitializeComponent()
         Catch exp As Exception
-
+            Throw
         End Try
         ' Mirrored is set only after InitializeComponent, so the right-to-left setting applies to
         ' a form whose controls already exist.
