@@ -439,6 +439,7 @@ Partial Public Class frmData
                     goUserPreference.UserSelection.UserSelectionChanged = True
                     ChangeView(GetDataAction.Sort)
                 End If
+                frm.Dispose()
                 frm = Nothing
             Case UC.DI_UCToolbarControl.ButtonTypes.MostRecentData
                 ' The filter mirrors the button's Checked state as it stands when this event

@@ -180,6 +180,14 @@ Public Class frmDataSort
 
 
 
+    Private Sub frmDataSort_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Disposed
+        ' Images loaded from files in LoadImages hold file handles until disposed.
+        If btnSortSelectAll.Image IsNot Nothing Then btnSortSelectAll.Image.Dispose()
+        If btnSortSelect.Image IsNot Nothing Then btnSortSelect.Image.Dispose()
+        If btnSortRemove.Image IsNot Nothing Then btnSortRemove.Image.Dispose()
+        If btnSortRemoveAll.Image IsNot Nothing Then btnSortRemoveAll.Image.Dispose()
+    End Sub
+
 #Region "Method - Apply Language Settings"
     Private Sub ApplyLanguageSettings()
 
@@ -336,9 +344,9 @@ Public Class frmDataSort
     Private Sub lstsortSel_RemoveItems(ByVal sender As Object, ByVal e As System.EventArgs) Handles lstSortSel.DoubleClick, btnSortRemove.Click
         Dim lstItem As ListViewItem
         Dim objCoord As Point = Cursor.Position
-        ' Reads the cursor's screen position even when called from Enter or Delete, so keyboard
-        ' removal also depends on where the mouse is.
-        If objCoord.X < pnlSortAvl.Width + spltSort.Width + 16 Then
+        ' A double-click counts only when the cursor is inside the selected list. Enter, Delete
+        ' and the remove button do not depend on where the mouse is.
+        If sender Is lstSortSel AndAlso Not lstSortSel.ClientRectangle.Contains(lstSortSel.PointToClient(objCoord)) Then
             Exit Sub
         End If
 
@@ -438,7 +446,11 @@ Public Class frmDataSort
         Dim iNewIndex As Integer
         Dim lstItem As ListViewItem
 
-        For Each lstItem In lstSortSel.SelectedItems
+        Dim aSelItems(lstSortSel.SelectedItems.Count - 1) As ListViewItem
+        lstSortSel.SelectedItems.CopyTo(aSelItems, 0)
+        ' Processed bottom-up, so moving one item never undoes the move of the item below it.
+        Array.Reverse(aSelItems)
+        For Each lstItem In aSelItems
             iIndex = lstSortSel.Items.IndexOf(lstItem)
             If iIndex < lstSortSel.Items.Count - 1 Then
                 ' The clone goes in after the next item, then the original is removed at iIndex.
@@ -488,7 +500,8 @@ Public Class frmDataSort
 
         ' Expects the SelectedListViewItemCollection passed by lstSortAvl's ItemDrag, read through
         ' its first data format.
-        lstSelItem = e.Data.GetData(e.Data.GetFormats()(0), True)
+        lstSelItem = TryCast(e.Data.GetData(e.Data.GetFormats()(0), True), System.Windows.Forms.ListView.SelectedListViewItemCollection)
+        If lstSelItem Is Nothing Then Exit Sub
         For Each lstAvlItem In lstSelItem
             AddSort(True, lstAvlItem.Tag.ToString, lstAvlItem.Text, False, lstAvlItem.SubItems(1).Text)
         Next
