@@ -14,6 +14,7 @@ Public Class frmDataViewFormat
     Private _UltraGridControl As UltraGrid
     Private _SaveLayoutLocation As String = String.Empty
     Private _DefaultLayoutLocation As String = String.Empty
+    Private _LayoutSaveFailed As Boolean = False
 
     'It is to store Original source DataTable of Pivot
     Private PivotOrgSrcDataTable As DataTable
@@ -63,7 +64,9 @@ Public Class frmDataViewFormat
 
     Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOk.Click
         ApplySettings()
-        CloseForm()
+        If Not _LayoutSaveFailed Then
+            CloseForm()
+        End If
     End Sub
 
     Private Sub btnApply_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnApply.Click
@@ -289,15 +292,16 @@ Public Class frmDataViewFormat
     End Sub
 
     Private Sub ApplySettings()
+        _LayoutSaveFailed = False
         Try
             ' Saves the grid's current layout only. Errors such as an unwritable path are
-            ' swallowed, so OK still hides the form and the caller gets no sign that the save
-            ' failed.
+            ' reported to the user, and OK then leaves the form open.
             If _SaveLayoutLocation.Length > 0 Then
                 _UltraGridControl.DisplayLayout.Save(_SaveLayoutLocation)
             End If
         Catch ex As Exception
-
+            _LayoutSaveFailed = True
+            System.Windows.Forms.MessageBox.Show(Me, ex.Message, Me.Text, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
         End Try
     End Sub
 
