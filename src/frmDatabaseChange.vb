@@ -92,7 +92,12 @@ Public Class frmDatabaseChange
         ' Only the file name is shown, so "C:\Data\Sample.mdb" becomes "Sample".
         rdbNewDb.Text = Path.GetFileNameWithoutExtension(goDIConnection.ConnectionStringParameters.DbName)
         rdbPresentationDb.Text = Path.GetFileNameWithoutExtension(Dbname)
-        rdbPresentationDb.Checked = True
+        If DbConnectionDetails Is Nothing Then
+            rdbPresentationDb.Enabled = False
+            rdbNewDb.Checked = True
+        Else
+            rdbPresentationDb.Checked = True
+        End If
 
     End Sub
 
@@ -109,6 +114,7 @@ Public Class frmDatabaseChange
             _DbQuery = New DIQueries(DbPrefix, _DbConnection.DILanguageCodeDefault(DbPrefix))
             ' If the upgrade does not succeed, the handler stops here.
             If Not SilentlyConvertIntoLatestFormat(_DbConnection, _DbQuery) Then
+                Me.DialogResult = Windows.Forms.DialogResult.None
                 Exit Sub
             End If
         Else
@@ -170,8 +176,8 @@ Public Class frmDatabaseChange
                 _DbUserPreference = oMap.UserPreference
                 Dbname = oMap.UserPreference.Database.SelectedConnectionDetail.DbName
             Case Presentation.PresentationType.Excel
-                ' The comparison is case-sensitive, so only a lowercase ".xml" extension matches.
-                If Path.GetExtension(_PresentationFilenamewithPath) = ".xml" Then
+                ' The comparison ignores case, so any ".xml" extension matches.
+                If String.Equals(Path.GetExtension(_PresentationFilenamewithPath), ".xml", StringComparison.OrdinalIgnoreCase) Then
                     Dim oSurvey As DI_LibBAL.UI.Presentations.Table.TablePresentation
                     oSurvey = DI_LibBAL.UI.Presentations.Table.TablePresentation.Load(_PresentationFilenamewithPath)
                     DbConnectionDetails = oSurvey.UserPreference.Database.SelectedConnectionDetail
