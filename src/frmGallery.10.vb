@@ -91,6 +91,7 @@ Partial Public Class frmGallery
                     ' only the generated table.
                     If Not IsNothing(_Spreadsheet) Then
                         _Spreadsheet.GetLock()
+                        Try
                         If Not IsNothing(_Spreadsheet.ActiveWorkbook) Then
                             _Spreadsheet.ActiveWorkbook.Close()
                         End If
@@ -119,7 +120,9 @@ Partial Public Class frmGallery
                         ' is placed at left 30, top 40, with size 500 by 300.
                         _Spreadsheet.ActiveWorkbook.Worksheets(0).Shapes.AddPicture(Path.Combine(gsFldrStock & "Temp\", graphImageName), 30, 40, 500, 300)
                         _Spreadsheet.ActiveWorkbook.Save()
-                        _Spreadsheet.ReleaseLock()
+                        Finally
+                            _Spreadsheet.ReleaseLock()
+                        End Try
                     End If
                 Else
                     Try
@@ -138,7 +141,7 @@ Partial Public Class frmGallery
 
                 ' Closes the workbook Excel has open so the file is not held while the selection
                 ' sheet is added.
-                If Not IsNothing(goExcel.ExcelApp.ActiveWorkbook) Then
+                If Not IsNothing(goExcel) AndAlso Not IsNothing(goExcel.ExcelApp.ActiveWorkbook) Then
                     goExcel.ExcelApp.ActiveWorkbook.Close()
                 End If
                 Presentation.InsertSelectionSheet(GraphPres, ofilefullpath, Presentation.PresentationType.Graph)
@@ -158,6 +161,7 @@ Partial Public Class frmGallery
                     goExcel.ExcelApp.ActiveWorkbook.Save()
                 End If
             Catch ex As Exception
+                Exit Sub
             Finally
                 System.Threading.Thread.CurrentThread.CurrentCulture = CurrentThreadCulture
             End Try
@@ -248,6 +252,7 @@ Partial Public Class frmGallery
             If (presPath.EndsWith(".xls")) Then
                 intReturn = GalleryDbBuild.AddPresentationToGalleryDatabase(presPath, userKeywords, galleryDatabasePath)
             Else
+                GalleryDbBuild.Dispose()
                 GalleryDbBuild = New GalleryDBBuild()
                 GalleryDbBuild.GalleryDatabase = galleryDatabasePath
                 If IsDIBook(presPath) Then
