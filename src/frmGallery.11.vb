@@ -105,7 +105,7 @@ Partial Public Class frmGallery
                     Dim objSerializedText As String = Presentation.GetSerializedPresentationText(PresPath, Presentation.PresentationType.GraphPresentation, False)
                     Dim objGraphPres As GraphPresentation = GraphPresentation.LoadFromSerializeText(objSerializedText)
                     objGraphPres.Width = goAdaptation.Presentation.ThumbnailImageSize.Width
-                    objGraphPres.Height = goAdaptation.Presentation.ThumbnailImageSize.Width
+                    objGraphPres.Height = goAdaptation.Presentation.ThumbnailImageSize.Height
                     bmpPresFile = objGraphPres.GenerateGraphImage(PresPath)
                 End If
             Else
@@ -258,7 +258,7 @@ Partial Public Class frmGallery
                             MessageBoxControl.ShowCustomMsg(DILanguage.GetLanguageString("DONE"), Msg_IconType.MsgIcon_Info, Msg_ButtonType.MsgButtons_OK, True)
 
                         Catch ex As Exception
-
+                            HideTrueProgressBar()
                         End Try
                     End If
                 End With
@@ -529,13 +529,17 @@ Partial Public Class frmGallery
         thumbnailImage = System.IO.Path.Combine(thumbnailFldr, thumbnailId.ToString & thumbnailExt)
         If File.Exists(thumbnailPath) Then
             presImage = Image.FromFile(thumbnailPath)
+            Try
+                Using bm As New Bitmap(75, 75)
+                    Using graphic As Graphics = Graphics.FromImage(bm)
+                        graphic.DrawImage(presImage, 0, 0, 75, 75)
+                    End Using
 
-            Dim bm As New Bitmap(75, 75)
-            Dim graphic As Graphics = Graphics.FromImage(bm)
-            graphic.DrawImage(presImage, 0, 0, 75, 75)
-
-            bm.Save(thumbnailImage)
-            graphic.Dispose()
+                    bm.Save(thumbnailImage)
+                End Using
+            Finally
+                presImage.Dispose()
+            End Try
 
         End If
 
