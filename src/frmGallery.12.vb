@@ -273,8 +273,8 @@ Partial Public Class frmGallery
             lstItem.Tag = presPath
             lstItem.SubItems(0).Text = Path.GetFileName(presPath)
             Dim fileInfo As New FileInfo(presPath)
-            ' "hh" is a 12-hour clock with no AM/PM, so 14:05 shows as 02:05.
-            lstItem.SubItems.Add(New ListViewItem.ListViewSubItem(lstItem, fileInfo.LastWriteTime.ToString("dd-MM-yyyy hh:mm")))
+            ' "HH" is a 24-hour clock, so 14:05 shows as 14:05.
+            lstItem.SubItems.Add(New ListViewItem.ListViewSubItem(lstItem, fileInfo.LastWriteTime.ToString("dd-MM-yyyy HH:mm")))
             lstItem.SubItems.Add(New ListViewItem.ListViewSubItem(lstItem, GaltaRio.Lib.DI_LibBAL.Utility.DILanguage.GetLanguageString("Open"), Color.Blue, Color.White, Me.Font))
             ' Only .xls items get the Edit and SaveAs columns, and other items have three
             ' columns. Trim keeps trailing spaces from hiding the extension.
@@ -285,21 +285,25 @@ Partial Public Class frmGallery
             lsvDetails.Items.Add(lstItem)
         ElseIf GalleryView = GalleryPresentationView.ClassicView Then
             Dim nodePres As New TreeNode
-            ' This requires a selected folder node. With no selection, reading Tag throws.
-            Dim selectedGalleryfolder As String = CStr(Me.trvFolders.SelectedNode.Tag)
+            ' A selected folder node is needed to reselect the folder and reload its presentations.
+            Dim hasSelectedFolder As Boolean = Not IsNothing(Me.trvFolders.SelectedNode)
+            Dim selectedGalleryfolder As String = String.Empty
+            If hasSelectedFolder Then selectedGalleryfolder = CStr(Me.trvFolders.SelectedNode.Tag)
             nodePres.Text = Path.GetFileNameWithoutExtension(presPath)
             nodePres.Tag = presPath
             nodePres.ImageIndex = 24
             nodePres.SelectedImageIndex = 24
             Me.trvFolders.Nodes.Add(nodePres)
-            ' The folder is reselected after the node is added, then its presentations are
+            ' When a folder was selected, it is reselected after the node is added, then its presentations are
             ' reloaded. Only ApplicationException is ignored here, and other errors propagate.
-            SetSelectedNode(selectedGalleryfolder)
+            If hasSelectedFolder Then SetSelectedNode(selectedGalleryfolder)
             Me.trvFolders.Refresh()
-            Try
-                ShowPresentation(selectedGalleryfolder)
-            Catch ex As ApplicationException
-            End Try
+            If hasSelectedFolder Then
+                Try
+                    ShowPresentation(selectedGalleryfolder)
+                Catch ex As ApplicationException
+                End Try
+            End If
         End If
         SearchResultCount += 1
         TotalPresentations += 1
@@ -610,25 +614,30 @@ Partial Public Class frmGallery
     ''' rw = 0.5 and is saved as 50x100.
     ''' </summary>
     Private Sub SaveImageUsingAspectRatio(ByVal FolderPath As String, ByVal ImageFilePath As String)
-        Dim objDest As System.Drawing.Image
+        Dim objDest As System.Drawing.Image = Nothing
         Dim objSource As System.Drawing.Image = System.Drawing.Image.FromFile(ImageFilePath)
-        Dim objWidthDest As Integer = FolderObjectWidth
-        Dim objHeightDest As Integer = FolderObjectHeight
-        Dim rw As Single = CSng(objSource.Width / objSource.Height)
-        If (rw > 1) Then
-            objHeightDest = CInt(objHeightDest / rw)
-        Else
-            objWidthDest = CInt(objWidthDest * rw)
-        End If
-        objDest = [Global].ScaleByPixels(objSource, objWidthDest, objHeightDest)
-        If Not IsNothing(objDest) Then
-            ' An existing icon with the same extension is deleted first, so the save can write
-            ' to that name.
-            If File.Exists(Path.Combine(FolderPath, GalleryFolderIconFileName & Path.GetExtension(ImageFilePath))) Then
-                System.IO.File.Delete(Path.Combine(FolderPath, GalleryFolderIconFileName & Path.GetExtension(ImageFilePath)))
+        Try
+            Dim objWidthDest As Integer = FolderObjectWidth
+            Dim objHeightDest As Integer = FolderObjectHeight
+            Dim rw As Single = CSng(objSource.Width / objSource.Height)
+            If (rw > 1) Then
+                objHeightDest = CInt(objHeightDest / rw)
+            Else
+                objWidthDest = CInt(objWidthDest * rw)
             End If
-            objDest.Save(Path.Combine(FolderPath, GalleryFolderIconFileName & Path.GetExtension(ImageFilePath)))
-        End If
+            objDest = [Global].ScaleByPixels(objSource, objWidthDest, objHeightDest)
+            If Not IsNothing(objDest) Then
+                ' An existing icon with the same extension is deleted first, so the save can write
+                ' to that name.
+                If File.Exists(Path.Combine(FolderPath, GalleryFolderIconFileName & Path.GetExtension(ImageFilePath))) Then
+                    System.IO.File.Delete(Path.Combine(FolderPath, GalleryFolderIconFileName & Path.GetExtension(ImageFilePath)))
+                End If
+                objDest.Save(Path.Combine(FolderPath, GalleryFolderIconFileName & Path.GetExtension(ImageFilePath)))
+            End If
+        Finally
+            If Not IsNothing(objDest) AndAlso Not objDest Is objSource Then objDest.Dispose()
+            objSource.Dispose()
+        End Try
     End Sub
 
     Private Sub picFolderExplToggle_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles picFolderExplToggle.Click
