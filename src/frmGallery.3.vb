@@ -182,9 +182,10 @@ Partial Public Class frmGallery
                     Me.picLogo.ImageLocation = Path.Combine(GallleryImageFolderPath, LOGO_IMAGE)
                 End If
 
-                ' If the background file is missing, FromFile throws. The outer Catch then also
-                ' skips the search-result and search-all images.
-                Me.pnlTop.BackgroundImage = Image.FromFile(Path.Combine(GallleryImageFolderPath, BackgroundImageName))
+                ' The background is loaded only when its file exists.
+                If System.IO.File.Exists(Path.Combine(GallleryImageFolderPath, BackgroundImageName)) Then
+                    Me.pnlTop.BackgroundImage = Image.FromFile(Path.Combine(GallleryImageFolderPath, BackgroundImageName))
+                End If
 
             End If
 
@@ -342,7 +343,7 @@ Partial Public Class frmGallery
                                 ' The open workbook is closed only when the node being deleted is
                                 ' also the selected node. Any other checked node with a matching
                                 ' path is deleted without closing anything.
-                                If sPath.ToLower = trvFolders.SelectedNode.Tag.ToString.ToLower Then
+                                If Not IsNothing(trvFolders.SelectedNode) AndAlso sPath.ToLower = trvFolders.SelectedNode.Tag.ToString.ToLower Then
                                     ClosePresentationOrReport(sFileName, False, True)
                                     bIsPresentatioClosed = True
                                 End If
@@ -503,8 +504,8 @@ Partial Public Class frmGallery
             Dim objWorkbook As Object
 
             If filename.ToLower.EndsWith(".xls") Then
-                goExcel.ExcelApp.Visible = False
                 If Not (goExcel Is Nothing) AndAlso Not goExcel.ExcelApp Is Nothing Then
+                    goExcel.ExcelApp.Visible = False
 
                     ' Every open workbook is closed with its changes saved, not only the one named
                     ' by filename. Files that do not end in .xls are left untouched.
