@@ -660,7 +660,7 @@ Partial Public Class frmGallery
                         sPresentationPath = Path.Combine(sLastPath, Path.GetFileName(dtrow("name").ToString + ".xls"))
                         If File.Exists(sPresentationPath) Then
 
-                            GalleryPresentaions.Add(Convert.ToInt32(dtrow("id")), Path.Combine(sLastPath, dtrow("name").ToString + ".xls"))
+                            GalleryPresentaions.Add(Convert.ToInt32(dtrow("id")), sPresentationPath)
                             iCount = iCount + 1
                         End If
 
