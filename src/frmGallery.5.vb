@@ -10,9 +10,9 @@ Partial Public Class frmGallery
 
 	
 	Private Function ShowPPT() As Boolean
+		Dim loGalleryPPTOption As frmGalleryPPTOption = Nothing
 		Try
 			Dim lsPPTFileName, lsPPTPresentationName As String
-			Dim loGalleryPPTOption As frmGalleryPPTOption
 
 			loGalleryPPTOption = New frmGalleryPPTOption
 			loGalleryPPTOption.ShowDialog()
@@ -50,6 +50,7 @@ Partial Public Class frmGallery
 			ShowErrorMessage(ex)
 			Return False
 		Finally
+			If Not IsNothing(loGalleryPPTOption) Then loGalleryPPTOption.Dispose()
 		End Try
 	End Function
 
@@ -72,6 +73,7 @@ Partial Public Class frmGallery
 			End If
 
 		Catch ex As Exception
+			ShowErrorMessage(ex)
 		End Try
 	End Sub
 
@@ -115,7 +117,7 @@ Partial Public Class frmGallery
 
 							Select Case loExcelPresType
 								Case Presentation.PresentationType.ChartPres
-									goExcel.ExcelApp.Charts(1).Select()
+									If goExcel.ExcelApp.Charts.Count > 0 Then goExcel.ExcelApp.Charts(1).Select()
 									Try
 										' If no chart is active, the first embedded chart object
 										' is activated instead.
@@ -129,8 +131,7 @@ Partial Public Class frmGallery
 										End If
 									Catch exc As Exception
 										ShowErrorMessage(exc)
-										' Exit Sub ends the whole batch, not just this item.
-										Exit Sub
+										' Only this item is abandoned; the batch goes on with the next file.
 									End Try
 
 								Case Presentation.PresentationType.GenericPres
@@ -396,11 +397,11 @@ Partial Public Class frmGallery
 						moPPT.PowerPointApp.ActiveWindow.Selection.ShapeRange.Left = 3
 						moPPT.PowerPointApp.ActiveWindow.Selection.ShapeRange.Top = 420
 
-						' LegendWidth adds left plus width, and the next legend starts at
-						' LegendWidth + 3. For example, a legend at 3 with width 100 gives 103, so
-						' the next is placed at 106; if that one is 80 wide, LegendWidth becomes
-						' 103 + 106 + 80 = 289.
-						LegendWidth = LegendWidth + (moPPT.PowerPointApp.ActiveWindow.Selection.ShapeRange.Left + moPPT.PowerPointApp.ActiveWindow.Selection.ShapeRange.Width)
+						' LegendWidth keeps the right edge (left plus width) of the last legend, and
+						' the next legend starts at LegendWidth + 3. For example, a legend at 3 with
+						' width 100 gives 103, so the next is placed at 106; if that one is 80 wide,
+						' LegendWidth becomes 106 + 80 = 186.
+						LegendWidth = (moPPT.PowerPointApp.ActiveWindow.Selection.ShapeRange.Left + moPPT.PowerPointApp.ActiveWindow.Selection.ShapeRange.Width)
 
 					ElseIf isMapInsetObject Then
 
@@ -429,7 +430,7 @@ Partial Public Class frmGallery
 						moPPT.PowerPointApp.ActiveWindow.Selection.ShapeRange.Left = LegendWidth + 3
 						moPPT.PowerPointApp.ActiveWindow.Selection.ShapeRange.Top = 420
 
-						LegendWidth = LegendWidth + (moPPT.PowerPointApp.ActiveWindow.Selection.ShapeRange.Left + moPPT.PowerPointApp.ActiveWindow.Selection.ShapeRange.Width)
+						LegendWidth = (moPPT.PowerPointApp.ActiveWindow.Selection.ShapeRange.Left + moPPT.PowerPointApp.ActiveWindow.Selection.ShapeRange.Width)
 
 					ElseIf isMapInsetObject Then
 
@@ -454,9 +455,10 @@ Partial Public Class frmGallery
 			'Added For Bugzilla. If mht file contain ole objects then it stays in the clipboard which causes error for the second time, so it is emptied now.
 			System.Windows.Forms.Clipboard.SetDataObject(New System.Windows.Forms.DataObject(""))
 		Catch exc As Exception
-			' Any failure saves the active presentation and drops only this item; the caller goes
-			' on with the next one.
-			CType(moPPT.PowerPointApp.ActivePresentation, PowerPoint.Presentation).Save()
+			' Any failure is reported, the active presentation is saved if there is one, and only
+			' this item is dropped; the caller goes on with the next one.
+			ShowErrorMessage(exc)
+			If Not IsNothing(moPPT) AndAlso moPPT.PowerPointApp.Presentations.Count > 0 Then CType(moPPT.PowerPointApp.ActivePresentation, PowerPoint.Presentation).Save()
 			Exit Sub
 		End Try
 	End Sub
