@@ -103,7 +103,7 @@ Partial Public Class frmGallery
             End If
 
         Catch ex As Exception
-
+            ShowErrorMessage(ex)
         Finally
 
             Thread.CurrentThread.CurrentCulture = CurrentCulture
@@ -161,6 +161,7 @@ Partial Public Class frmGallery
         ' The view's lock is held while the old workbook is closed and the new one is put in its
         ' place.
         moSpreadSheet.GetLock()
+        Try
         If Not IsNothing(moSpreadSheet.ActiveWorkbook) Then
             moSpreadSheet.ActiveWorkbook.Close()
 
@@ -172,16 +173,21 @@ Partial Public Class frmGallery
         moSpreadSheet.ActiveWorkbook = SpreadsheetGear.Factory.GetWorkbook(filename)
         ' Makes the view show the workbook's drawing objects as shapes.
         moSpreadSheet.ActiveWorkbook.DisplayDrawingObjects = SpreadsheetGear.DisplayDrawingObjects.DisplayShapes
-        moSpreadSheet.ReleaseLock()
+        Finally
+            moSpreadSheet.ReleaseLock()
+        End Try
     End Sub
 
 #End Region
 
     Private Sub SearchFolder(ByVal sPath As String, ByVal sSearchText As String)
 
-        For Each dirsub As DirectoryInfo In New DirectoryInfo(sPath).GetDirectories()
-            SearchFolder(dirsub.FullName, sSearchText)
-        Next
+        Try
+            For Each dirsub As DirectoryInfo In New DirectoryInfo(sPath).GetDirectories()
+                SearchFolder(dirsub.FullName, sSearchText)
+            Next
+        Catch ex As Exception
+        End Try
 
         Try
 
@@ -358,7 +364,9 @@ Partial Public Class frmGallery
 
 
         Catch ex As Exception
-
+            goWaitControl.HideWaitAnimator()
+            searchControl.HideProcessingImage()
+            ShowErrorMessage(ex)
         End Try
 
     End Sub
@@ -387,7 +395,7 @@ Partial Public Class frmGallery
 
             ' The total is lowered only when disk holds fewer files than counted; it is never
             ' raised. For example, a total of 10 with 7 files and dibookPresCount 2 becomes 9.
-            If (itotalFiles < TotalPresentations) Then
+            If (itotalFiles + dibookPresCount < TotalPresentations) Then
                 TotalPresentations = itotalFiles + dibookPresCount
 
             End If
@@ -432,7 +440,7 @@ Partial Public Class frmGallery
             If (Not gbDIWizardMode) Or (Not bDIWizardModeHandlingRequired) Then
 
                 For Each drGallery As DataRow In dtGallery.Rows
-                    If drGallery("LastUsed") = True Then
+                    If Not IsDBNull(drGallery("LastUsed")) AndAlso drGallery("LastUsed") = True Then
                         'Show the Gallery Which was shown in last application run
                         cboGallery.SelectedValue = drGallery("GalleryfolderNid")
                         ' Cleared once a last-used row is found, so the fallback to ALL below is
@@ -465,7 +473,7 @@ Partial Public Class frmGallery
             LoadGalleryExplorer()
 
         Catch ex As Exception
-
+            ShowErrorMessage(ex)
         End Try
 
     End Sub
