@@ -42,14 +42,16 @@ Partial Public Class frmGallery
 
                 For Each cntrl As Control In rtlpnlTileExplorer.Controls
                     If TypeOf cntrl Is TreeView Then
-                        rtlpnlTileExplorer.Controls.Remove(cntrl)
+                        cntrl.Dispose()
                         Exit For
                     End If
                 Next
 
                 ' This clears any earlier icons, so rebuilding the view does not stack new ones on
                 ' top of old ones.
-                rtlpnlTileExplorer.Controls.Clear()
+                While rtlpnlTileExplorer.Controls.Count > 0
+                    rtlpnlTileExplorer.Controls(0).Dispose()
+                End While
 
                 picFolderExplToggle.Image = My.Resources.icon_view
 
@@ -130,7 +132,9 @@ Partial Public Class frmGallery
                 Next dr
             Else
 
-                rtlpnlTileExplorer.Controls.Clear()
+                While rtlpnlTileExplorer.Controls.Count > 0
+                    rtlpnlTileExplorer.Controls(0).Dispose()
+                End While
                 picFolderExplToggle.Image = My.Resources.list_view
 
                 Dim trvListIcon As New TreeView
@@ -513,6 +517,8 @@ Partial Public Class frmGallery
             End If
 
         Catch ex As Exception
+            Me.Show()
+            MessageBoxControl.ShowMsg(DIMessage.GALLERY_EDIT_FAILED, Msg_IconType.ERR, Msg_ButtonType.OK, True)
 
         End Try
 
