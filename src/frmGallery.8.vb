@@ -43,7 +43,7 @@ Partial Public Class frmGallery
     ''' <summary>
     ''' Copies a presentation under a name the user picks, copies its thumbnail beside it, and
     ''' adds the copy to the gallery database with the original's user keywords. Returns False
-    ''' only when the dialog is cancelled or gives no file name.
+    ''' when the dialog is cancelled or gives no file name, or the workbook cannot be copied.
     ''' </summary>
     Private Function SavePresWithDiffName(ByVal presentationPath As String) As Boolean
         Dim bReturn As Boolean = False
@@ -87,7 +87,7 @@ Partial Public Class frmGallery
 
                 File.Copy(presentationPath, sSaveFilePath, True)
             Catch ex As Exception
-
+                Return False
             End Try
 
             ' The thumbnail sits next to the workbook under the same name, with
@@ -95,7 +95,9 @@ Partial Public Class frmGallery
             sPresThumbFilePath = presentationPath.Replace(".xls", THUMBNAIL_EXTENSION)
             sSavedPresThumbFilePath = sSaveFilePath.Replace(".xls", THUMBNAIL_EXTENSION)
 
-            File.Copy(sPresThumbFilePath, sSavedPresThumbFilePath, True)
+            If File.Exists(sPresThumbFilePath) Then
+                File.Copy(sPresThumbFilePath, sSavedPresThumbFilePath, True)
+            End If
 
             lgalDB = New Search.DBBuild.GalleryDBBuild
             lgalDB.GalleryDatabase = GalleryDatabashPath
@@ -315,8 +317,8 @@ Partial Public Class frmGallery
 
     ''' <summary>
     ''' Returns True when the presentation's connection validates or the user accepts the
-    ''' database change dialog. An exception also returns True, so the caller goes on with
-    ''' whatever connection moDatabaseChange holds.
+    ''' database change dialog. An exception returns False, so the caller does not go on
+    ''' with whatever connection moDatabaseChange holds.
     ''' </summary>
     Private Function CheckForPresentationConnection(ByVal presentationFilePath As String) As Boolean
         Dim bConnReturn As Boolean = False
@@ -336,7 +338,7 @@ Partial Public Class frmGallery
                 bConnReturn = True
             End If
         Catch ex As Exception
-            bConnReturn = True
+            bConnReturn = False
         End Try
 
         Return bConnReturn
@@ -388,8 +390,11 @@ Partial Public Class frmGallery
                     ' An exception stops the loop, so later paths are not deleted; the wait
                     ' animator is still hidden and the view refreshed.
                     For Each strPresentaion In alCheckedPres
+                        Dim iCountBefore As Integer = GalleryPresentaions.Count
                         DeleteIndividualPres(strPresentaion)
-                        TotalPresentations = TotalPresentations - 1
+                        If GalleryPresentaions.Count < iCountBefore Then
+                            TotalPresentations = TotalPresentations - 1
+                        End If
 
                     Next
                 Catch ex As Exception
