@@ -115,7 +115,9 @@ Partial Public Class frmGallery
             ' Every child except pnlAdvanced is cast to ThumbnailViewerControl, so only
             ' thumbnail tiles may be added to this panel. Handlers are detached before Dispose
             ' so the disposed tiles hold no delegates back to this form.
-            For Each ctrl As Control In rtlPnlTiles.Controls
+            Dim tileControls(rtlPnlTiles.Controls.Count - 1) As Control
+            rtlPnlTiles.Controls.CopyTo(tileControls, 0)
+            For Each ctrl As Control In tileControls
                 If ctrl.Name.ToLower() <> "pnlAdvanced".ToLower() Then
                     RemoveHandler DirectCast(ctrl, ThumbnailViewerControl).ThumbnailViewer_ChkStateChanged, AddressOf ucThumbnailViewer_ChkChanged
                     RemoveHandler DirectCast(ctrl, ThumbnailViewerControl).ThumbnailViewer_Clicked, AddressOf ucThumbnailViewer_Click
@@ -145,8 +147,8 @@ Partial Public Class frmGallery
                     ' file is treated as a video. A folder counts only if IsDIBook accepts it.
                     ' Anything else gets an empty image path.
                     If File.Exists(objPresInfo.Value) Then
-                        If (objPresInfo.Value.EndsWith(".xls")) Then
-                            ImageValue = objPresInfo.Value.Replace(".xls", THUMBNAIL_EXTENSION)
+                        If (String.Equals(Path.GetExtension(objPresInfo.Value), ".xls", StringComparison.OrdinalIgnoreCase)) Then
+                            ImageValue = Path.ChangeExtension(objPresInfo.Value, THUMBNAIL_EXTENSION)
                         Else
                             ImageValue = GetDiVideoThumbnailImagePath(objPresInfo.Value)
                             ucThumbnailViewer.IsDIVideoThumbnail = True
@@ -225,6 +227,9 @@ Partial Public Class frmGallery
         Dim TopLeftGap = 20
         Dim VerticalGap = 10
         Dim AllowedWindwoWidth As Integer = Me.Width - 20
+        If (ShowGalleryFolderExplorer) Then
+            AllowedWindwoWidth = Me.Width - rtlpnlTileExplorerParent.Width - 20
+        End If
         ' The same 20 px column gap and row step of tile height plus 20 as RefreshTileView, so
         ' an appended tile lines up with the rebuilt grid.
         NextThumbnailXAxis = NextThumbnailXAxis + goAdaptation.Presentation.GalleryTileSize.Width + TopLeftGap
@@ -519,6 +524,7 @@ Partial Public Class frmGallery
                                 TempDIConnection = New DIConnection(frmDBBrowser.SelectedConnectionDetails)
                                 TempDIqueries = New DIQueries(goUserPreference.Database.SelectedDatasetPrefix, goUserPreference.Database.DatabaseLanguage)
                                 For counter = 0 To selectedPresToImport.Length - 1
+                                  Try
                                     presentaionPath = selectedPresToImport(counter).ToString()
                                     If Not IsNothing(ProgressControl) AndAlso ProgressControl.Visible = True Then
                                         i = i + 1
@@ -622,8 +628,12 @@ Partial Public Class frmGallery
 
                                             MessageBoxControl.ShowMsg(DIMessage.TP_NotValid, Msg_IconType.messagebox_info, Msg_ButtonType.messagebox_ok, True)
                                     End Select
+                                  Catch ex As Exception
+                                    MessageBoxControl.ShowMsg(DIMessage.TP_NotValid, Msg_IconType.messagebox_info, Msg_ButtonType.messagebox_ok, True)
+                                  End Try
                                 Next
                             End If
+                            frmDBBrowser.Dispose()
                             frmDBBrowser = Nothing
                         End If
                         HideTrueProgressBar()
