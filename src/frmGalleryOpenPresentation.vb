@@ -376,6 +376,7 @@ Public Class frmGalleryOpenPresentation
 
             'Show excel presentation
             LoadPresentation(pptname)
+            msCurrentFileName = sFileName
             txtWordControl.Visible = False
             SetLabelPanel(lblPanExlHeader, "", Path.GetFileName(sFileName))
 
@@ -412,7 +413,7 @@ Public Class frmGalleryOpenPresentation
             End If
 
         Catch ex As Exception
-
+            Throw
         Finally
             Thread.CurrentThread.CurrentCulture = prevCultureInfo
 
@@ -462,14 +463,17 @@ Public Class frmGalleryOpenPresentation
     ''' <remarks></remarks>
     Private Sub LoadSpreadsheetGear(ByVal filename As String)
         moSpreadSheet.GetLock()
-        If Not IsNothing(moSpreadSheet.ActiveWorkbook) Then
-            moSpreadSheet.ActiveWorkbook.Close()
-        End If
-        moSpreadSheet.Visible = True
-        moSpreadSheet.ActiveWorkbook = SpreadsheetGear.Factory.GetWorkbook(filename)
+        Try
+            If Not IsNothing(moSpreadSheet.ActiveWorkbook) Then
+                moSpreadSheet.ActiveWorkbook.Close()
+            End If
+            moSpreadSheet.Visible = True
+            moSpreadSheet.ActiveWorkbook = SpreadsheetGear.Factory.GetWorkbook(filename)
         ' DisplayShapes makes the viewer draw the sheet's charts and pictures.
-        moSpreadSheet.ActiveWorkbook.DisplayDrawingObjects = SpreadsheetGear.DisplayDrawingObjects.DisplayShapes
-        moSpreadSheet.ReleaseLock()
+            moSpreadSheet.ActiveWorkbook.DisplayDrawingObjects = SpreadsheetGear.DisplayDrawingObjects.DisplayShapes
+        Finally
+            moSpreadSheet.ReleaseLock()
+        End Try
     End Sub
 
     Private Sub CloseWorkbook(ByVal ExlFile As String)
@@ -707,7 +711,7 @@ Public Class frmGalleryOpenPresentation
             ' Clear the contents of the clipboard set earlier for the paste.
             Clipboard.SetDataObject(New DataObject(""))
         Catch ex As Exception
-
+            ShowErrorMessage(ex)
         End Try
     End Sub
 
@@ -736,9 +740,9 @@ Public Class frmGalleryOpenPresentation
             splitArray = Split(RangeStart, "$")
             XlRowStart = splitArray(1)
 
-            ' This repeats the same search and keeps element 2, the row number. "$D$12" gives
-            ' "12", so RangeStart is rebuilt as "$D$12".
-            RangeStart = goExcel.ExcelApp.ActiveSheet.Cells.Find(What:="*", SearchDirection:=Excel.XlSearchDirection.xlPrevious, Searchorder:=Excel.XlSearchOrder.xlByColumns).Rows.Address
+            ' This searches again by rows and keeps element 2, the row number of the last used
+            ' row. "$D$12" gives "12", so RangeStart is rebuilt from the column and row found.
+            RangeStart = goExcel.ExcelApp.ActiveSheet.Cells.Find(What:="*", SearchDirection:=Excel.XlSearchDirection.xlPrevious, Searchorder:=Excel.XlSearchOrder.xlByRows).Rows.Address
             splitArray = Split(RangeStart, "$")
             XlColEnd = splitArray(2)
 
