@@ -34,7 +34,7 @@ Public Class frmGalleryToPPT
 
     Private Sub LoadPresentation(ByVal filename As String)
         ' The culture is forced to en-US only while the file loads. Finally always restores it,
-        ' and load errors are swallowed here.
+        ' and load errors are passed on to the caller.
         Dim currentCulture As System.Globalization.CultureInfo = System.Threading.Thread.CurrentThread.CurrentCulture
         System.Threading.Thread.CurrentThread.CurrentCulture = New System.Globalization.CultureInfo("en-US")
 
@@ -46,7 +46,7 @@ Public Class frmGalleryToPPT
                 LoadSpreadsheetGear(filename)
             End If
         Catch ex As Exception
-
+            Throw
         Finally
             System.Threading.Thread.CurrentThread.CurrentCulture = currentCulture
         End Try
@@ -79,14 +79,17 @@ Public Class frmGalleryToPPT
     Private Sub LoadSpreadsheetGear(ByVal filename As String)
         ' The WorkbookView lock is held while the active workbook is replaced.
         moSpreadSheet.GetLock()
-        If Not IsNothing(moSpreadSheet.ActiveWorkbook) Then
-            moSpreadSheet.ActiveWorkbook.Close()
-        End If
-        moSpreadSheet.Visible = True
-        moSpreadSheet.ActiveWorkbook = SpreadsheetGear.Factory.GetWorkbook(filename)
-        ' Drawing objects are not displayed in this view.
-        moSpreadSheet.ActiveWorkbook.DisplayDrawingObjects = SpreadsheetGear.DisplayDrawingObjects.None
-        moSpreadSheet.ReleaseLock()
+        Try
+            If Not IsNothing(moSpreadSheet.ActiveWorkbook) Then
+                moSpreadSheet.ActiveWorkbook.Close()
+            End If
+            moSpreadSheet.Visible = True
+            moSpreadSheet.ActiveWorkbook = SpreadsheetGear.Factory.GetWorkbook(filename)
+            ' Drawing objects are not displayed in this view.
+            moSpreadSheet.ActiveWorkbook.DisplayDrawingObjects = SpreadsheetGear.DisplayDrawingObjects.None
+        Finally
+            moSpreadSheet.ReleaseLock()
+        End Try
     End Sub
 
     Private Sub ShowHidePPTPanel(ByVal bMode As Boolean)
@@ -107,7 +110,7 @@ Public Class frmGalleryToPPT
                 Dim ofrmOption As New frmGalleryPPTOption
                 ofrmOption.ShowDialog()
                 ' An empty option means the dialog was cancelled. The caller then closes the form.
-                If ofrmOption.sOptionSel.Length = 0 Then Return False
+                If ofrmOption.sOptionSel.Length = 0 Then ofrmOption.Dispose() : Return False
                 sFilename = ofrmOption.sFileName
                 sOption = ofrmOption.sOptionSel
                 ofrmOption.Dispose()
@@ -173,7 +176,13 @@ Public Class frmGalleryToPPT
                 ' Only .xls paths are copied, and other entries are skipped without a message.
                 If sCurrentPresentation.ToLower.EndsWith(".xls") Then
                     If (Len(Trim(sCurrentPresentation)) > 0) Then
-                        LoadPresentation(sCurrentPresentation)
+                        Dim currentCulture As System.Globalization.CultureInfo = System.Threading.Thread.CurrentThread.CurrentCulture
+                        System.Threading.Thread.CurrentThread.CurrentCulture = New System.Globalization.CultureInfo("en-US")
+                        Try
+                            LoadExcel(sCurrentPresentation)
+                        Finally
+                            System.Threading.Thread.CurrentThread.CurrentCulture = currentCulture
+                        End Try
 
                         Select Case Presentation.GetPresentationType(sCurrentPresentation)
                             Case Presentation.PresentationType.Chart
@@ -260,9 +269,10 @@ Public Class frmGalleryToPPT
             moPPT.PowerPointApp.ActiveWindow.View.GotoSlide(mPptPresentation.Slides.Count)
             moPPT.PowerPointApp.ActiveWindow.View.Paste()
             If (presentationType = Presentation.PresentationType.Pix) Then
+                If bNewSlide Then MapShapeCount = 0
                 MapShapeCount = MapShapeCount + 1
-                ' MapShapeCount counts consecutive picture pastes and is reset only by a
-                ' non-picture paste, so it carries over between picture files. Paste 1 goes to (3,
+                ' MapShapeCount counts the picture pastes on the current slide and is reset by a
+                ' new slide or a non-picture paste. Paste 1 goes to (3,
                 ' 10), paste 2 stays where it landed, paste 3 goes to (3, 420) and paste 4 to (3,
                 ' 530). Later pastes are not moved.
                 Select Case MapShapeCount - 1
@@ -286,6 +296,7 @@ Public Class frmGalleryToPPT
             ' This replaces the clipboard with an empty string once each paste is done.
             Clipboard.SetDataObject(New DataObject(""))
         Catch ex As Exception
+            ShowErrorMessage(ex)
         End Try
     End Sub
 
@@ -295,8 +306,8 @@ Public Class frmGalleryToPPT
             Dim strArr() As String
             'select all cells in active  sheet
             goExcel.ExcelApp.Worksheets(1).Select()
-            ' Find "*" searching backwards by columns returns one used cell, and both the column
-            ' and the row come from its address. For example, "$D$12" splits on "$" into "", "D"
+            ' Find "*" searching backwards by columns gives the last used column, and searching
+            ' backwards by rows gives the last used row. For example, "$D$12" splits on "$" into "", "D"
             ' and "12", so the range becomes A1:$D$12. On an empty sheet Find returns Nothing, so
             ' the error message shows and nothing is copied.
             sRange = goExcel.ExcelApp.ActiveSheet.Cells.Find(What:="*", SearchDirection:=Excel.XlSearchDirection.xlPrevious, Searchorder:=Excel.XlSearchOrder.xlByColumns).Rows.Address
@@ -305,7 +316,7 @@ Public Class frmGalleryToPPT
             Dim colLetterStart, colLetterEnd As String
 
             colLetterStart = strArr(1)
-            sRange = goExcel.ExcelApp.ActiveSheet.Cells.Find(What:="*", SearchDirection:=Excel.XlSearchDirection.xlPrevious, Searchorder:=Excel.XlSearchOrder.xlByColumns).Rows.Address
+            sRange = goExcel.ExcelApp.ActiveSheet.Cells.Find(What:="*", SearchDirection:=Excel.XlSearchDirection.xlPrevious, Searchorder:=Excel.XlSearchOrder.xlByRows).Rows.Address
             strArr = Split(sRange, "$")
             colLetterEnd = strArr(2)
 
