@@ -56,10 +56,12 @@ Public Class frmGetFileName
             ' the box.
             Me.txtFileName.Text = msFilename
             txtFileName.Focus()
+            msFilename = ""
 
 
         Catch ex As Exception
-
+            Me.txtFileName.Text = msFilename
+            msFilename = ""
         End Try
 
     End Sub
@@ -94,6 +96,20 @@ Public Class frmGetFileName
         End Select
 
 
+    End Sub
+
+    Private Sub txtFileName_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtFileName.TextChanged
+        ' Pasted text bypasses KeyPress, so the same characters are dropped here while the user edits.
+        If Not txtFileName.Focused Then Exit Sub
+        Dim sClean As String = txtFileName.Text
+        For Each c As Char In New Char() {Chr(46), Chr(47), Chr(91), Chr(92), Chr(93), Chr(42), Chr(34), Chr(63), Chr(124), Chr(60), Chr(62), Chr(58), Chr(35)}
+            sClean = sClean.Replace(c.ToString(), "")
+        Next
+        If sClean <> txtFileName.Text Then
+            Dim iPos As Integer = txtFileName.SelectionStart
+            txtFileName.Text = sClean
+            txtFileName.SelectionStart = Math.Min(iPos, sClean.Length)
+        End If
     End Sub
 
 End Class
