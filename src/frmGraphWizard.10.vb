@@ -319,19 +319,21 @@ Partial Public Class frmGraphWizard
 
             oGetFileName.ShowDialog()
             sFinalFileName = oGetFileName.sFileName
+            oGetFileName.Dispose()
             oGetFileName = Nothing
             ' An empty name leaves the template list and the files unchanged.
-            If sFinalFileName.Length > 0 Then
+            If Len(sFinalFileName) > 0 Then
                 GraphPresentation.TablePresentation.TemplateFileName = sFinalFileName
-                cmbTemplate.Items.Add(sFinalFileName)
                 SaveTemplateValue()
 
                 GraphPresentation.GraphAppearence.SaveStyleTemplate(System.IO.Path.Combine(GraphTemplateFolder, sFinalFileName & ".xml"), GraphPresentation.GraphAppearence)
+                cmbTemplate.Items.Add(sFinalFileName)
                 ' Selecting the newly added item always changes the index, so the selection
                 ' handler reloads the file that was just written.
                 cmbTemplate.SelectedIndex = cmbTemplate.Items.Count - 1
             End If
         Catch ex As Exception
+            ShowErrorMessage(ex)
         End Try
     End Sub
 
@@ -346,6 +348,7 @@ Partial Public Class frmGraphWizard
 
                 oGetFileName.ShowDialog()
                 sFinalFileName = oGetFileName.sFileName
+                oGetFileName.Dispose()
                 oGetFileName = Nothing
                 If sFinalFileName.Length > 0 Then
                     SaveTemplateValue()
@@ -383,6 +386,7 @@ Partial Public Class frmGraphWizard
             oDLG.ShowDialog()
             objControl.BackColor = oDLG.Color
             objControl = Nothing
+            oDLG.Dispose()
             oDLG = Nothing
         Catch ex As Exception
 
