@@ -53,13 +53,17 @@ Partial Public Class frmGraphWizard
 
                 objImg = Clipboard.GetDataObject.GetData(DataFormats.Bitmap.ToString, True)
                 oGraphics = Graphics.FromImage(objImg)
-                oGraphics.DrawImage(Clipboard.GetDataObject.GetData(DataFormats.Bitmap.ToString, True), 0, 0)
+                Using clipImg As Image = Clipboard.GetDataObject.GetData(DataFormats.Bitmap.ToString, True)
+                    oGraphics.DrawImage(clipImg, 0, 0)
+                End Using
                 objThumbnail = objImg.GetThumbnailImage(objImg.Width, objImg.Height, Callback, res)
 
             End If
         Catch ex As Exception
             objThumbnail = Nothing
         Finally
+            If oGraphics IsNot Nothing Then oGraphics.Dispose()
+            If objImg IsNot Nothing Then objImg.Dispose()
             objImg = Nothing
             oGraphics = Nothing
             iData = Nothing
@@ -199,10 +203,11 @@ Partial Public Class frmGraphWizard
                                         dlgSaveAs.FileName += ".png"
                                     End If
                                     ' If reading the workbook name failed above, strActiveBookName
-                                    ' is still empty here. Image export errors are swallowed with
-                                    ' no message.
+                                    ' is still empty here. Image export errors are shown to the
+                                    ' user.
                                     CreateThumbnail(strActiveBookName, dlgSaveAs.FileName, System.Drawing.Imaging.ImageFormat.Png, 1, DiPresentationPageSetupControl1.CustomSize)
                                 Catch ex As Exception
+                                    ShowErrorMessage(ex)
                                 Finally
                                     Thread.CurrentThread.CurrentCulture = prevCulture
                                 End Try
@@ -244,8 +249,8 @@ Partial Public Class frmGraphWizard
     End Sub
 
     ''' <summary>
-    ''' Returns False only when an existing file blocks the save. A thrown exception is swallowed
-    ''' and still returns True.
+    ''' Returns False when an existing file blocks the save. A thrown exception is swallowed
+    ''' and also returns False.
     ''' </summary>
     Private Function SavePresentation(ByVal presentationFileWithPath As String, ByVal checkDuplicacy As Boolean) As Boolean
         Dim SaveSuccessful As Boolean = True
@@ -271,6 +276,8 @@ Partial Public Class frmGraphWizard
                 ' The finish handler is called only after both text boxes hold the target folder
                 ' and name.
                 Me.DI5_NavigationBar1_DINav_Finish_Clicked()
+                ' The finish handler reports its own failures and leaves IsFileSaved False.
+                SaveSuccessful = IsFileSaved
             Else
                 If Not checkDuplicacy Then
                     GaltaRio.UC.DI_UCMessageBoxControl.MessageBoxControl.ShowMsg(GaltaRio.UC.DI_UCMessageBoxControl.DIMessage.PresentationFileAlreadyExists, Msg_IconType.mIInformation, Msg_ButtonType.mBTOk)
@@ -278,6 +285,7 @@ Partial Public Class frmGraphWizard
                 End If
             End If
         Catch ex As Exception
+            SaveSuccessful = False
         End Try
         Return SaveSuccessful
     End Function
@@ -299,9 +307,9 @@ Partial Public Class frmGraphWizard
                 Catch ex As Exception
                 End Try
                 If DiPresentationPageSetupControl1.PageOrientation = GaltaRio.UC.DI_UCPresentationPageSetupControl.Orientation.Portrait Then
-                    goExcel.ExcelApp.ActiveSheet.PageSetup.Orientation = Excel.XlPageOrientation.xlLandscape
-                Else
                     goExcel.ExcelApp.ActiveSheet.PageSetup.Orientation = Excel.XlPageOrientation.xlPortrait
+                Else
+                    goExcel.ExcelApp.ActiveSheet.PageSetup.Orientation = Excel.XlPageOrientation.xlLandscape
                 End If
                 ' In Excel, FitToPage off leaves the earlier fit values in place. The
                 ' SpreadsheetGear branch sets FitToPages both ways.
@@ -315,6 +323,7 @@ Partial Public Class frmGraphWizard
             Else
                 ' All SpreadsheetGear workbook access sits between GetLock and ReleaseLock.
                 moSpreadsheet.GetLock()
+                Try
                 Dim s As SpreadsheetGear.IPageSetup = moSpreadsheet.ActiveWorksheet.PageSetup
                 If DiPresentationPageSetupControl1.DIPageSetupSize <> 0 Then
                     s.PaperSize = CType(DiPresentationPageSetupControl1.DIPageSetupSize, SpreadsheetGear.PaperSize)
@@ -328,7 +337,9 @@ Partial Public Class frmGraphWizard
                 If ShowPreview Then
                     moSpreadsheet.PrintPreview()
                 End If
+                Finally
                 moSpreadsheet.ReleaseLock()
+                End Try
             End If
             Me.Refresh()
             ' Called after the sheet settings are applied.
@@ -437,6 +448,10 @@ Partial Public Class frmGraphWizard
                     Thread.CurrentThread.CurrentCulture = New CultureInfo("en-US")
                     goExcel.ExcelApp.ActiveChart.ChartArea.Select()
                     goExcel.ExcelApp.ActiveChart.ChartType = 4
+                    If IsPieChart Then
+                        clsExcel.SetSeriesColor(goExcel)
+                        IsPieChart = False
+                    End If
                     Thread.CurrentThread.CurrentCulture = prevCulture
                 End If
                 If _WizardMode = GaltaRio.Lib.DI_LibBAL.UI.Presentations.Presentation.WizardMode.Default Then
