@@ -140,6 +140,7 @@ Partial Public Class frmGraphWizard
                     ' The size and empty-data checks apply only to the full window. Each failure
                     ' exits the Sub, so nothing after it runs.
                     If _DbDataview.RecordCount > [Global].goUserPreference.DataView.GraphPresentationLimit Then
+                        goWaitControl.HideWaitAnimator()
                         MessageBoxControl.ShowMsg(DIMessage.LOW_MEMORY, Msg_IconType.INFO, Msg_ButtonType.OK, True)
                         Me.Dispose()
                         Me.Close()
@@ -147,6 +148,7 @@ Partial Public Class frmGraphWizard
                     End If
 
                     If _DbDataview.PresentationRecordCount = 0 Then
+                        goWaitControl.HideWaitAnimator()
                         MessageBoxControl.ShowMsg(DIMessage.MSG_NO_DATA, Msg_IconType.INFO, Msg_ButtonType.OK, True)
                         Me.Dispose()
                         Me.Close()
@@ -519,9 +521,12 @@ Partial Public Class frmGraphWizard
 
                 ' Workbook access on the spreadsheet control is wrapped in GetLock/ReleaseLock.
                 moSpreadsheet.GetLock()
-                moSpreadsheet.ActiveWorkbook.Sheets(0).Select()
-                moSpreadsheet.ActiveWorkbook.Save()
-                moSpreadsheet.ReleaseLock()
+                Try
+                    moSpreadsheet.ActiveWorkbook.Sheets(0).Select()
+                    moSpreadsheet.ActiveWorkbook.Save()
+                Finally
+                    moSpreadsheet.ReleaseLock()
+                End Try
                 Presentation.InsertSelectionSheet(GraphPresentation, moSpreadsheet.ActiveWorkbook.FullName, Presentation.PresentationType.Graph)
             End If
 
