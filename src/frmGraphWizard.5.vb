@@ -113,9 +113,12 @@ Partial Public Class frmGraphWizard
                 ' settings are serialized next to it. Each GetLock is paired with the
                 ' ReleaseLock below.
                 Me.moSpreadsheet.GetLock()
-                moSpreadsheet.ActiveWorkbook.SaveAs(Path.Combine(msFldrCache, GRAPH_CACHE), FileFormat.Excel8)
-                Me.GraphPresentation.Save(Path.Combine(msFldrCache, SERIALIZE_GRAPH_CACHE))
-                Me.moSpreadsheet.ReleaseLock()
+                Try
+                    moSpreadsheet.ActiveWorkbook.SaveAs(Path.Combine(msFldrCache, GRAPH_CACHE), FileFormat.Excel8)
+                    Me.GraphPresentation.Save(Path.Combine(msFldrCache, SERIALIZE_GRAPH_CACHE))
+                Finally
+                    Me.moSpreadsheet.ReleaseLock()
+                End Try
 
             End If
 
@@ -438,6 +441,7 @@ Partial Public Class frmGraphWizard
 
                     Try
 
+                        Dim bSaved As Boolean = False
                         Try
                             Dim oExcelChart As Excel.Chart
 
@@ -463,18 +467,26 @@ Partial Public Class frmGraphWizard
                                 End Try
 
                                 goExcel.ExcelApp.ActiveWorkbook.SaveAs(sPresentationFullPath)
+                                bSaved = True
                                 ' Excel's workbook is closed here. This leaves Workbooks
                                 ' empty, and that is the condition under which it is reopened
                                 ' further down.
                                 goExcel.ExcelApp.ActiveWorkbook.Close(True)
                             Else
                                 moSpreadsheet.GetLock()
-                                IsFileSaved = True
-                                moSpreadsheet.ActiveWorkbook.SaveAs(sPresentationFullPath, FileFormat.Excel8)
-                                moSpreadsheet.ReleaseLock()
+                                Try
+                                    IsFileSaved = True
+                                    moSpreadsheet.ActiveWorkbook.SaveAs(sPresentationFullPath, FileFormat.Excel8)
+                                    bSaved = True
+                                Finally
+                                    moSpreadsheet.ReleaseLock()
+                                End Try
                             End If
                         Catch ex As Exception
-
+                            If bSaved = False Then
+                                IsFileSaved = False
+                                Throw
+                            End If
                         End Try
                         ' Marks that the save block was reached. This gates the selection
                         ' sheet insertion and the reopening below.
@@ -514,6 +526,7 @@ Partial Public Class frmGraphWizard
             If dummyBool Then
                 Dim oCurrCulture As CultureInfo = Thread.CurrentThread.CurrentCulture
                 Thread.CurrentThread.CurrentCulture = New CultureInfo("en-US")
+                Try
                 ' Group ids are derived from the selection ids before the selection sheet is
                 ' written into the saved file.
                 GraphPresentation.TablePresentation.UserPreference.UserSelection.UpdateGIdsFromNIds(_DbConnection, _DbQuery)
@@ -546,7 +559,9 @@ Partial Public Class frmGraphWizard
 
                     End If
                 End If
-                Thread.CurrentThread.CurrentCulture = oCurrCulture
+                Finally
+                    Thread.CurrentThread.CurrentCulture = oCurrCulture
+                End Try
             End If
 
             ' Only wizard mode ends the dialog. Other modes leave the form open after saving.
