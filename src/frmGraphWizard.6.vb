@@ -115,8 +115,11 @@ Partial Public Class frmGraphWizard
             Try
                 If _DbUserPreference.General.ShowExcel = False AndAlso IsNothing(moSpreadsheet.ActiveWorkbook) = False Then
                     moSpreadsheet.GetLock()
-                    moSpreadsheet.ActiveWorkbook.Save()
-                    moSpreadsheet.ReleaseLock()
+                    Try
+                        moSpreadsheet.ActiveWorkbook.Save()
+                    Finally
+                        moSpreadsheet.ReleaseLock()
+                    End Try
                 End If
             Catch ex As Exception
             End Try
@@ -230,7 +233,11 @@ Partial Public Class frmGraphWizard
                     End If
                 Catch ex As Exception
                 End Try
-                imageThumbnail.Save(imageFilePath)
+                Try
+                    imageThumbnail.Save(imageFilePath)
+                Finally
+                    imageThumbnail.Dispose()
+                End Try
             End If
         Catch ex As Exception
 
