@@ -32,7 +32,11 @@ Partial Public Class frmGraphWizard
     Private Sub SortDown(ByVal lst As ListView)
         Dim lstItem As ListViewItem
         Dim iIndex As Integer
-        For Each lstItem In lst.SelectedItems
+        Dim arrSelected(lst.SelectedItems.Count - 1) As ListViewItem
+        lst.SelectedItems.CopyTo(arrSelected, 0)
+        ' Items are handled from the bottom up, so a block of adjacent items moves together.
+        For iSel As Integer = arrSelected.Length - 1 To 0 Step -1
+            lstItem = arrSelected(iSel)
 
             iIndex = lst.Items.IndexOf(lstItem)
             If iIndex < lst.Items.Count - 1 Then
@@ -96,7 +100,8 @@ Partial Public Class frmGraphWizard
         Dim dragdropItems As ListView.SelectedListViewItemCollection
         ' Reads the first format offered. For drags started in ItemDrag, this is the SelectedItems
         ' collection.
-        dragdropItems = e.Data.GetData(e.Data.GetFormats()(0), True)
+        dragdropItems = TryCast(e.Data.GetData(e.Data.GetFormats()(0), True), ListView.SelectedListViewItemCollection)
+        If dragdropItems Is Nothing OrElse lstSource Is Nothing Then Exit Sub
 
         Dim lstTarget As ListView
         lstTarget = DirectCast(sender, ListView)
@@ -113,6 +118,9 @@ Partial Public Class frmGraphWizard
         If lstTarget.Name.ToUpper = lstSource.Name.ToUpper Then
         Else
             Try
+                If lstSource Is lstRows OrElse lstSource Is lstColumns Then
+                    RemoveMetadatas(CType(lstSource, GaltaRio.UC.DI_UCRTLControl.RTLListView))
+                End If
                 For Each lstItem In lstItems
                     If lstItem.Tag Is Nothing Then
                         lstTarget.Items.Add(lstItem.Text).Tag = lstItem.Tag
@@ -205,6 +213,7 @@ Partial Public Class frmGraphWizard
                 ' The graph is marked for regeneration even when the move fails partway, because
                 ' some items may already have moved.
                 mbRegenrateGraph = True
+                ShowErrorMessage(ex)
             End Try
 
         End If
@@ -226,7 +235,7 @@ Partial Public Class frmGraphWizard
     End Sub
 
     Private Sub lstColumns_DragLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles lstColumns.DragLeave, lstRows.DragLeave
-        RemoveMetadatas(CType(sender, GaltaRio.UC.DI_UCRTLControl.RTLListView))
+        ' Metadata items are returned to Available by MoveItems when a drop completes.
     End Sub
 
     Private Sub ItemDrag(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemDragEventArgs) Handles lstAvl.ItemDrag, lstColumns.ItemDrag, lstRows.ItemDrag
@@ -248,15 +257,13 @@ Partial Public Class frmGraphWizard
             bIcType = False
             bAreaType = False
 
-            ' Indicator and IC stop at the first match, so only one parent type is handled per
-            ' call. Area tags are all collected and do not stop the loop.
+            ' Every selected item is checked, so each parent type being dragged out is handled.
+            ' Area tags are all collected.
             For iCtr As Integer = 0 To sourceList.SelectedItems.Count - 1
                 If sourceList.SelectedItems(iCtr).Tag.ToString.ToLower = "indicator_name" Then
                     bIndicatorType = True
-                    Exit For
                 ElseIf sourceList.SelectedItems(iCtr).Tag.ToString.ToLower = "ic_name" Then
                     bIcType = True
-                    Exit For
                 ElseIf sourceList.SelectedItems(iCtr).Tag.ToString.ToLower = "area_name" Or sourceList.SelectedItems(iCtr).Tag.ToString.ToLower = "area_id" Then
                     bAreaType = True
                     ' Each tag is wrapped in commas so that Contains below matches whole tags
@@ -364,6 +371,8 @@ Partial Public Class frmGraphWizard
                         File.Copy(Path.Combine(msFldrCache, GRAPH_CACHE), Path.Combine(gsFldrStock, "Temp\Graph\Graph.xls"), True)
                         _ExcelFileName = GRAPH_CACHE
                     Catch ex As Exception
+                        _ExcelFileName = ""
+                        ShowErrorMessage(ex)
                     End Try
                 Else
                     If _DbUserPreference.General.ShowExcel = True Then
@@ -402,6 +411,8 @@ Partial Public Class frmGraphWizard
                 Catch ex As Exception
                     ' If loading fails, the Excel panel is still brought to the front.
                     pnlExcel.BringToFront()
+                    ShowErrorMessage(ex)
+                    Return
                 Finally
                     oThreadCurrent.CurrentCulture = oCultureInfo
                 End Try
@@ -450,14 +461,16 @@ Partial Public Class frmGraphWizard
                     goExcel.CloseWorkbook()
                 End If
             Catch ex As Exception
+                _ExcelFileName = ""
+                ShowErrorMessage(ex)
+                Return
             Finally
                 oCurrentThread.CurrentCulture = oCultureInfo
             End Try
 
             If IsGenerateNewExcelFile Then
                 ' The presentation is written into the copied template, and the returned name is
-                ' used afterwards. This runs even if the copy above failed, because that failure
-                ' is swallowed.
+                ' used afterwards. This is skipped when the copy above fails.
                 _ExcelFileName = GraphPresentation.TablePresentation.GeneratePresentation(Path.Combine(gsFldrStock, "Temp\Graph\"), _ExcelFileName)
             End If
             SetFocusOnGraphSeet()
