@@ -183,6 +183,7 @@ Partial Public Class frmGraphWizard
                     End If
 
                 Catch ex As Exception
+                    ShowErrorMessage(ex)
                 Finally
                     System.Threading.Thread.CurrentThread.CurrentCulture = prvCI
                 End Try
@@ -358,6 +359,7 @@ Partial Public Class frmGraphWizard
         Dim albChart As SpreadsheetGear.Charts.IChart
         Dim dataSource As SpreadsheetGear.IRange
         moSpreadsheet.GetLock()
+        Try
 
         ' Selecting the Graph sheet makes it ActiveWorksheet, so the chart shape is placed there
         ' while the data comes from the Table sheet. Sheet names are localized and must match the
@@ -379,7 +381,9 @@ Partial Public Class frmGraphWizard
         ' Saving writes the new chart into the workbook file.
         moSpreadsheet.ActiveWorkbook.Save()
 
-        moSpreadsheet.ReleaseLock()
+        Finally
+            moSpreadsheet.ReleaseLock()
+        End Try
     End Sub
 
     Private Sub InitiateStep4()
@@ -538,7 +542,7 @@ Partial Public Class frmGraphWizard
             End If
 
         Catch ex As Exception
-            ' Unlike the other routines here, errors in this method are reported to the user.
+            ' Errors in this method are reported to the user.
             ShowErrorMessage(ex)
         End Try
     End Sub
