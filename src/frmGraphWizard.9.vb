@@ -184,7 +184,7 @@ Partial Public Class frmGraphWizard
     ''' </summary>
     Private Sub LoadFontSettings(ByRef ComboFontName As Object, ByRef ComboFontStyle As Object)
         Dim FontIndex As Integer
-        Dim FontColl As New InstalledFontCollection
+        Using FontColl As New InstalledFontCollection
 
         If Not IsNothing(ComboFontName) Then
             For FontIndex = 0 To FontColl.Families.Length - 1
@@ -227,10 +227,11 @@ Partial Public Class frmGraphWizard
                 .DataSource = dtFontStyle
             End With
         End If
+        End Using
     End Sub
 
     Private Sub SaveTemplateValue()
-        ' Any exception ends the save part-way with no message. Settings assigned before the
+        ' Any exception ends the save part-way and shows an error message. Settings assigned before the
         ' failure stay in GraphPresentation.
         Try
 
@@ -266,7 +267,7 @@ Partial Public Class frmGraphWizard
 
             'Grid Line
             GraphPresentation.GraphAppearence.Grid.Show = Me.chkGridVisible.Checked
-            ' This throws if no style is selected. The empty Catch then leaves every later setting
+            ' This throws if no style is selected. The Catch then leaves every later setting
             ' unsaved.
             GraphPresentation.GraphAppearence.Grid.LineStyle = System.Enum.Parse(GetType(LineDrawStyle), Me.cmbGridStyle.SelectedValue)
             ' Convert.ToInt32 rounds a decimal to the nearest even number on a tie, for example
@@ -358,6 +359,7 @@ Partial Public Class frmGraphWizard
             End If
 
         Catch ex As Exception
+            ShowErrorMessage(ex)
         End Try
 
     End Sub
