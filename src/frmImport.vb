@@ -32,7 +32,7 @@ Public Class frmImport
         ' Builds a comma-joined list of data file names that is passed to the list control as its
         ' file filter.
         For Each sMtdtFile As String In goAdaptation.Reports.DataFiles
-            If Not String.IsNullOrEmpty(sMtdtFile) Then
+            If Not String.IsNullOrEmpty(sDataFileList) Then
                 sDataFileList &= ","
             End If
             sDataFileList &= sMtdtFile
@@ -195,6 +195,10 @@ Public Class frmImport
     ''' </summary>
     Private Sub Import()
         Try
+            ' Nothing was loaded from a file, so the current selection is kept as it is.
+            If TempUserSelection Is Nothing Then
+                Exit Sub
+            End If
 
             ' Reset comes first, so parts left unchecked end up empty rather than keeping their
             ' earlier values.
