@@ -182,8 +182,8 @@ Partial Public Class frmIndicator
                         End If
 
                         Me.Cursor = Cursors.Default
-                        objExportOptions.Dispose()
                     End If
+                    objExportOptions.Dispose()
                 End If
             Case ButtonTypes.METADATA
                 'Metadata
