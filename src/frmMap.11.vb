@@ -109,7 +109,9 @@ Partial Public Class frmMap
 			' An unknown chart type leaves the path empty, so File.Exists is False and the
 			' previous image stays. FromFile keeps the file locked while the image is in use.
 			If IO.File.Exists(sChartImagePath) Then
+				Dim oldImage As Drawing.Image = picBoxStep1Chart.Image
 				picBoxStep1Chart.Image = Drawing.Image.FromFile(sChartImagePath)
+				If Not IsNothing(oldImage) Then oldImage.Dispose()
 			End If
 		Catch ex As Exception
 		End Try
