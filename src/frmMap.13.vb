@@ -307,6 +307,7 @@ Partial Public Class frmMap
                                 Dim oWriter As IO.StreamWriter
 
                                 oWriter = New System.IO.StreamWriter(sGoogleEarthFileNm)
+                                Try
                                 oWriter.WriteLine("<?xml version=""1.0"" encoding=""UTF-8""?>")
                                 oWriter.WriteLine("<LayerSet Name=""DI5 Themes"" ShowOnlyOneLayer=""true"" ShowAtStartup=""true"" xmlns:xsi=""http://www.w3.org/2001/XMLSchema-instance"">")
                                 oWriter.WriteLine("  <ImageLayer ShowAtStartup=""true"">")
@@ -332,7 +333,9 @@ Partial Public Class frmMap
                                 oWriter.WriteLine("      <TerrainMapped>false</TerrainMapped>")
                                 oWriter.WriteLine("  </ImageLayer>")
                                 oWriter.WriteLine("</LayerSet>")
-                                oWriter.Close()
+                                Finally
+                                    oWriter.Close()
+                                End Try
 
                                 RunApplication(System.IO.Path.Combine(mo_Map.UserPreference.Mapping.WorldWindPath, worldWindExeName))
                             Case EarthBrowser.GoogleEarth
@@ -493,7 +496,7 @@ Partial Public Class frmMap
 
         If MapOverviewControl1.Height > dHeightValue Then
             imgMapOverview = mo_Map.GetMapOverviewImage(MapOverviewControl1.Width, CInt(dHeightValue))
-        ElseIf MapOverviewControl1.Width > dWidthValue Then
+        Else
             imgMapOverview = mo_Map.GetMapOverviewImage(CInt(dWidthValue), MapOverviewControl1.Height)
         End If
 
