@@ -19,6 +19,7 @@ Partial Public Class frmMap
 #End Region
 
 #Region " Class Member Declarations "
+    Private mo_PanUpCursor As Cursor
 #End Region
 
 #Region "Form Events"
@@ -121,9 +122,13 @@ Partial Public Class frmMap
                 ' so the width and height stay positive.
                 If e.X < mi_MouseX Then
                     lblDrag.Left = e.X
+                Else
+                    lblDrag.Left = mi_MouseX
                 End If
                 If e.Y < mi_MouseY Then
                     lblDrag.Top = e.Y
+                Else
+                    lblDrag.Top = mi_MouseY
                 End If
                 lblDrag.Width = Math.Abs(e.X - mi_MouseX)
                 lblDrag.Height = Math.Abs(e.Y - mi_MouseY)
@@ -201,7 +206,8 @@ Partial Public Class frmMap
 
                 mo_Map.Pan(mi_MouseX, mi_MouseY, e.X, e.Y)
                 ' Restores the open-hand cursor from the map image folder after the drag.
-                picMap.Cursor = New Cursor(gsFldrMapImages & "\Pan_Up.cur")
+                If IsNothing(mo_PanUpCursor) Then mo_PanUpCursor = New Cursor(gsFldrMapImages & "\Pan_Up.cur")
+                picMap.Cursor = mo_PanUpCursor
                 picMap.Refresh()
                 MapOverviewControl1.CurrentExtent = mo_Map.CurrentExtent()
 
@@ -226,8 +232,8 @@ Partial Public Class frmMap
                         Try
                             Dim arrFiles As String()
                             ' Matches PDFs whose names start with the area id followed by a
-                            ' space. The first match opens in its associated application, and
-                            ' errors are discarded.
+                            ' space. The first match opens in its associated application; if
+                            ' that fails, the info window is shown instead.
                             arrFiles = System.IO.Directory.GetFiles(gsFldrProfile, stArea(1) + " *.pdf")
                             If (arrFiles.Length > 0) Then
                                 System.Diagnostics.Process.Start(arrFiles(0), String.Empty)
@@ -239,6 +245,10 @@ Partial Public Class frmMap
                                 mo_frmMapIdentify.BringToFront()
                             End If
                         Catch ex As System.Exception
+                            mo_frmMapIdentify = New frmMapIdentify(mo_Map)
+                            mo_frmMapIdentify.SetInfo(stArea)
+                            mo_frmMapIdentify.Show(Me)
+                            mo_frmMapIdentify.BringToFront()
                         End Try
                     Else
 
