@@ -92,7 +92,7 @@ Partial Public Class frmMap
             Dim liIndex As Integer = CType(lButton.Name.Substring(8), Integer)
             lButton = Nothing
             For Each oCtrl As Control In xptbsThemeLegend.Controls(0).Controls
-                If oCtrl.Name.StartsWith("pnlTheme" & liIndex) Then
+                If oCtrl.Name = "pnlTheme" & liIndex Then
                     ' A panel counts as collapsed when its height ends at the top of its fourth
                     ' child. The expanded height is stored in the button's Tag, so each theme
                     ' panel needs at least four children.
@@ -102,13 +102,13 @@ Partial Public Class frmMap
                         ' The icon changes only if the image file exists. The expanded state is
                         ' still recorded either way.
                         If IO.File.Exists(IO.Path.Combine(gsFldrCommonImages, "ThemeCollapse.png")) Then
-                            DirectCast(sender, System.Windows.Forms.Button).BackgroundImage = Global.System.Drawing.Image.FromFile(IO.Path.Combine(gsFldrCommonImages, "ThemeCollapse.png"))
+                            SetButtonBackgroundImage(DirectCast(sender, System.Windows.Forms.Button), IO.Path.Combine(gsFldrCommonImages, "ThemeCollapse.png"))
                         End If
                     Else
                         oCtrl.Height = oCtrl.Controls(3).Top
                         mo_Map.Themes(liIndex).LegendIsExpanded = False
                         If IO.File.Exists(IO.Path.Combine(gsFldrCommonImages, "ThemeExpand.png")) Then
-                            DirectCast(sender, System.Windows.Forms.Button).BackgroundImage = Drawing.Image.FromFile(IO.Path.Combine(gsFldrCommonImages, "ThemeExpand.png"))
+                            SetButtonBackgroundImage(DirectCast(sender, System.Windows.Forms.Button), IO.Path.Combine(gsFldrCommonImages, "ThemeExpand.png"))
                         End If
                     End If
 
@@ -156,6 +156,7 @@ Partial Public Class frmMap
                         Dim frmSymbol As New frmMapSymbol(lLegend, frmMapSymbol.ObjectType.BreakLegend)
                         frmSymbol.DbUserPreference = mo_Map.UserPreference
                         frmSymbol.ShowDialog()
+                        frmSymbol.Dispose()
                         frmSymbol = Nothing
 
                         'set Label Image in XpTaskBox
@@ -181,7 +182,7 @@ Partial Public Class frmMap
                         picMap.Refresh()
 
                     Catch ex As Exception
-
+                        ShowErrorMessage(ex)
                     End Try
                 ElseIf lTheme.Type = ThemeType.Label Then
                     If lsIndLegend = "" Then
@@ -268,6 +269,14 @@ Partial Public Class frmMap
     End Sub
 
 
+    Private Sub SetButtonBackgroundImage(ByVal btn As System.Windows.Forms.Button, ByVal path As String)
+        Dim lOldImage As Image = btn.BackgroundImage
+        Using lFileImage As Image = Image.FromFile(path)
+            btn.BackgroundImage = New Bitmap(lFileImage)
+        End Using
+        If lOldImage IsNot Nothing Then lOldImage.Dispose()
+    End Sub
+
 #Region " Make Panel Expand/Collapse "
 
     Private Sub xptbsThemeLegend_Collapsed(ByVal sender As Object, ByVal e As System.EventArgs) Handles xptbsThemeLegend.Collapsed
@@ -352,6 +361,7 @@ Partial Public Class frmMap
         tvLayers.Nodes(2).Nodes.Clear()
         tvLayers.Nodes(3).Nodes.Clear()
 
+        RemoveHandler tvLayers.Click, AddressOf xptbsLayers_Click
         AddHandler tvLayers.Click, AddressOf xptbsLayers_Click
         tvLayers.ImageList = ilLayer
 
