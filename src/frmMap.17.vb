@@ -12,6 +12,8 @@ Imports System.Drawing.Drawing2D
 Partial Public Class frmMap
     Inherits GaltaRio.UC.DI_UCRTLControl.RTLForm
 
+    Private mo_InsetFileImage As Image
+
 #Region "Layers Pane Click Events"
 
     Private Sub xptbsLayers_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles xptbsLayers.Click
@@ -61,9 +63,9 @@ Partial Public Class frmMap
             ' 3. Renaming the labels breaks this.
             mi_ActiveLayer = CInt(llbl.Name.Substring(8))
             With mo_Map.Layers(mi_ActiveLayer)
-                ' Types 0, 2 and 4 match no case, so me_ActiveLayerType keeps its previous value.
+                ' Types 0 to 5 are treated as base layers.
                 Select Case .LayerType
-                    Case 1, 3, 5 'Single Layer
+                    Case 0, 1, 2, 3, 4, 5 'Single Layer
                         me_ActiveLayerType = LayerType.BaseLayer
                     Case 6, 7, 8, 9 'Multiple Layer
                         me_ActiveLayerType = LayerType.CustomLayer
@@ -126,7 +128,7 @@ Partial Public Class frmMap
                     mi_ActiveLayer = mo_Map.Layers.LayerIndex(ms_ActiveLayerId)
                     With lMapLayer
                         Select Case .LayerType
-                            Case 1, 3, 5 'Single Layer
+                            Case 0, 1, 2, 3, 4, 5 'Single Layer
                                 me_ActiveLayerType = LayerType.BaseLayer
                             Case 6, 7, 8, 9 'Multiple Layer
                                 me_ActiveLayerType = LayerType.CustomLayer
@@ -182,7 +184,7 @@ Partial Public Class frmMap
 
     Private Sub xptbsLayers_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles xptbsLayers.MouseUp
         Dim lnd As TreeNode = Me.tvLayers.SelectedNode
-        If Not IsNothing(lnd) AndAlso (lnd.Level > 0) AndAlso (mi_ActiveLayer > -1) AndAlso (e.Button = Windows.Forms.MouseButtons.Right) Then
+        If Not IsNothing(lnd) AndAlso (lnd.Level > 0) AndAlso (mi_ActiveLayer > -1) AndAlso (me_ActiveLayerType <> LayerType.CFL) AndAlso (e.Button = Windows.Forms.MouseButtons.Right) Then
             Dim llblTemp As Control = DirectCast(sender, Control)
             With mo_Map.Layers(mi_ActiveLayer)
 
@@ -469,6 +471,10 @@ Partial Public Class frmMap
                 mo_Map.Insets.SelIndex = -1
                 mo_Map.SetFullExtent()
                 picMap.Image = Nothing
+                If Not IsNothing(mo_InsetFileImage) Then
+                    mo_InsetFileImage.Dispose()
+                    mo_InsetFileImage = Nothing
+                End If
                 mb_Paint = True
                 picMap.SizeMode = PictureBoxSizeMode.Normal
                 picMap.Refresh()
@@ -480,6 +486,8 @@ Partial Public Class frmMap
                 ' the main map is selected again.
                 picMap.SizeMode = PictureBoxSizeMode.StretchImage
                 Dim lInset As Inset = mo_Map.Insets(CInt(lrb.Tag))
+                Dim lOldImage As Image = mo_InsetFileImage
+                mo_InsetFileImage = Nothing
                 If IsNothing(lInset.InsetImage) Then
                     Dim lImage = gsFldrStock & "Temp/Inset" & lInset.Name & CInt(lrb.Tag) & ".emf"
                     ' The inset file is rendered only when it does not exist, so an existing file
@@ -488,10 +496,12 @@ Partial Public Class frmMap
                     If Not System.IO.File.Exists(lImage) Then
                         mo_Map.GetInsetImage(gsFldrStock & "Temp", "emf", CInt(mo_Map.Width), CInt(mo_Map.Height), CInt(lrb.Tag), "Inset" & lInset.Name)
                     End If
-                    picMap.Image = Image.FromFile(lImage)
+                    mo_InsetFileImage = Image.FromFile(lImage)
+                    picMap.Image = mo_InsetFileImage
                 Else
                     picMap.Image = lInset.InsetImage
                 End If
+                If Not IsNothing(lOldImage) Then lOldImage.Dispose()
 
 
                 DI5_ToolBar1.Enabled = False
