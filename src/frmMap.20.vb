@@ -86,6 +86,7 @@ Partial Public Class frmMap
                 ' The view lock is taken before touching the worksheet's page setup and released
                 ' after the optional print preview.
                 Me.workbookInterface.GetLock()
+                Try
                 Dim pageSetup As SpreadsheetGear.IPageSetup = Me.workbookInterface.ActiveWorksheet.PageSetup
                 If Me.DiPresentationPageSetupControl1.DIPageSetupSize <> 0 Then
                     pageSetup.PaperSize = CType(Me.DiPresentationPageSetupControl1.DIPageSetupSize, SpreadsheetGear.PaperSize)
@@ -99,7 +100,9 @@ Partial Public Class frmMap
                 If ShowPreview Then
                     Me.workbookInterface.PrintPreview()
                 End If
+                Finally
                 Me.workbookInterface.ReleaseLock()
+                End Try
             End If
             Me.Refresh()
             ' Runs after the sheet is updated, on both the embedded Excel and the workbook view
@@ -412,17 +415,25 @@ Partial Public Class frmMap
                 ' The culture is switched to en-US while Excel renders the thumbnail and restored
                 ' afterwards.
                 Threading.Thread.CurrentThread.CurrentCulture = New System.Globalization.CultureInfo("en-US")
-                Dim thumbnailImage As System.Drawing.Image = clsExcel.GetPresentationImage(PresentationOutputFilePath, clsExcel.PresentationType.MAP, System.Drawing.Imaging.ImageFormat.Jpeg, New Size(mo_Map.Width, mo_Map.Height))
+                Try
+                Using thumbnailImage As System.Drawing.Image = clsExcel.GetPresentationImage(PresentationOutputFilePath, clsExcel.PresentationType.MAP, System.Drawing.Imaging.ImageFormat.Jpeg, New Size(mo_Map.Width, mo_Map.Height))
                 If Not IsNothing(thumbnailImage) Then
                     txtGallery.Text = Path.GetDirectoryName(PresentationOutputFilePath)
                     ' Any old thumbnail is removed before the new one is saved.
                     If File.Exists(Path.Combine(txtGallery.Text, Path.GetFileNameWithoutExtension(PresentationOutputFilePath) + Thumbnail_Extension)) Then File.Delete(Path.Combine(txtGallery.Text, Path.GetFileNameWithoutExtension(PresentationOutputFilePath) + Thumbnail_Extension))
                     thumbnailImage.Save(Path.Combine(txtGallery.Text, Path.GetFileNameWithoutExtension(PresentationOutputFilePath) + Thumbnail_Extension))
                 End If
+                End Using
+                Finally
                 Threading.Thread.CurrentThread.CurrentCulture = OldCultureInfo
+                End Try
             Else
                 mo_Map.GetMapImage(Me.txtGallery.Text, Path.GetFileNameWithoutExtension(PresentationOutputFilePath), "jpg", True)
             End If
+        Catch ex As Exception
+
+        End Try
+        Try
             ' Outside report mode the form raises Presentation_Saved. In report mode it raises
             ' RefreshEditedPresentation with the database id and the output path.
             If Not WizardMode = Presentation.WizardMode.Report Then
