@@ -251,6 +251,9 @@ Partial Public Class frmMap
                                 mo_Map.Insets.SelIndex = -1
                             Else
                                 MessageBoxControl.ShowMsg(DIMessage.MSG1017_3, Msg_IconType.Information, Msg_ButtonType.OKOnly, True)
+                                mo_Map = New Map
+                                Me.Close()
+                                Exit Sub
                             End If
                         Else
                             MessageBoxControl.ShowMsg(DIMessage.MSG1017_3, Msg_IconType.Information, Msg_ButtonType.OKOnly, True)
@@ -270,7 +273,7 @@ Partial Public Class frmMap
                     ' themes or no layers, the check further down closes the form.
                     mo_Map.Initialize(gsFldrStock & "Map\Temp", sFolder, gsFldrStock & "Map\Custom Feature Layers", bShowWizard)
 
-                    If Not IsNothing(theExtent) Then
+                    If bShowWizard Then
                         mo_Map.CurrentExtent = theExtent
                     End If
 
