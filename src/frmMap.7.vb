@@ -53,6 +53,7 @@ Partial Public Class frmMap
         For i = 0 To ffams.Length - 1
             ff = ffams(i)
             cboCustomFont.Items.Add(ff.Name)
+            ff.Dispose()
         Next
 
         Dim col As Integer
