@@ -26,6 +26,7 @@ Partial Public Class frmMap
         ' must match the theme order.
         th = mo_Map.Themes(cboTheme.SelectedIndex)
         With th
+            Dim imgOld As System.Drawing.Image = lblThemeType.Image
             Select Case .Type
                 Case GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map.ThemeType.BaseTheme
                     ' Only the base theme resets the step panel width to the form width.
@@ -106,6 +107,7 @@ Partial Public Class frmMap
                     btnSaveLegend.Visible = True
                     btnResetLegend.Visible = True
             End Select
+            If imgOld IsNot Nothing AndAlso imgOld IsNot lblThemeType.Image Then imgOld.Dispose()
             ' The legend title is shown for every theme type. txtLegendTitle_Leave writes it back.
             txtLegendTitle.Text = .LegendTitle
         End With
