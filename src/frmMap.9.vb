@@ -437,6 +437,7 @@ Partial Public Class frmMap
                         With lf_SymbolFrm
                             .DbUserPreference = mo_Map.UserPreference
                             .ShowDialog()
+                            .Dispose()
                         End With
                     End If
 
@@ -538,7 +539,9 @@ Partial Public Class frmMap
         Else
             ' The item index is cast to HatchStyle, so the list order must match the HatchStyle
             ' values; an index of -1 means there is no item to draw.
-            e.Graphics.FillRectangle(New System.Drawing.Drawing2D.HatchBrush(e.Index, System.Drawing.Color.Black, System.Drawing.Color.Transparent), e.Bounds)
+            Using lo_Brush As New System.Drawing.Drawing2D.HatchBrush(e.Index, System.Drawing.Color.Black, System.Drawing.Color.Transparent)
+                e.Graphics.FillRectangle(lo_Brush, e.Bounds)
+            End Using
         End If
     End Sub
 
@@ -650,7 +653,9 @@ Partial Public Class frmMap
 
             Me.Refresh()
 
-        Catch
+        Catch ex As Exception
+            Me.Cursor = Cursors.Default
+            ShowErrorMessage(ex)
         End Try
     End Sub
 
@@ -663,8 +668,10 @@ Partial Public Class frmMap
             Dim mfrmSaveLegend As New frmMapLoadLegend(AccessMode.Save, lo_Theme)
 
             mfrmSaveLegend.ShowDialog()
+            mfrmSaveLegend.Dispose()
 
-        Catch
+        Catch ex As Exception
+            ShowErrorMessage(ex)
         End Try
     End Sub
 
