@@ -49,12 +49,12 @@ Public Class frmMapAnimator
 
         ' Width is checked before height. On failure DialogResult stays unset, so the dialog stays
         ' open with the bad text selected for retyping.
-        If Not IsNumeric(txtCustomWidth.Text) Then
+        If Not IsNumeric(txtCustomWidth.Text) OrElse CDbl(txtCustomWidth.Text) < 0 OrElse CDbl(txtCustomWidth.Text) > Integer.MaxValue Then
             MessageBoxControl.ShowMsg(DIMessage.MsgInvalidBoundaryAttributeValue_3004, Msg_IconType.WarningIcon, Msg_ButtonType.OKOnly, True)
             txtCustomWidth.SelectionStart = 0
             txtCustomWidth.SelectionLength = txtCustomWidth.Text.Length
             txtCustomWidth.Focus()
-        ElseIf Not IsNumeric(txtCustomHeight.Text) Then
+        ElseIf Not IsNumeric(txtCustomHeight.Text) OrElse CDbl(txtCustomHeight.Text) < 0 OrElse CDbl(txtCustomHeight.Text) > Integer.MaxValue Then
             MessageBoxControl.ShowMsg(DIMessage.MsgInvalidBoundaryAttributeValue_3004, Msg_IconType.WarningIcon, Msg_ButtonType.OKOnly, True)
             txtCustomHeight.SelectionStart = 0
             txtCustomHeight.SelectionLength = txtCustomHeight.Text.Length
