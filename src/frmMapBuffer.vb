@@ -128,6 +128,10 @@ Public Class frmMapBuffer
             cboReferenceLayer.Focus()
             MessageBoxControl.ShowMsg(DIMessage.MSG00012, Msg_IconType.ICON_INFO, Msg_ButtonType.BUTTON_OK)
             Me.DialogResult = Windows.Forms.DialogResult.None
+        ElseIf cboTargetLayerId.Text = "" Then
+            cboTargetLayer.Focus()
+            MessageBoxControl.ShowMsg(DIMessage.MSG00012, Msg_IconType.ICON_INFO, Msg_ButtonType.BUTTON_OK)
+            Me.DialogResult = Windows.Forms.DialogResult.None
         ElseIf (Not rbCustom.Checked) And (cboTargetLayerId.Text = cboReferenceLayerId.Text) Then
             MessageBoxControl.ShowMsg(DIMessage.MSG00013, Msg_IconType.ICON_INFO, Msg_ButtonType.BUTTON_OK)
             cboTargetLayerId.Focus()
