@@ -146,7 +146,7 @@ Public Class frmMapCFL
             If moCFL.MetadataField = "" Then
                 cboCriteria.SelectedIndex = moCFL.FeatureType
             Else
-                cboCriteria.SelectedIndex = cboCriteria.Items.IndexOf(moCFL.MetadataField)
+                cboCriteria.SelectedIndex = IIf(moMDKeys.IndexOf(moCFL.MetadataField) > -1, moMDKeys.IndexOf(moCFL.MetadataField) + 7, -1)
             End If
         End If
         olanguage = Nothing
@@ -339,8 +339,9 @@ Public Class frmMapCFL
             If moCFL.MetadataField = "" Then
                 cboCriteria.SelectedIndex = moCFL.FeatureType
             Else
-                cboCriteria.SelectedIndex = cboCriteria.Items.IndexOf(moCFL.MetadataField)
+                cboCriteria.SelectedIndex = IIf(moMDKeys.IndexOf(moCFL.MetadataField) > -1, moMDKeys.IndexOf(moCFL.MetadataField) + 7, -1)
             End If
+            dgvCFL.Columns(1).HeaderText = cboCriteria.Text
             ' Existing layers are shown from their saved FeatureCol rather than queried again, so
             ' each cell reflects the stored symbol, label and fill settings.
             Dim oEnum As IDictionaryEnumerator = moCFL.FeatureCol.GetEnumerator
@@ -681,7 +682,7 @@ Public Class frmMapCFL
                         btnNew_Click(Nothing, Nothing)
                     End If
                 Catch ex As Exception
-
+                    MessageBox.Show(ex.Message)
                 End Try
             End If
         Else
