@@ -107,12 +107,18 @@ Public Class frmMapIndicator
                 End If
             End If
         Catch
+            Throw
         End Try
 
     End Sub
     Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOk.Click
         If IsThemeChanged Then
-            UpdateTheme()
+            Try
+                UpdateTheme()
+            Catch ex As Exception
+                MessageBox.Show(ex.Message)
+                Return
+            End Try
             ParentfrmMap.SetMapImage()
             IsThemeChanged = False
         End If
@@ -130,7 +136,12 @@ Public Class frmMapIndicator
 
     Private Sub btnApply_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnApply.Click
         If IsThemeChanged Then
-            UpdateTheme()
+            Try
+                UpdateTheme()
+            Catch ex As Exception
+                MessageBox.Show(ex.Message)
+                Return
+            End Try
             ParentfrmMap.SetMapImage()
             btnApply.Enabled = False
             IsThemeChanged = False
