@@ -27,6 +27,7 @@ Public Class frmMapLabel
     ''' constructors.
     ''' </summary>
     Private mi_Mode As Integer
+    Private mb_ApplyFailed As Boolean
 
     ''' <summary>
     ''' bPaint is copied into mb_Paint. Later writes to mb_Paint do not reach the caller's
@@ -654,7 +655,9 @@ Public Class frmMapLabel
 
     Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOk.Click
         ' Apply runs first so OK both saves and closes.
+        mb_ApplyFailed = False
         btnApply_Click(btnApply, New System.EventArgs())
+        If mb_ApplyFailed Then Exit Sub
         Me.Close()
     End Sub
 
@@ -803,7 +806,10 @@ Public Class frmMapLabel
     Private Sub btnApply_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnApply.Click
         ' The style list holds either FontStyle names or names loaded for the chosen font.
         ' Parsing ignores case so both forms resolve.
-        Dim iFontStyle As FontStyle = CType([Enum].Parse(GetType(FontStyle), cboFontStyle.SelectedItem.ToString(), True), FontStyle)
+        Dim iFontStyle As FontStyle = FontStyle.Regular
+        If Not IsNothing(cboFontStyle.SelectedItem) Then
+            iFontStyle = CType([Enum].Parse(GetType(FontStyle), cboFontStyle.SelectedItem.ToString(), True), FontStyle)
+        End If
         Dim oFont As Font
 
         Try
@@ -812,6 +818,7 @@ Public Class frmMapLabel
             oFont = New Font(cboFontName.Text, Convert.ToInt32(nudFontSize.Value), iFontStyle)
         Catch ex As Exception
             GaltaRio.UC.DI_UCMessageBoxControl.MessageBoxControl.ShowMsg(GaltaRio.UC.DI_UCMessageBoxControl.DIMessage.enumEnterValidFont, GaltaRio.UC.DI_UCMessageBoxControl.Msg_IconType.enumError, GaltaRio.UC.DI_UCMessageBoxControl.Msg_ButtonType.enumOnlyOK, True)
+            mb_ApplyFailed = True
             cboFontName.Focus()
             Exit Sub
         End Try
@@ -1040,7 +1047,9 @@ Public Class frmMapLabel
                                 sf.Alignment = StringAlignment.Center
                                 sf.LineAlignment = StringAlignment.Center
 
-                                rcLabel.Size = mo_PicMap.CreateGraphics.MeasureString(oNewModifiedLabel.Caption, oFont, ptArray(0), sf)
+                                Using gMeasure As Graphics = mo_PicMap.CreateGraphics
+                                    rcLabel.Size = gMeasure.MeasureString(oNewModifiedLabel.Caption, oFont, ptArray(0), sf)
+                                End Using
 
                                 ' This centres the measured box on the transformed point. For
                                 ' example, point (200, 100) with size 60 x 14 gives X 170 and
@@ -1263,7 +1272,7 @@ Public Class frmMapLabel
         ' SelectionChangeCommitted is raised only by the user's choice. Setting
         ' cboFontName.Text from code does not reload the style list.
         Dim dtFonts As DataTable = DICommon.GetFontStyle(cboFontName.Text)
-        If Not IsNothing(dtFonts) And dtFonts.Rows.Count > 0 Then
+        If Not IsNothing(dtFonts) AndAlso dtFonts.Rows.Count > 0 Then
             ' The current style is read before Clear, because Clear drops the selection. It is
             ' then looked up by name in the new list, and the first entry is used when the new
             ' font lacks that style.
