@@ -599,6 +599,8 @@ Public Class frmMapSymbol
         Dim oStrF As SizeF
 
         oStrF = oGr.MeasureString(Me.lblSymbolPreview.Text, Me.lblSymbolPreview.Font)
+        oGr.Dispose()
+        oImg.Dispose()
 
         ' Re-initialize ImageSize
         oImg = New Bitmap(CType(oStrF.Width, Integer), CType(oStrF.Height, Integer))
@@ -607,7 +609,9 @@ Public Class frmMapSymbol
         Try
             oGr.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
             oGr.FillRectangle(Brushes.Transparent, New Rectangle(0, 0, oImg.Width, oImg.Height))
-            oGr.DrawString(Me.lblSymbolPreview.Text, Me.lblSymbolPreview.Font, New SolidBrush(Me.lblSymbolPreview.ForeColor), 0, 0)
+            Using oBrush As New SolidBrush(Me.lblSymbolPreview.ForeColor)
+                oGr.DrawString(Me.lblSymbolPreview.Text, Me.lblSymbolPreview.Font, oBrush, 0, 0)
+            End Using
 
             oImg.Save(msSymbolFolder & "\" & sFileName & ".png", System.Drawing.Imaging.ImageFormat.Png)
         Catch ex As Exception
@@ -656,9 +660,9 @@ Public Class frmMapSymbol
                     ' so the grid lists and selects the copy.
                     SetCustomTab(System.IO.Path.GetFileName(sFileName))
                     Me.txtImage.Text = sFileName
-                    gsLastSavedCustomSymbolLocation = System.IO.Path.GetDirectoryName(sFileName)
-                    ' From here on, listing, previews and MRU paths use the chosen file's own
-                    ' directory.
+                    gsLastSavedCustomSymbolLocation = msSymbolFolder
+                    ' From here on, listing, previews and MRU paths keep using the folder the
+                    ' file now lives in.
                     msSymbolFolder = gsLastSavedCustomSymbolLocation
                 Catch ex As Exception
                     Debug.Write(ex.Message)
