@@ -197,12 +197,15 @@ Public Class frmMapTheme
         If mo_Map.UserPreference.DataView.MetadataSourceField.Length <> 0 Then
             ' Keys are split on commas without trimming, so each key must match a column name
             ' exactly. Only keys with a matching column get a combo item.
+            Dim oKeys As New List(Of Object)
             moMDSrcKeys = mo_Map.UserPreference.DataView.MetadataSourceField.Split(CChar(","))
             For i As Integer = 0 To moMDSrcKeys.Length - 1
                 If mo_Map.DIDataView.MetadataSource.Columns.Contains(moMDSrcKeys(i).ToString) Then
                     Me.cboMultiLegendCriteria.Items.Add(mo_Map.DIDataView.MetadataSource.Columns(moMDSrcKeys(i).ToString).Caption)
+                    oKeys.Add(moMDSrcKeys(i))
                 End If
             Next
+            moMDSrcKeys = oKeys.ToArray()
         End If
 
         toolTip1 = Nothing
@@ -409,7 +412,7 @@ Public Class frmMapTheme
                     moDvSource = mo_Map.DIDataView.IUSSource.DefaultView
                     If Not String.IsNullOrEmpty(mo_Map.UserPreference.UserSelection.DataViewFilters.DeletedSourceNIds) Then
                         If mo_Map.UserPreference.UserSelection.DataViewFilters.ShowSourceByIUS Then
-                            moDvSource.RowFilter = "'IUSNId_IC_NId' NOT IN (" & mo_Map.UserPreference.UserSelection.DataViewFilters.DeletedSourceNIds & ")"
+                            moDvSource.RowFilter = "IUSNId_IC_NId NOT IN (" & mo_Map.UserPreference.UserSelection.DataViewFilters.DeletedSourceNIds & ")"
                         Else
                             moDvSource.RowFilter = "IC_NId NOT IN (" & mo_Map.UserPreference.UserSelection.DataViewFilters.DeletedSourceNIds & ")"
                         End If
@@ -492,7 +495,7 @@ Public Class frmMapTheme
         Dim sName As String
         Dim ThemeType As ThemeType
         Dim colMLDClr As System.Drawing.Color
-        ' Apply is already True for every exit below except the no-data case.
+        ' Apply is already True for every exit below except the empty-name and no-data cases.
         mb_Apply = True
         If rbColor.Checked Then ThemeType = ThemeType.Color
         If rbHatch.Checked Then ThemeType = ThemeType.Hatch
@@ -503,6 +506,7 @@ Public Class frmMapTheme
 
         If txtTheme.Text.Trim = "" Then
             MessageBoxControl.ShowMsg(DIMessage.MsgInput_Name, Msg_IconType.Information)
+            mb_Apply = False
             txtTheme.Focus()
             Exit Sub
         End If
