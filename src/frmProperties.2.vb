@@ -294,6 +294,7 @@ Partial Public Class frmProperties
             ' The Font is built only to test the combination. GDI+ throws when, for example,
             ' the family does not support the chosen style.
             Dim oFont As New Font(cmbFontName.Text, CType(nudFontSize.Value, System.Single), CType(cmbFontStyle.SelectedValue, FontStyle))
+            oFont.Dispose()
         Catch ex As Exception
             ' On failure all three controls revert to the stored font. Each assignment fires
             ' this handler again with the stored values.
@@ -336,13 +337,13 @@ Partial Public Class frmProperties
                 Else
                     Try
                         ' No overwrite flag is needed, since the target was just found
-                        ' missing. A failed copy is ignored and the name is still listed.
+                        ' missing. The name is listed only when the copy succeeds.
                         File.Copy(ofdBrowseLngFile.FileName, Path.Combine(gsFldrLng, Path.GetFileName(ofdBrowseLngFile.FileName)))
+                        cmbLanguages.Items.Add(Path.GetFileNameWithoutExtension(ofdBrowseLngFile.FileName))
+                        cmbLanguages.Text = Path.GetFileNameWithoutExtension(ofdBrowseLngFile.FileName)
                     Catch ex As Exception
-                        ' do nothing 
+                        MessageBoxControl.ShowMsg(DIMessage.MsgLngFileNotCopied, Msg_IconType.DIInformationIcon, Msg_ButtonType.DIOkOnly, True)
                     End Try
-                    cmbLanguages.Items.Add(Path.GetFileNameWithoutExtension(ofdBrowseLngFile.FileName))
-                    cmbLanguages.Text = Path.GetFileNameWithoutExtension(ofdBrowseLngFile.FileName)
                 End If
             Else
                 MessageBoxControl.ShowMsg(DIMessage.MsgInvldLngFile, Msg_IconType.DIInformationIcon, Msg_ButtonType.DIOkOnly, True)
