@@ -182,7 +182,7 @@ Public Class frmPropertiesDataField
                     lxmlMaskFile = Nothing
                 End If
 
-            Case FieldType.CLS_SC, FieldType.CLS_GL, FieldType.CLS_TH, FieldType.CLS_SR, FieldType.CLS_IT, FieldType.CLS_CN
+            Case FieldType.CLS_SC, FieldType.CLS_GL, FieldType.CLS_CF, FieldType.CLS_TH, FieldType.CLS_SR, FieldType.CLS_IT, FieldType.CLS_CN
                 FillTree(Me.tvFields)
         End Select
         ' Both branches add their root as node 0, and only that root is expanded at first.
@@ -224,7 +224,7 @@ Public Class frmPropertiesDataField
             If CBool(lDataRowView.Item("IC_Global").ToString()) AndAlso goUserPreference.General.ShowGlobalColor Then _
                 lNode.ForeColor = System.Drawing.ColorTranslator.FromHtml(goUserPreference.General.GlobalColor)
 
-            If msSelectedGIDs.IndexOf(lDataRowView.Item("IC_GId").ToString()) > -1 Then
+            If ("," & msSelectedGIDs & ",").IndexOf("," & lDataRowView.Item("IC_GId").ToString() & ",") > -1 Then
                 lNode.Checked = True
             End If
             p_ParentNode.Nodes.Add(lNode)
@@ -259,7 +259,7 @@ Public Class frmPropertiesDataField
                     End If
                 Next
 
-            Case FieldType.CLS_SC, FieldType.CLS_GL, FieldType.CLS_TH, FieldType.CLS_SR, FieldType.CLS_IT, FieldType.CLS_CN
+            Case FieldType.CLS_SC, FieldType.CLS_GL, FieldType.CLS_CF, FieldType.CLS_TH, FieldType.CLS_SR, FieldType.CLS_IT, FieldType.CLS_CN
                 Dim larrFieldIDList As New ArrayList
                 Dim larrGIDs As New ArrayList
 
