@@ -127,6 +127,8 @@ Partial Public Class frmRegistration
                         oAdap.WorldWideUserRegisteredComplete = True
                         oAdap.WorldwideUserGId = sRegisteredUserGId
                         oAdap.Save(oFilePath)
+                        _IsUserRegistered = True
+                        _UserGID = sRegisteredUserGId
                     End If
                 Else
                     ' Update mode sends the ID from the settings file, not one typed into the
