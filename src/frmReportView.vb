@@ -50,14 +50,19 @@ Public Class frmReportView
         ' regional settings; the caller's culture is put back afterwards.
         System.Threading.Thread.CurrentThread.CurrentCulture = New System.Globalization.CultureInfo("en-US")
 
-        ' The view's workbook set has to be locked while its workbook is swapped and changed.
-        moSpreadSheet.GetLock()
-        If Not IsNothing(moSpreadSheet.ActiveWorkbook) Then moSpreadSheet.ActiveWorkbook.Close()
-        moSpreadSheet.ActiveWorkbook = SpreadsheetGear.Factory.GetWorkbook(_ReportFileWPath)
-        moSpreadSheet.ActiveWorkbook.DisplayDrawingObjects = SpreadsheetGear.DisplayDrawingObjects.DisplayShapes
-        moSpreadSheet.ReleaseLock()
-
-        System.Threading.Thread.CurrentThread.CurrentCulture = CultureInfo
+        Try
+            ' The view's workbook set has to be locked while its workbook is swapped and changed.
+            moSpreadSheet.GetLock()
+            Try
+                If Not IsNothing(moSpreadSheet.ActiveWorkbook) Then moSpreadSheet.ActiveWorkbook.Close()
+                moSpreadSheet.ActiveWorkbook = SpreadsheetGear.Factory.GetWorkbook(_ReportFileWPath)
+                moSpreadSheet.ActiveWorkbook.DisplayDrawingObjects = SpreadsheetGear.DisplayDrawingObjects.DisplayShapes
+            Finally
+                moSpreadSheet.ReleaseLock()
+            End Try
+        Finally
+            System.Threading.Thread.CurrentThread.CurrentCulture = CultureInfo
+        End Try
 
     End Sub
 
