@@ -24,7 +24,7 @@ Partial Public Class frmReports
 
     ''' <summary>
     ''' Tab index 0 is table reports (.xml), 1 is Excel reports (.xls) and 2 is custom report
-    ''' programs. Every exception raised by an action is swallowed here.
+    ''' programs. Every exception raised by an action is reported here.
     ''' </summary>
     Private Sub DI5_ToolBar1_ButtonClicked(ByVal ButtonType As GaltaRio.UC.DI_UCToolbarControl.ButtonTypes) Handles DI5_ToolBar1.ButtonClicked
 
@@ -197,6 +197,7 @@ Partial Public Class frmReports
             End Select
 
         Catch ex As Exception
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
 
     End Sub
@@ -231,7 +232,7 @@ Partial Public Class frmReports
         Dim sRPT_TYPE As String = String.Empty
         sRPT_TYPE = e.Node.Text
 
-        If sRPT_TYPE = "Reports" Then
+        If e.Node.Parent Is Nothing Then
         Else
             ' For child nodes the Tag is the program path. It becomes the Tag of the "New"
             ' list entry.
@@ -468,10 +469,10 @@ Partial Public Class frmReports
         Select Case sReportname
             Case "CAP"
                 Dim p As New Process
-                Process.Start(gsFldrReports & "Custom Reports\" & trvCustomReports.SelectedNode.Text & ".exe", "/a " & gsFldrAdaptation & "\ /x " & sArg)
+                Process.Start(gsFldrReports & "Custom Reports\" & trvCustomReports.SelectedNode.Text & ".exe", "/a " & gsFldrAdaptation & "\ /x """ & sArg & """")
             Case "MDG"
                 Dim p As New Process
-                Process.Start(gsFldrReports & "Custom Reports\" & trvCustomReports.SelectedNode.Text & ".exe", "/a " & gsFldrAdaptation & "\ /x " & sArg)
+                Process.Start(gsFldrReports & "Custom Reports\" & trvCustomReports.SelectedNode.Text & ".exe", "/a " & gsFldrAdaptation & "\ /x """ & sArg & """")
             Case Else
                 MessageBoxControl.ShowMsg(DIMessage.MsgError_CannotOpenFile, Msg_IconType.Warning, Msg_ButtonType.OK, True)
                 Exit Sub
