@@ -173,10 +173,11 @@ Partial Public Class frmReports
                 xlApp.Visible = True
                 xlApp = Nothing
 
-            Catch
+            Catch ex As Exception
+                MessageBox.Show(ex.Message)
             End Try
-            ' An error in the Excel steps ends up in the empty Catch, so the later steps are
-            ' skipped without notice and the culture is still restored here.
+            ' An error in the Excel steps ends up in the Catch, which shows its message; the later
+            ' steps are skipped and the culture is still restored here.
             thisThread.CurrentCulture = oldCI
             Exit For
         Next
