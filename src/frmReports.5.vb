@@ -176,7 +176,8 @@ Partial Public Class frmReports
                 'Release the objects obtained
                 XLSApp = Nothing
 
-            Catch
+            Catch ex As Exception
+                MessageBox.Show(ex.Message)
             End Try
 
             System.Threading.Thread.CurrentThread.CurrentCulture = ciCulInfo
