@@ -77,7 +77,7 @@ Partial Public Class frmReports
                     Unit_ = arrstr(2).Trim
                     Dim Suburo As String = arrstr(4).Trim
 
-                    Dim drnew() As DataRow = dvres.Table.Select("Indicator_GId='" & Indicator & "' and Unit_gid='" & Unit_ & "' and Subgroup_Val_GId='" & Suburo & "'")
+                    Dim drnew() As DataRow = dvres.Table.Select("Indicator_GId='" & Indicator.Replace("'", "''") & "' and Unit_gid='" & Unit_.Replace("'", "''") & "' and Subgroup_Val_GId='" & Suburo.Replace("'", "''") & "'")
                     ' A combination with no match in the IUS query writes nothing, and RowNum
                     ' does not advance.
                     If drnew.Length <> 0 Then
@@ -348,7 +348,7 @@ Partial Public Class frmReports
                 oFRS.Dispose()
             End If
         Catch ex As Exception
-
+            System.Windows.Forms.MessageBox.Show(ex.Message)
         End Try
     End Sub
 
