@@ -108,8 +108,8 @@ Partial Public Class frmSource
                         End If
                     End If
                     Me.Cursor = Cursors.Default
-                    frmExport.Dispose()
                 End If
+                frmExport.Dispose()
             Case GaltaRio.UC.DI_UCToolbarControl.ButtonTypes.Metadata
                 Me.TreeSelectionControlSource.ShowMetadataInfo()
             Case GaltaRio.UC.DI_UCToolbarControl.ButtonTypes.DockHorizontal
