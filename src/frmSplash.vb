@@ -27,9 +27,11 @@ Partial Public Class frmSplash
                 If Application.StartupPath.Contains(GALTARIO_DIRECTORY) = True Then
                     MessageBoxControl.ShowMsg(DIMessage.DepolyDILite, Msg_IconType.Error, Msg_ButtonType.OK, True)
                     Application.Exit()
+                    Exit Sub
                 Else
                     If String.IsNullOrEmpty(GetAdaptationFolder(Application.StartupPath)) = True Then
                         MessageBoxControl.ShowMsg(DIMessage.DepolyDILite, Msg_IconType.Error, Msg_ButtonType.OK, True)
+                        Application.Exit()
                         Exit Sub
                     Else
                         IntializeGaltaRioLite()
@@ -81,6 +83,7 @@ Partial Public Class frmSplash
             ShowErrorMessage(ex)
             Application.Exit()
             gsFldrAdaptation = Application.StartupPath
+            Exit Sub
         End Try
 
         Try
@@ -142,6 +145,7 @@ Partial Public Class frmSplash
             Dim MyIcon As Bitmap
             MyIcon = CType(Bitmap.FromFile(gsFldrAdaptaionImages & "DI.ico"), Bitmap)
             goFrmMain.Icon = System.Drawing.Icon.FromHandle(MyIcon.GetHicon())
+            MyIcon.Dispose()
 
             SetProgress(95)
             If String.IsNullOrEmpty(goUserPreference.Sound.SoundFile) = False Then
