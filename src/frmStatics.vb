@@ -26,14 +26,14 @@ Public Class frmStatics
     Private Sub GetStats()
         Try
             ' Styling must follow binding, because the bands and columns only exist once
-            ' DataSource is set. Any exception while binding or styling is swallowed here, leaving
-            ' the grid partly styled.
+            ' DataSource is set. Any exception while binding or styling is shown to the user here,
+            ' and the grid may stay partly styled.
             dgStats.DataSource = goDIDataView.GetStatsTable
 
             ApplyStatsGridStyle()
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, Me.Text)
         End Try
 
     End Sub
@@ -46,9 +46,9 @@ Public Class frmStatics
         Dim printableWidth As Integer = Screen.PrimaryScreen.WorkingArea.Width - 30
 
         Dim colWidth As Integer
-        Dim decPreField As String = "#."
+        Dim decPreField As String = "0."
 
-        ' Builds one "#" per decimal place. A precision of 2 gives "#.##", so 3.14159 shows as
+        ' Builds one "#" per decimal place. A precision of 2 gives "0.##", so 3.14159 shows as
         ' 3.14.
         For colWidth = 0 To goUserPreference.DataView.DecimalPrecision - 1
             decPreField &= "#"
@@ -196,12 +196,12 @@ Public Class frmStatics
             GlobalColor = ColorTranslator.FromHtml(goUserPreference.General.GlobalColor)
 
             Try
-                ' Reads flags straight from the bound table by grid row index. The guard skips
-                ' indexes past the table's last row.
-                If e.Row.Index < CType(dgStats.DataSource, System.Data.DataTable).Rows.Count Then
+                ' Reads flags from the data row behind this grid row. The guard skips rows that
+                ' have no data row behind them.
+                If TypeOf e.Row.ListObject Is System.Data.DataRowView Then
 
                     Dim drCurrent As System.Data.DataRow
-                    drCurrent = CType(dgStats.DataSource, System.Data.DataTable).Rows(e.Row.Index)
+                    drCurrent = CType(e.Row.ListObject, System.Data.DataRowView).Row
 
 
                     For iColumnIndex = 0 To 2
@@ -249,7 +249,9 @@ Public Class frmStatics
 
         End If
 
-        With New System.Windows.Forms.ToolTip
+        Dim ttCancel As New System.Windows.Forms.ToolTip
+        AddHandler Me.Disposed, AddressOf ttCancel.Dispose
+        With ttCancel
             .SetToolTip(btnCancel, Utility.DILanguage.GetLanguageString("CANCEL"))
 
         End With

@@ -30,6 +30,13 @@ Namespace Infragistics.Win.UltraWinGrid
             End Get
         End Property
 
+        ''' <summary>The row's item in its table's default view.</summary>
+        Public ReadOnly Property ListObject() As Object
+            Get
+                Return moDataRow.Table.DefaultView.Cast(Of DataRowView)().FirstOrDefault(Function(v) v.Row Is moDataRow)
+            End Get
+        End Property
+
         Friend ReadOnly Property DataRow() As DataRow
             Get
                 Return moDataRow
