@@ -27,11 +27,15 @@ Partial Public Class frmTable1
 
         Dim selItem As ListViewItem
         Dim selItemIndex As Integer = 0
+        Dim selItems(lstRowsSortSel.SelectedItems.Count - 1) As ListViewItem
+        Dim lastFree As Integer = lstRowsSortSel.Items.Count - 1
+        lstRowsSortSel.SelectedItems.CopyTo(selItems, 0)
 
-        For Each selItem In lstRowsSortSel.SelectedItems
+        For selPos As Integer = selItems.Length - 1 To 0 Step -1
+            selItem = selItems(selPos)
             selItemIndex = selItem.Index
 
-            If selItemIndex < lstRowsSortSel.Items.Count - 1 Then
+            If selItemIndex < lastFree Then
                 ' Inserting the clone at index+2 and then removing the original swaps the item
                 ' with the one below it. Example: items A,B,C,D with B at 1 become A,B,C,B',D
                 ' after the insert and A,C,B',D after the removal. The clone is selected so the
@@ -41,6 +45,8 @@ Partial Public Class frmTable1
                 ' The list and the Sort collection move together, so that list index i always
                 ' matches Sort item i. lstSortSel_MouseUp relies on that pairing.
                 TablePresentation.Fields.Sort.MoveDown(selItemIndex, TablePresentation.Fields.All.Item(selItem.Tag))
+            Else
+                lastFree = selItemIndex - 1
             End If
 
         Next
@@ -103,7 +109,8 @@ Partial Public Class frmTable1
         Dim SelectedItems As ListView.SelectedListViewItemCollection
         ' The payload is the SelectedListViewItemCollection passed by lstRowsSortAvl_ItemDrag,
         ' read through its first format.
-        SelectedItems = e.Data.GetData(e.Data.GetFormats()(0), True)
+        SelectedItems = TryCast(e.Data.GetData(e.Data.GetFormats()(0), True), ListView.SelectedListViewItemCollection)
+        If IsNothing(SelectedItems) Then Exit Sub
         Dim SelectedItem As ListViewItem
         Dim i As Integer
         Dim bFound As Boolean
@@ -276,6 +283,8 @@ Partial Public Class frmTable1
 
         Catch ex As Exception
 
+            [Global].ShowErrorMessage(ex)
+
         End Try
     End Sub
 
@@ -301,6 +310,7 @@ Partial Public Class frmTable1
         If Not String.IsNullOrEmpty(levelIds) Then
             iCount = 0
             aReader = _DbConnection.ExecuteReader(_DbQuery.Area.GetAreaLevel(FilterFieldType.AreaId, levelIds))
+            Try
             While (aReader.Read())
                 ' Levels under 10 get a leading zero so labels stay two digits. For example, level
                 ' 3 shows as "L03 - " and level 12 as "L12 - ".
@@ -315,7 +325,9 @@ Partial Public Class frmTable1
                 iCount += 1
             End While
             lstTemplate.Items(0).Selected = True
-            aReader.Close()
+            Finally
+                aReader.Close()
+            End Try
 
         End If
 
