@@ -60,7 +60,7 @@ Partial Public Class frmTable1
         ' releases its GDI+ handle.
         FontFamily.Dispose()
 
-        If Not IsNothing(ComboFontName) Then
+        If Not IsNothing(ComboFontStyle) Then
             ' Items cannot be changed while DataSource is set, so the binding is cleared before
             ' the Add calls below. With an empty list there is no binding to clear, so the step is
             ' skipped.
