@@ -87,6 +87,7 @@ Partial Public Class frmTable1
         Dim objGetText As frmGetFileName = New frmGetFileName
         objGetText.ShowDialog()
         Dim sFileName As String = objGetText.sFileName
+        objGetText.Dispose()
         objGetText = Nothing
         ' An empty name means nothing was entered, and no item or file is created.
         If sFileName.Length > 0 Then
@@ -111,6 +112,7 @@ Partial Public Class frmTable1
                 Dim objGetText As frmGetFileName = New frmGetFileName
                 objGetText.ShowDialog()
                 Dim sFileName As String = objGetText.sFileName
+                objGetText.Dispose()
                 objGetText = Nothing
                 ' An empty name leaves the combo list and the template folder unchanged.
                 If sFileName.Length > 0 Then
