@@ -220,7 +220,7 @@ Partial Public Class frmTable1
                 Next
             Next
         Catch ex As Exception
-
+            ShowErrorMessage(ex)
         End Try
     End Sub
 
@@ -280,8 +280,9 @@ Partial Public Class frmTable1
                 ' regenerating.
                 LoadNewExcel = False
                 gbPresentationOpen = True
-            ElseIf Not String.IsNullOrEmpty(_ExcelFileName) Then
-                MessageBoxControl.ShowMsg(DIMessage.MSG0527, Msg_IconType.Exclamation, Msg_ButtonType.OK, True)
+            ElseIf String.IsNullOrEmpty(_ExcelFileName) Then
+                ' GeneratePresentation returns no file name only when there is no data.
+                MessageBoxControl.ShowMsg(DIMessage.MSG0005, Msg_IconType.Exclamation, Msg_ButtonType.OK, True)
             End If
 
             ' Headers are applied on every visit, whether or not the workbook was reloaded.
@@ -375,6 +376,7 @@ Partial Public Class frmTable1
         ' The workbook is swapped between GetLock and ReleaseLock. The previous workbook is closed
         ' before it is replaced.
         moSpreadsheet.GetLock()
+        Try
         If Not IsNothing(moSpreadsheet.ActiveWorkbook) Then
             moSpreadsheet.ActiveWorkbook.Close()
 
@@ -397,8 +399,10 @@ Partial Public Class frmTable1
         End Try
 
         moSpreadsheet.ActiveWorkbook.DisplayDrawingObjects = SpreadsheetGear.DisplayDrawingObjects.DisplayShapes
-        moSpreadsheet.ReleaseLock()
-        Thread.CurrentThread.CurrentCulture = curCulture
+        Finally
+            moSpreadsheet.ReleaseLock()
+            Thread.CurrentThread.CurrentCulture = curCulture
+        End Try
     End Sub
 
 
