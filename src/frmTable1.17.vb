@@ -51,6 +51,7 @@ Partial Public Class frmTable1
 		Try
 			Dim PageSetUp As SpreadsheetGear.IPageSetup
 			Me.moSpreadsheet.GetLock()
+			Try
 			PageSetUp = moSpreadsheet.ActiveWorksheet.PageSetup
 			' A paper size of 0 leaves the worksheet's current paper size unchanged.
 			If Not DiPresentationPageSetupControl1.DIPageSetupSize = 0 Then
@@ -67,7 +68,9 @@ Partial Public Class frmTable1
 			If ShowPreview = True Then
 				Me.moSpreadsheet.PrintPreview()
 			End If
+			Finally
 			Me.moSpreadsheet.ReleaseLock()
+			End Try
 
 			SetPageSetupInLibrary()
 		Catch ex As Exception
@@ -435,11 +438,12 @@ Partial Public Class frmTable1
         Try
             _ExcelFileName = TablePresentation.GeneratePresentation(gsFldrStock & "Temp\Table")
             tempCulture = Thread.CurrentThread.CurrentCulture
+            Me.ParentRef.moSpreadsheet.GetLock()
             ' The culture is forced to en-US only while the workbook is opened, then restored to
             ' the caller's culture.
             Thread.CurrentThread.CurrentCulture = New System.Globalization.CultureInfo("en-US")
-            Me.ParentRef.moSpreadsheet.GetLock()
-            If (Not IsNothing(Me.moSpreadsheet.ActiveWorkbook)) Then
+            Try
+            If (Not IsNothing(Me.ParentRef.moSpreadsheet.ActiveWorkbook)) Then
                 Me.ParentRef.moSpreadsheet.ActiveWorkbook.Close()
             End If
 
@@ -453,11 +457,13 @@ Partial Public Class frmTable1
             End If
             Me.ParentRef.moSpreadsheet.ActiveWorkbook.DisplayDrawingObjects = SpreadsheetGear.DisplayDrawingObjects.All
 
+            Finally
             Me.ParentRef.moSpreadsheet.ReleaseLock()
             Thread.CurrentThread.CurrentCulture = tempCulture
+            End Try
             ' The generated workbook and the serialized presentation are cached as Table.xls and
             ' Table.xml in msFldrCache, overwriting any earlier cache.
-            System.IO.File.Copy(System.IO.Path.Combine(gsFldrStock, "Temp\Table\" & _ExcelFileName), System.IO.Path.Combine(msFldrCache, TableCache), True)
+            System.IO.File.Copy(System.IO.Path.Combine(System.IO.Path.Combine(gsFldrStock, "Temp\Table"), _ExcelFileName), System.IO.Path.Combine(msFldrCache, TableCache), True)
 
             Me.TablePresentation.Save(System.IO.Path.Combine(msFldrCache, SERIALIZE_TABLE_CACHE), False)
             Me.ApplyRowAndColumnHeader(Me.ParentRef.moSpreadsheet, Me.ParentRef.DI5_ToolBar1)
