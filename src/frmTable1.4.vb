@@ -257,6 +257,7 @@ Partial Public Class frmTable1
                         MessageBoxControl.ShowMsg(DIMessage.errmsg_PresentationToolsErrorMessage, Msg_IconType.Err, Msg_ButtonType.OK, True)
                         Me.txtFileName.SelectAll()
                         Me.txtFileName.Focus()
+                        Exit Sub
                     End Try
                 Finally
                     applicationThread.CurrentCulture = originalCultureInfo
@@ -445,6 +446,7 @@ Partial Public Class frmTable1
         ' ThumbnailImage is later used by CreateThumbnail to decide whether a thumbnail can be
         ' written when Excel is not used.
         ThumbnailImage = oCapturedImage.GetThumbnailImage(goAdaptation.Presentation.ThumbnailImageSize.Width, goAdaptation.Presentation.ThumbnailImageSize.Height, Nothing, CType(0, System.IntPtr))
+        oCapturedImage.Dispose()
 
 
     End Sub
@@ -595,12 +597,15 @@ Partial Public Class frmTable1
         Else
             'Save Presentation
             moSpreadsheet.GetLock()
-            moSpreadsheet.ActiveWorkbook.SaveAs(PresentationPath, FileFormat.Excel8)
-            'Saving presentation
-            If closeWorkbook Then
-                moSpreadsheet.ActiveWorkbook.Close()
-            End If
-            moSpreadsheet.ReleaseLock()
+            Try
+                moSpreadsheet.ActiveWorkbook.SaveAs(PresentationPath, FileFormat.Excel8)
+                'Saving presentation
+                If closeWorkbook Then
+                    moSpreadsheet.ActiveWorkbook.Close()
+                End If
+            Finally
+                moSpreadsheet.ReleaseLock()
+            End Try
         End If
 
         ' The gallery database is optional; without it lngGalleryID stays -1 and that -1 is
@@ -637,9 +642,12 @@ Partial Public Class frmTable1
         ' continue.
         Try
             moSpreadsheet.GetLock()
-            moSpreadsheet.ActiveWorkbook.Worksheets(0).Select()
-            moSpreadsheet.ActiveWorkbook.Save()
-            moSpreadsheet.ReleaseLock()
+            Try
+                moSpreadsheet.ActiveWorkbook.Worksheets(0).Select()
+                moSpreadsheet.ActiveWorkbook.Save()
+            Finally
+                moSpreadsheet.ReleaseLock()
+            End Try
         Catch ex As Exception
 
         End Try
