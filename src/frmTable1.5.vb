@@ -241,6 +241,7 @@ Partial Public Class frmTable1
           End Try
 
       End Select
+      If IsDisposed Then Exit Sub
 
       ' None.xml is created once; a default style is built first if the presentation has none.
       If Not File.Exists(Path.Combine(msTemplateFolder, "None.xml")) Then
@@ -441,11 +442,12 @@ Partial Public Class frmTable1
   End Sub
 
   ''' <summary>
-  ''' This runs after frmTable1_Closing and does not check e.Cancel, so a Cancel answer there still
-  ''' closes Excel and deletes the edit/open cache files here.
+  ''' This runs after frmTable1_Closing and does nothing when e.Cancel was set there, so a Cancel
+  ''' answer leaves Excel and the edit/open cache files in place.
   ''' </summary>
   Private Sub frmTable1_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
     Try
+      If e.Cancel Then Exit Sub
       'Close the excel application on closing
       If Not IsNothing(goExcel) AndAlso Not IsNothing(goExcel.ExcelApp) Then
         goExcel.CloseWorkbook()
@@ -530,9 +532,9 @@ Partial Public Class frmTable1
     Catch ex As Exception
 
     End Try
-    ' This runs outside the Try and whatever the answer was, so Excel is closed even when closing
-    ' is cancelled; the custom-size dialog never closes it.
-    If Not _ApplyCustomSize Then
+    ' This runs outside the Try, so Excel is closed whatever the answer was unless closing is
+    ' cancelled; the custom-size dialog never closes it.
+    If Not _ApplyCustomSize AndAlso Not e.Cancel Then
       If Not IsNothing(goExcel) AndAlso Not IsNothing(goExcel.ExcelApp) Then
         goExcel.CloseWorkbook()
         goExcel.CloseExcelApplication(goFrmMain.pnlExcelParent.Handle.ToInt32)
