@@ -299,16 +299,18 @@ Partial Public Class frmTable1
     Private Sub lstRows_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles lstRows.DoubleClick
         If lstRows.Items.Count > 0 Then
 
+            ' The field is looked up by its tag, so the order of lstRows does not matter.
+            ' Metadata fields that belong to it move to lstAvl first.
+            Dim itm As ListViewItem = lstRows.SelectedItems(0)
+            MetadataMove(lstRows, itm, lstAvl)
+            TablePresentation.Fields.Available.Add(TablePresentation.Fields.All.Item(itm.Tag))
+            lstRows.Items.RemoveAt(itm.Index)
+
             Try
                 FillGroubyByList()
             Catch ex As Exception
                 ShowErrorMessage(ex)
             End Try
-
-            ' Fields.Rows is indexed by list position, so lstRows must keep the same order as
-            ' TablePresentation.Fields.Rows.
-            TablePresentation.Fields.Available.Add(TablePresentation.Fields.Rows.Item(lstRows.SelectedItems(0).Index))
-            lstRows.Items.RemoveAt(lstRows.SelectedItems(0).Index)
 
             ' The new lstAvl item takes its caption and FieldID from the field just appended,
             ' which is the last in Available. The tag holds the FieldID, as the Fields.All
@@ -321,9 +323,8 @@ Partial Public Class frmTable1
 
     Private Sub lstColumns_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles lstColumns.DoubleClick
         If lstColumns.Items.Count > 0 Then
-            ' Fields.Columns is indexed by list position, so lstColumns must keep the same
-            ' order as TablePresentation.Fields.Columns.
-            TablePresentation.Fields.Available.Add(TablePresentation.Fields.Columns.Item(lstColumns.SelectedItems(0).Index))
+            ' The field is looked up by its tag, so the order of lstColumns does not matter.
+            TablePresentation.Fields.Available.Add(TablePresentation.Fields.All.Item(lstColumns.SelectedItems(0).Tag))
             lstColumns.Items.RemoveAt(lstColumns.SelectedItems(0).Index)
 
             lstAvl.Items.Add(TablePresentation.Fields.Available.Item(TablePresentation.Fields.Available.Count - 1).Caption)
