@@ -51,16 +51,22 @@ Partial Public Class frmTable1
 
     Private Sub btnRowSortDown_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRowSortDown.Click
         Dim elemIndex As Integer = 0
-        For Each li As ListViewItem In lstRows.SelectedItems
+        Dim selectedItems(lstRows.SelectedItems.Count - 1) As ListViewItem
+        Dim lastFree As Integer = lstRows.Items.Count - 1
+        lstRows.SelectedItems.CopyTo(selectedItems, 0)
+        Array.Reverse(selectedItems)
+        For Each li As ListViewItem In selectedItems
             elemIndex = li.Index
-            ' The last item cannot move down.
-            If elemIndex < lstRows.Items.Count - 1 Then
+            ' The last item, and selected items right above it, cannot move down.
+            If elemIndex < lastFree Then
                 ' The clone goes in after the following item, and removing the original then
                 ' shifts it back by one. For example, the item at 1 is cloned to 3, and removing
                 ' index 1 leaves the clone at 2.
                 Me.lstRows.Items.Insert(elemIndex + 2, lstRows.Items(elemIndex).Clone).Selected = True
                 Me.lstRows.Items.RemoveAt(elemIndex)
                 Me.TablePresentation.Fields.Rows.MoveDown(elemIndex, Me.TablePresentation.Fields.Rows(elemIndex))
+            Else
+                lastFree = elemIndex - 1
             End If
         Next
     End Sub
@@ -99,12 +105,18 @@ Partial Public Class frmTable1
 
     Private Sub btnColSortDown_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnColSortDown.Click
         Dim elemIndex As Integer = 0
-        For Each li As ListViewItem In lstColumns.SelectedItems
+        Dim selectedItems(lstColumns.SelectedItems.Count - 1) As ListViewItem
+        Dim lastFree As Integer = lstColumns.Items.Count - 1
+        lstColumns.SelectedItems.CopyTo(selectedItems, 0)
+        Array.Reverse(selectedItems)
+        For Each li As ListViewItem In selectedItems
             elemIndex = li.Index
-            If elemIndex < lstColumns.Items.Count - 1 Then
+            If elemIndex < lastFree Then
                 Me.lstColumns.Items.Insert(elemIndex + 2, lstColumns.Items(elemIndex).Clone).Selected = True
                 Me.lstColumns.Items.RemoveAt(elemIndex)
                 Me.TablePresentation.Fields.Columns.MoveDown(elemIndex, Me.TablePresentation.Fields.Columns(elemIndex))
+            Else
+                lastFree = elemIndex - 1
             End If
         Next
     End Sub
