@@ -423,6 +423,7 @@ Partial Public Class frmTable1
                 End If
             End If
         Catch ex As Exception
+            ShowErrorMessage(ex)
         End Try
     End Sub
 
