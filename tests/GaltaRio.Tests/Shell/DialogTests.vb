@@ -127,6 +127,42 @@ Namespace Shell
             End Using
         End Sub
 
+        ''' <summary>Closing the name dialog by its window, not by OK, gives no name, as Cancel does.</summary>
+        <Fact>
+        Public Sub NameDialogClosedByItsWindowGivesNoName()
+            Program.Start()
+            Using oForm As New frmGetFileName
+                oForm.sFileName = "Inset 3"
+                oForm.Show()
+                oForm.Close()
+                Assert.Equal("", oForm.sFileName)
+            End Using
+        End Sub
+
+        ''' <summary>Two areas with the same value give a variance of 0, which the statistics show as "0".</summary>
+        <Fact>
+        Public Sub StatisticsShowAZeroVarianceAsZero()
+            Program.Start()
+            With [Global].goUserPreference.UserSelection
+                .ShowIUS = True
+                .IndicatorNIds = "1"
+                .AreaNIds = "5,9"
+                .TimePeriodNIds = "1"
+                .UserSelectionChanged = True
+            End With
+            [Global].goFrmMain.ShowRequiredPage("frmData")
+            Dim oPage As frmData = [Global].GetfrmDataFromMdiChildForm()
+            Dim sVariance As String = Nothing
+            Dim oRead As Action(Of frmStatics) =
+                Sub(f)
+                    Dim oView As DataGridView = f.dgStats.Controls.OfType(Of DataGridView)().Single()
+                    sVariance = CStr(oView.Rows(0).Cells(oView.Columns("Variance").Index).Value)
+                    f.Close()
+                End Sub
+            Assert.Equal(1, Gallery.GalleryFormTests.Answer(oRead, Sub() oPage.DI5_ToolBar1_ButtonClicked(GaltaRio.UC.DI_UCToolbarControl.ButtonTypes.Statistics)))
+            Assert.Equal("0", sVariance)
+        End Sub
+
         <Fact>
         Public Sub PresentationDatabaseIsOpenedWhenChosen()
             Program.Start()
