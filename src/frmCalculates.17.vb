@@ -30,8 +30,9 @@ Partial Public Class frmCalculates
             moDESheetInfo.SubgroupGUID = Calculate.DESheetInformation.SubgroupGUID
             moDESheetInfo.Subgroup = Calculate.DESheetInformation.Subgroup
         Catch objEx As Exception
-            ' Errors are written to the console and not rethrown.
+            ' Errors are written to the console and shown to the user, not rethrown.
             Console.Write(objEx.Message)
+            MessageBox.Show(objEx.Message)
         Finally
             ' This runs on both success and failure, so the cursor is always reset.
             Me.Cursor = Cursors.Default
