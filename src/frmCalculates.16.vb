@@ -334,9 +334,12 @@ Partial Public Class frmCalculates
             oRawDataSheet = Nothing
             objBook = Nothing
         Catch ex As Exception
-            ' Failures are only written to the console and the user sees no message. The Finally
-            ' block still restores the cursor.
+            ' Failures are written to the console and shown to the user. The Finally block still
+            ' restores the cursor.
             Console.Write(ex.Message)
+            moStatusBar.progressBar.Visible = False
+            moStatusBar.progressBar1.Visible = False
+            MessageBox.Show(ex.Message)
         Finally
             Me.Cursor = Cursors.Default
         End Try
