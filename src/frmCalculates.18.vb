@@ -354,6 +354,9 @@ Partial Public Class frmCalculates
         Catch ex As Exception
             ' A failure skips everything after it, including the save.
             Console.Write(ex.Message)
+            moStatusBar.progressBar.Visible = False
+            moStatusBar.progressBar1.Visible = False
+            MessageBox.Show(ex.Message)
         Finally
             If sOrigSort IsNot Nothing Then
                 mdvPresentationData.RowFilter = sOrigFilter
