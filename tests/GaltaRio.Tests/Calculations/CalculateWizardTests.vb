@@ -1,3 +1,4 @@
+Imports System.Reflection
 Imports GaltaRio.DI_UserInterface
 Imports GaltaRio.Lib.DI_LibDAL.UserSelection
 Imports Xunit
@@ -28,6 +29,29 @@ Namespace Calculations
                         Assert.StartsWith(sNames(iType - 1) & " - ", oForm.Text)
                     End Using
                 Next
+            Finally
+                [Global].goUserPreference.UserSelection = oSaved
+            End Try
+        End Sub
+
+        <Fact>
+        Public Sub FormulaTakesAnOperatorAtTheCaretBeforeItsLastSpace()
+            Program.Start()
+            Dim oSaved As UserSelection = [Global].goUserPreference.UserSelection
+            Dim oPreference = NewPreference("7,4", "1,2,3,4")
+            [Global].goUserPreference.UserSelection = oPreference.UserSelection
+            [Global].goDIDataView = NewDataView(oPreference)
+            Try
+                Using oForm As New frmCalculates()
+                    oForm.Show()
+                    oForm.lstCalculate.SelectedIndex = 5
+                    oForm.btnOk.PerformClick()
+                    ' "A - " as the minus button leaves it, the caret put back before the last space.
+                    oForm.txt6_1_Formula.Text = "A - "
+                    oForm.txt6_1_Formula.SelectionStart = 3
+                    GetType(ToolBar).GetMethod("OnButtonClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(oForm.tb6_1_Operator, {New ToolBarButtonClickEventArgs(oForm.tbbStartBracket)})
+                    Assert.Equal("A - (  ", oForm.txt6_1_Formula.Text)
+                End Using
             Finally
                 [Global].goUserPreference.UserSelection = oSaved
             End Try
