@@ -149,7 +149,7 @@ Partial Public Class frmDataFilters
         ' those tags.
         SetIndicatorDataValueGrid()
 
-        If [Global].goUserPreference.UserSelection.DataViewFilters.ShowSubgroupByIndicator = True Then
+        If [Global].goUserPreference.UserSelection.DataViewFilters.IndicatorDataValueFilters.ShowIUS = True Then
             Me.btnShowInd.Tag = Button.SHOW
             Me.btnShowInd.Image = Image.FromFile([Global].gsFldrCommonImages & "IUS_down.png")
         Else
