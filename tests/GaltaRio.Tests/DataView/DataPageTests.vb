@@ -24,6 +24,78 @@ Namespace DataView
         End Sub
 
         ''' <summary>
+        ''' In the sort dialog two neighbouring sort fields chosen together and moved down both go one
+        ''' place down, so the field below them comes first.
+        ''' </summary>
+        <Fact>
+        Public Sub SortDialogMovesTwoChosenFieldsDownTogether()
+            Dim oPage As frmData = OpenPage()
+            Dim sSort As String = Nothing
+            Try
+                [Global].goUserPreference.DataView.SortFields = "Area_Name ASC,TimePeriod ASC,Indicator_Name ASC"
+                Assert.Equal(1, Gallery.GalleryFormTests.Answer(Of frmDataSort)(
+                    Sub(f)
+                        f.lstSortSel.Items(0).Selected = True
+                        f.lstSortSel.Items(1).Selected = True
+                        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(f.btnSortDown, {EventArgs.Empty})
+                        f.btnOk.PerformClick()
+                    End Sub,
+                    Sub() oPage.DI5_ToolBar1_ButtonClicked(GaltaRio.UC.DI_UCToolbarControl.ButtonTypes.Sort)))
+                sSort = [Global].goUserPreference.DataView.SortFields
+            Finally
+                [Global].goUserPreference.DataView.SortFields = String.Empty
+            End Try
+            Assert.Equal("Indicator_Name ASC,Area_Name ASC,TimePeriod ASC", sSort)
+        End Sub
+
+        ''' <summary>
+        ''' Cancelling the filter dialog sets each toggle back from its own saved setting: the
+        ''' subgroup toggle from subgroups by indicator, the IUS toggle from the IUS setting.
+        ''' </summary>
+        <Fact>
+        Public Sub CancelledFiltersSetEachToggleFromItsOwnSetting()
+            Dim oPage As frmData = OpenPage()
+            Dim sSubgroup As String = Nothing
+            Dim sIUS As String = Nothing
+            With [Global].goUserPreference.UserSelection.DataViewFilters
+                Dim bUnit As Boolean = .ShowUnitByIndicator
+                Dim bSubgroup As Boolean = .ShowSubgroupByIndicator
+                Dim bIUS As Boolean = .IndicatorDataValueFilters.ShowIUS
+                .ShowUnitByIndicator = True
+                .ShowSubgroupByIndicator = False
+                .IndicatorDataValueFilters.ShowIUS = True
+                Try
+                    Assert.Equal(1, Gallery.GalleryFormTests.Answer(Of frmDataFilters)(
+                        Sub(f)
+                            f.btnCancel.PerformClick()
+                            sSubgroup = f.btnSubgroup.Tag.ToString()
+                            sIUS = f.btnShowInd.Tag.ToString()
+                        End Sub,
+                        Sub() oPage.DI5_ToolBar1_ButtonClicked(GaltaRio.UC.DI_UCToolbarControl.ButtonTypes.Filter)))
+                Finally
+                    .ShowUnitByIndicator = bUnit
+                    .ShowSubgroupByIndicator = bSubgroup
+                    .IndicatorDataValueFilters.ShowIUS = bIUS
+                End Try
+            End With
+            Assert.Equal("HIDE", sSubgroup)
+            Assert.Equal("SHOW", sIUS)
+        End Sub
+
+        Private Shared Function OpenPage() As frmData
+            Program.Start()
+            With [Global].goUserPreference.UserSelection
+                .ShowIUS = True
+                .IndicatorNIds = "4,5,6"
+                .AreaNIds = "1,2,3,4"
+                .TimePeriodNIds = "3,4"
+                .UserSelectionChanged = True
+            End With
+            [Global].goFrmMain.ShowRequiredPage("frmData")
+            Return [Global].GetfrmDataFromMdiChildForm()
+        End Function
+
+        ''' <summary>
         ''' Sidebar special mode (D23) opens the presentation named on the command line; a path with
         ''' spaces comes in quoted, and frmData_Load only finds the file without the quotes.
         ''' </summary>
