@@ -390,7 +390,7 @@ Partial Public Class frmGallery
                 End If
 
                 fileInfo = New FileInfo(itm.Value)
-                listViewItem.SubItems.Add(New ListViewItem.ListViewSubItem(listViewItem, fileInfo.LastWriteTime.ToString("dd-MM-yyyy hh:mm")))
+                listViewItem.SubItems.Add(New ListViewItem.ListViewSubItem(listViewItem, fileInfo.LastWriteTime.ToString("dd-MM-yyyy HH:mm")))
                 listViewItem.SubItems.Add(New ListViewItem.ListViewSubItem(listViewItem, DILanguage.GetLanguageString("Open"), Color.Blue, Color.White, Me.Font))
                 ' Edit and SaveAs are offered only for .xls presentations, so other rows end
                 ' after the Open column.
