@@ -480,9 +480,8 @@ Public Class frmGalleryOpenPresentation
         Try
             If ExlFile.ToLower.EndsWith(".xls") Then
 
-                goExcel.ExcelApp.Visible = False
-
                 If Not (goExcel Is Nothing OrElse goExcel.ExcelApp Is Nothing) Then
+                    goExcel.ExcelApp.Visible = False
 
                     For Each wbookObj In goExcel.ExcelApp.Workbooks
                         wbookObj.Close(SaveChanges:=True)
