@@ -92,8 +92,8 @@ Partial Public Class frmGallery
 
             ' The thumbnail sits next to the workbook under the same name, with
             ' THUMBNAIL_EXTENSION in place of ".xls".
-            sPresThumbFilePath = presentationPath.Replace(".xls", THUMBNAIL_EXTENSION)
-            sSavedPresThumbFilePath = sSaveFilePath.Replace(".xls", THUMBNAIL_EXTENSION)
+            sPresThumbFilePath = Path.ChangeExtension(presentationPath, THUMBNAIL_EXTENSION)
+            sSavedPresThumbFilePath = Path.ChangeExtension(sSaveFilePath, THUMBNAIL_EXTENSION)
 
             If File.Exists(sPresThumbFilePath) Then
                 File.Copy(sPresThumbFilePath, sSavedPresThumbFilePath, True)
@@ -138,7 +138,7 @@ Partial Public Class frmGallery
 
         If Not presPath.EndsWith(sSuffix) Then
             If Not presPath.EndsWith(sSuffix.ToLower) Then
-                sReturnPath = presPath.Replace(".xls", " " & sSuffix)
+                sReturnPath = Path.Combine(Path.GetDirectoryName(presPath), Path.GetFileName(presPath).Replace(".xls", " " & sSuffix))
             Else
                 sReturnPath = presPath
             End If
