@@ -407,7 +407,7 @@ Partial Public Class frmGallery
                 CreateMHT(GallPresPath, mhtFolder)
                 ' Workbook thumbnails sit beside the source workbook, where CreateThumbnail writes
                 ' them.
-                thumbNailPath = presPath.Replace(".xls", THUMBNAIL_EXTENSION)
+                thumbNailPath = Path.ChangeExtension(presPath, THUMBNAIL_EXTENSION)
             Else
                 If IsDIBook(presPath) Then
                     thumbNailPath = GetDiBookThumbnailImagePath(presPath)
