@@ -207,9 +207,9 @@ Partial Public Class frmGallery
         Dim itemIndex As Integer = -1
         Dim controlNodeKey As String = "Pic"
         itemIndex = GetPresNIdUsingPresPath(presFullPath)
-        ' The thumbnail path is derived by swapping ".xls" for THUMBNAIL_EXTENSION. For
+        ' The thumbnail path is derived by swapping the extension for THUMBNAIL_EXTENSION. For
         ' example, "Report.xls" becomes "Report" followed by THUMBNAIL_EXTENSION.
-        thumbnailImagePath = presFullPath.Replace(".xls", THUMBNAIL_EXTENSION)
+        thumbnailImagePath = Path.ChangeExtension(presFullPath, THUMBNAIL_EXTENSION)
         If GalleryView = GalleryPresentationView.Tiles Then
             If itemIndex <> -1 Then
                 ' use current control name to find the control'
@@ -261,7 +261,7 @@ Partial Public Class frmGallery
             Dim thmbViewer As New UC.DI_UCThumbnailViewerControl.ThumbnailViewerControl
             SetNewThumbnailViewer(thmbViewer, presId, presPath)
             thmbViewer.PresentaionPath = presPath
-            Dim thumbnailPath As String = presPath.Replace(".xls", THUMBNAIL_EXTENSION)
+            Dim thumbnailPath As String = Path.ChangeExtension(presPath, THUMBNAIL_EXTENSION)
             thmbViewer.IsDIBookThumbnail = False
             thmbViewer.LoadThumbnailViewerControl(thumbnailPath, Path.GetFileNameWithoutExtension(presPath), False)
             rtlPnlTiles.Controls.Add(thmbViewer)
