@@ -325,7 +325,7 @@ Partial Public Class frmGallery
                     Else
                         ' A table, graph or map presentation is the .xls file beside its
                         ' thumbnail, with the same name.
-                        alist.Add(CType(ctrlTILE, ThumbnailViewerControl).ThumbnailImagePath.Replace(THUMBNAIL_EXTENSION, ".xls"))
+                        alist.Add(System.IO.Path.ChangeExtension(CType(ctrlTILE, ThumbnailViewerControl).ThumbnailImagePath, ".xls"))
                     End If
                 End If
             Next
