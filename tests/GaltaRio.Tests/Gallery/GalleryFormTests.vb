@@ -145,6 +145,34 @@ Namespace Gallery
         End Sub
 
         <Fact>
+        Public Sub DetailsViewGivesAnAfternoonSaveOnA24HourClock()
+            File.SetLastWriteTime(msPopulation, New DateTime(2020, 5, 4, 14, 5, 0))
+            Open()
+            Run("DI5_ToolBar1_ButtonClicked", ButtonTypes.btnDetail)
+            Assert.Equal("04-05-2020 14:05", moGallery.lsvDetails.Items(1).SubItems(1).Text)
+        End Sub
+
+        <Fact>
+        Public Sub GraphThumbnailHasTheConfiguredWidthAndHeight()
+            Dim sGraph As String = Path.Combine(msFolder, "Population - Graph.xls")
+            File.Copy(Path.Combine(SamplePresentation.Adaptation, "Bin", "Stock", "Graph", "GraphNonExcelTemplate.xls"), sGraph)
+            Dim oPreference As New GaltaRio.Lib.DI_LibBAL.UI.UserPreference.UserPreference(Path.Combine(SamplePresentation.Adaptation, "Language"))
+            oPreference.UserSelection.ShowIUS = True
+            oPreference.UserSelection.IndicatorNIds = "1"
+            oPreference.UserSelection.AreaNIds = "2,3,4"
+            oPreference.UserSelection.TimePeriodNIds = "1"
+            Dim oGraph As New GaltaRio.Lib.DI_LibBAL.UI.Presentations.Graph.GraphPresentation(New GaltaRio.Lib.DI_LibBAL.UI.DataViewPage.DIDataView(oPreference, [Global].goDIConnection, [Global].goDIQueries, "", ""), [Global].goDIConnection, [Global].goDIQueries, oPreference, msFolder, GaltaRio.Lib.DI_LibBAL.UI.Presentations.Table.PresentationOutputType.ExcelSpreadsheet)
+            oGraph.TablePresentation.XLSSheetIndex = 1
+            oGraph.GenerateGraph(msFolder, Path.GetFileName(sGraph))
+            GaltaRio.Lib.DI_LibBAL.UI.Presentations.Presentation.InsertSelectionSheet(oGraph, sGraph, GaltaRio.Lib.DI_LibBAL.UI.Presentations.Presentation.PresentationType.Graph)
+            Open()
+            Assert.True(CBool(Run("CreateThumbnail", sGraph, GaltaRio.Lib.DI_LibBAL.UI.Presentations.Presentation.PresentationType.Graph)))
+            Using oThumbnail As Image = Image.FromFile(Path.ChangeExtension(sGraph, ".jpg"))
+                Assert.Equal(New Size(160, 120), oThumbnail.Size)
+            End Using
+        End Sub
+
+        <Fact>
         Public Sub TileOpensItsPreviewWhosePresentOpensTheViewer()
             Open()
             Run("ucThumbnailViewer_Click", Tiles()(0))
