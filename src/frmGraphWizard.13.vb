@@ -219,6 +219,7 @@ Partial Public Class frmGraphWizard
                                     End If
                                     CreateThumbnail(strActiveBookName, dlgSaveAs.FileName, System.Drawing.Imaging.ImageFormat.Jpeg, 1, DiPresentationPageSetupControl1.CustomSize)
                                 Catch ex As Exception
+                                    ShowErrorMessage(ex)
                                 Finally
                                     Thread.CurrentThread.CurrentCulture = prevCulture
                                 End Try
