@@ -226,8 +226,7 @@ Partial Public Class frmGraphWizard
             If Not IsNothing(imageThumbnail) Then
                 Try
                     ' A failed delete is ignored and Save still attempts the write. Any other
-                    ' error in this method is swallowed, leaving no thumbnail and showing no
-                    ' message.
+                    ' error in this method goes to the caller.
                     If File.Exists(imageFilePath) = True Then
                         File.Delete(imageFilePath)
                     End If
@@ -240,7 +239,7 @@ Partial Public Class frmGraphWizard
                 End Try
             End If
         Catch ex As Exception
-
+            Throw
         End Try
 
     End Sub
