@@ -371,8 +371,11 @@ Partial Public Class frmGraphWizard
                 moSpreadsheet.GetLock()
                 ' SpreadsheetGear sheets are zero-based, while Excel's Sheets(1) above is
                 ' one-based. Both select the first sheet.
-                moSpreadsheet.ActiveWorkbook.Sheets(0).Select()
-                moSpreadsheet.ReleaseLock()
+                Try
+                    moSpreadsheet.ActiveWorkbook.Sheets(0).Select()
+                Finally
+                    moSpreadsheet.ReleaseLock()
+                End Try
             End If
         Catch ex As Exception
         Finally
@@ -508,16 +511,19 @@ Partial Public Class frmGraphWizard
 
     ''' <summary>
     ''' Takes the first shape on the active sheet as the chart. It throws if the sheet has no
-    ''' shapes, and the lock is then not released. The workbook is saved after each change.
+    ''' shapes, and the lock is still released. The workbook is saved after each change.
     ''' </summary>
     Private Sub UpdateChartType(ByVal charttype As SpreadsheetGear.Charts.ChartType)
         moSpreadsheet.GetLock()
+        Try
         Dim shapes As SpreadsheetGear.Shapes.IShapes = moSpreadsheet.ActiveWorksheet.Shapes
         Dim myChart As SpreadsheetGear.Charts.IChart
         myChart = shapes(0).Chart
         myChart.ChartType = charttype
         moSpreadsheet.ActiveWorkbook.Save()
-        moSpreadsheet.ReleaseLock()
+        Finally
+            moSpreadsheet.ReleaseLock()
+        End Try
     End Sub
 
 End Class
