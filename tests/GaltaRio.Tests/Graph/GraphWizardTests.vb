@@ -185,6 +185,20 @@ Namespace Graph
         End Sub
 
         <Fact>
+        Public Sub StepOneMovesTwoAdjacentRowFieldsDownTogether()
+            Dim oWizard As frmGraphWizard = Open()
+            oWizard.NvBar.diprop_SelectedItem = "1"
+            Dim sRows() As String = oWizard.lstRows.Items.Cast(Of ListViewItem)().Select(Function(i) CStr(i.Tag)).ToArray()
+            oWizard.lstRows.SelectedItems.Clear()
+            oWizard.lstRows.Items(0).Selected = True
+            oWizard.lstRows.Items(1).Selected = True
+            Run(oWizard, "btnRowSortDown_Click", Nothing, EventArgs.Empty)
+            Dim sMoved() As String = {sRows(2), sRows(0), sRows(1)}.Concat(sRows.Skip(3)).ToArray()
+            Assert.Equal(sMoved, oWizard.lstRows.Items.Cast(Of ListViewItem)().Select(Function(i) CStr(i.Tag)).ToArray())
+            Assert.Equal(sMoved, oWizard.GraphPresentation.TablePresentation.Fields.Rows.Cast(Of Object)().Select(Function(f) CStr(CallByName(f, "FieldID", CallType.Get))).ToArray())
+        End Sub
+
+        <Fact>
         Public Sub ToolbarChangesTheChartTypeAndTheDataLabels()
             Dim oWizard As frmGraphWizard = Open()
             Run(oWizard, "DI5_ToolBar1_ButtonClicked", ButtonTypes.GraphLine)
