@@ -377,6 +377,17 @@ Namespace Graph
         End Sub
 
         <Fact>
+        Public Sub SaveThatTheGalleryRefusesLeavesTheGraphUnsaved()
+            Dim oWizard As frmGraphWizard = Open()
+            Dim sTitle As String = oWizard.Text
+            ' The folder and the name together may not be longer than 215 characters.
+            Dim sSaved As String = Path.Combine(msFolder, New String("R"c, 216 - msFolder.Length) & ".xls")
+            Assert.Equal(1, Answer(Sub() Run(oWizard, "lnlSave_LinkClicked", Nothing, Nothing), file:=sSaved))
+            Assert.Equal(sTitle, oWizard.Text)
+            Assert.False(File.Exists(sSaved))
+        End Sub
+
+        <Fact>
         Public Sub SavedGraphOpensForEditOnItsOwnWorkbook()
             Dim sSaved As String = OpenSaved(Presentation.WizardMode.Edit)
             Assert.Equal(Path.GetFullPath(sSaved), Book(moWizard).FullName)
