@@ -157,19 +157,22 @@ Partial Public Class frmTable1
 
         ' Expects the drag to carry a ListView's SelectedItems. Only the first data format is
         ' read.
-        Dim columns As ListView.SelectedListViewItemCollection = DirectCast(e.Data.GetData(e.Data.GetFormats()(0), True), System.Windows.Forms.ListView.SelectedListViewItemCollection)
+        Dim columns As ListView.SelectedListViewItemCollection = TryCast(e.Data.GetData(e.Data.GetFormats()(0), True), System.Windows.Forms.ListView.SelectedListViewItemCollection)
+        If IsNothing(columns) Then Exit Sub
 
         MoveItemsToRows(columns)
     End Sub
 
     Private Sub lstColumns_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles lstColumns.DragDrop
-        Dim columns As ListView.SelectedListViewItemCollection = DirectCast(e.Data.GetData(e.Data.GetFormats()(0), True), System.Windows.Forms.ListView.SelectedListViewItemCollection)
+        Dim columns As ListView.SelectedListViewItemCollection = TryCast(e.Data.GetData(e.Data.GetFormats()(0), True), System.Windows.Forms.ListView.SelectedListViewItemCollection)
+        If IsNothing(columns) Then Exit Sub
 
         MoveItemsToColumns(columns)
     End Sub
 
     Private Sub lstAvl_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles lstAvl.DragDrop
-        Dim columns As ListView.SelectedListViewItemCollection = DirectCast(e.Data.GetData(e.Data.GetFormats()(0), True), System.Windows.Forms.ListView.SelectedListViewItemCollection)
+        Dim columns As ListView.SelectedListViewItemCollection = TryCast(e.Data.GetData(e.Data.GetFormats()(0), True), System.Windows.Forms.ListView.SelectedListViewItemCollection)
+        If IsNothing(columns) Then Exit Sub
 
         MoveItemsToAvailable(columns)
     End Sub
