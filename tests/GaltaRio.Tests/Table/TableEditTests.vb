@@ -32,6 +32,52 @@ Namespace Table
         End Sub
 
         <Fact>
+        Public Sub RowsMoveDownTakesTwoNeighbouringRowsDownTogether()
+            OpenRowsPopup(Sub(p)
+                              Dim asTags As String() = RowTags(p)
+                              p.lstRows.Items(0).Selected = True
+                              p.lstRows.Items(1).Selected = True
+                              Run(p, "btnRowSortDown_Click", p, EventArgs.Empty)
+                              Dim asMoved As String() = {asTags(2), asTags(0), asTags(1)}.Concat(asTags.Skip(3)).ToArray()
+                              Assert.Equal(asMoved, RowTags(p))
+                              Assert.Equal(asMoved, p.TablePresentation.Fields.Rows.Select(Function(r) r.FieldID).ToArray())
+                          End Sub)
+        End Sub
+
+        <Fact>
+        Public Sub RowDoubleClickTakesTheFieldOutOfTheGroupByList()
+            OpenRowsPopup(Sub(p)
+                              Dim sTag As String = RowTags(p)(0)
+                              p.lstRows.Items(0).Selected = True
+                              Run(p, "lstRows_DoubleClick", p, EventArgs.Empty)
+                              Assert.DoesNotContain(sTag, RowTags(p))
+                              Assert.Contains(sTag, p.TablePresentation.Fields.Available.Select(Function(r) r.FieldID))
+                              Assert.DoesNotContain(sTag, CType(p.cmbRowsList.DataSource, DataTable).Rows.Cast(Of DataRow)().Select(Function(r) r("FIELDID").ToString()))
+                          End Sub)
+        End Sub
+
+        ''' <summary>Opens the Rows and columns popup on the shown table, runs check on it, then cancels it.</summary>
+        Private Shared Sub OpenRowsPopup(ByVal check As Action(Of frmTable1))
+            OpenTable(Sub(f)
+                          Dim bDone As Boolean = False
+                          Gallery.GalleryFormTests.Answer(Of frmTable1)(Sub(p)
+                                                                             If p Is f OrElse bDone Then Return
+                                                                             bDone = True
+                                                                             Try
+                                                                                 check(p)
+                                                                             Finally
+                                                                                 Run(p, "btnCancel_Click", p, EventArgs.Empty)
+                                                                             End Try
+                                                                         End Sub, Sub() Run(f, "xptbsRowsColumns_Click", f, EventArgs.Empty))
+                          Assert.True(bDone)
+                      End Sub)
+        End Sub
+
+        Private Shared Function RowTags(ByVal popup As frmTable1) As String()
+            Return popup.lstRows.Items.Cast(Of ListViewItem)().Select(Function(i) i.Tag.ToString()).ToArray()
+        End Function
+
+        <Fact>
         Public Sub SaveAsPngWritesAPictureOfTheTablesSize()
             Dim sImage As String = Path.Combine(msFolder, "Population.png")
             Dim oTable As Size
