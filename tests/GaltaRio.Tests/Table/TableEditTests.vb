@@ -45,6 +45,21 @@ Namespace Table
         End Sub
 
         <Fact>
+        Public Sub SortOrderMoveDownTakesTwoNeighbouringFieldsDownTogether()
+            OpenRowsPopup(Sub(p)
+                              ' As the wizard's table options step shows the sort order.
+                              Run(p, "InitiateStep4")
+                              Dim asTags As String() = p.lstRowsSortSel.Items.Cast(Of ListViewItem)().Select(Function(i) i.Tag.ToString()).ToArray()
+                              p.lstRowsSortSel.Items(0).Selected = True
+                              p.lstRowsSortSel.Items(1).Selected = True
+                              Run(p, "btnRowsSortSelMoveDown_Click", p, EventArgs.Empty)
+                              Dim asMoved As String() = {asTags(2), asTags(0), asTags(1)}.Concat(asTags.Skip(3)).ToArray()
+                              Assert.Equal(asMoved, p.lstRowsSortSel.Items.Cast(Of ListViewItem)().Select(Function(i) i.Tag.ToString()).ToArray())
+                              Assert.Equal(asMoved, p.TablePresentation.Fields.Sort.Select(Function(r) r.FieldID).ToArray())
+                          End Sub)
+        End Sub
+
+        <Fact>
         Public Sub RowDoubleClickTakesTheFieldOutOfTheGroupByList()
             OpenRowsPopup(Sub(p)
                               Dim sTag As String = RowTags(p)(0)
