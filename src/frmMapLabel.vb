@@ -1276,7 +1276,10 @@ Public Class frmMapLabel
             ' The current style is read before Clear, because Clear drops the selection. It is
             ' then looked up by name in the new list, and the first entry is used when the new
             ' font lacks that style.
-            Dim oFont As FontStyle = CType([Enum].Parse(GetType(FontStyle), cboFontStyle.SelectedItem.ToString(), True), FontStyle)
+            Dim oFont As FontStyle = FontStyle.Regular
+            If Not IsNothing(cboFontStyle.SelectedItem) Then
+                oFont = CType([Enum].Parse(GetType(FontStyle), cboFontStyle.SelectedItem.ToString(), True), FontStyle)
+            End If
 
             cboFontStyle.Items.Clear()
             For Each dtr As DataRow In dtFonts.Rows
