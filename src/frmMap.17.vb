@@ -156,7 +156,7 @@ Partial Public Class frmMap
                             mi_ActiveLayer = mo_Map.Layers.LayerIndex(lnd.Tag.ToString())
                             With lMapLayer
                                 Select Case .LayerType
-                                    Case 1, 3, 5 'Single Layer
+                                    Case 0, 1, 2, 3, 4, 5 'Single Layer
                                         mnuLabelSettings.Enabled = True
                                         mnuLayerSettings.Enabled = False
                                         mnuCFLEdit.Enabled = False
@@ -189,7 +189,7 @@ Partial Public Class frmMap
             With mo_Map.Layers(mi_ActiveLayer)
 
                 Select Case .LayerType
-                    Case 1, 3, 5 'Single Layer
+                    Case 0, 1, 2, 3, 4, 5 'Single Layer
                         mnuLabelSettings.Enabled = True
                         mnuLayerSettings.Enabled = False
                         mnuDelete.Enabled = False
