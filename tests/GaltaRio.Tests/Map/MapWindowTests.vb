@@ -67,6 +67,21 @@ Namespace Map
         End Sub
 
         <Fact>
+        Public Sub ZoomBoxStaysAtThePressPointWhenTheDragComesBackPastIt()
+            Dim oForm As frmMap = OpenWindow()
+            Try
+                Dim oAction As FieldInfo = GetType(frmMap).GetField("meMapAction", BindingFlags.Instance Or BindingFlags.NonPublic)
+                oAction.SetValue(oForm, [Enum].ToObject(oAction.FieldType, 1))
+                Mouse(oForm, "OnMouseDown", 100, 80)
+                Mouse(oForm, "OnMouseMove", 40, 30)
+                Mouse(oForm, "OnMouseMove", 150, 120)
+                Assert.Equal(New Rectangle(100, 80, 50, 40), oForm.lblDrag.Bounds)
+            Finally
+                oForm.Dispose()
+            End Try
+        End Sub
+
+        <Fact>
         Public Sub GalleryEditOpensTheSavedMapWithItsToolsAndFinishSavesOverIt()
             Dim oSaved As GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map.Map = NewMap()
             Dim sBook As String = oSaved.GeneratePresentation(Path.Combine(Folder, "Temp"))
