@@ -248,9 +248,9 @@ Partial Public Class frmMap
                     ' Orientation values other than 1 or 2 leave the control's orientation
                     ' unchanged.
                     If goExcel.ExcelApp.ActiveSheet.PageSetup.Orientation = 1 Then
-                        Me.DiPresentationPageSetupControl1.PageOrientation = GaltaRio.UC.DI_UCPresentationPageSetupControl.Orientation.LANDSCAPE
-                    ElseIf goExcel.ExcelApp.ActiveSheet.PageSetup.Orientation = 2 Then
                         Me.DiPresentationPageSetupControl1.PageOrientation = GaltaRio.UC.DI_UCPresentationPageSetupControl.Orientation.PORTRAIT
+                    ElseIf goExcel.ExcelApp.ActiveSheet.PageSetup.Orientation = 2 Then
+                        Me.DiPresentationPageSetupControl1.PageOrientation = GaltaRio.UC.DI_UCPresentationPageSetupControl.Orientation.LANDSCAPE
                     End If
 
                     ' Both branches force a custom page size equal to the adaptation's

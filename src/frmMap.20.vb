@@ -64,12 +64,12 @@ Partial Public Class frmMap
 
                 End Try
 
-                ' On the embedded Excel path, an orientation value of 0 selects landscape and any
-                ' other value selects portrait.
+                ' On the embedded Excel path, an orientation value of 0 selects portrait and any
+                ' other value selects landscape.
                 If Me.DiPresentationPageSetupControl1.PageOrientation = 0 Then
-                    goExcel.ExcelApp.ActiveSheet.PageSetup.Orientation = Excel.XlPageOrientation.xlLandscape
-                Else
                     goExcel.ExcelApp.ActiveSheet.PageSetup.Orientation = Excel.XlPageOrientation.xlPortrait
+                Else
+                    goExcel.ExcelApp.ActiveSheet.PageSetup.Orientation = Excel.XlPageOrientation.xlLandscape
                 End If
 
                 If Me.DiPresentationPageSetupControl1.FitToPage Then
