@@ -291,6 +291,7 @@ Partial Public Class frmGraphWizard
                     ' The workbook set is locked while page setup is read from the embedded
                     ' workbook.
                     moSpreadsheet.GetLock()
+                    Try
                     Dim aPageSetup As SpreadsheetGear.IPageSetup
                     DiPresentationPageSetupControl1.FitToPage = moSpreadsheet.ActiveWorksheet.PageSetup.FitToPages
                     aPageSetup = moSpreadsheet.ActiveWorksheet.PageSetup
@@ -302,7 +303,9 @@ Partial Public Class frmGraphWizard
                     Else
                         DiPresentationPageSetupControl1.PageOrientation = DI_UCPresentationPageSetupControl.Orientation.Landscape
                     End If
-                    moSpreadsheet.ReleaseLock()
+                    Finally
+                        moSpreadsheet.ReleaseLock()
+                    End Try
                 End If
                 SetPageSetupInLibrary()
                 DiPresentationPageSetupControl1.LoadDIPresentationPageSetupControl()
@@ -453,6 +456,7 @@ Partial Public Class frmGraphWizard
             Else
 
                 moSpreadsheet.GetLock()
+                Try
                 lsFilePath = moSpreadsheet.ActiveWorkbook.FullName
 
                 GraphPresentation.TablePresentation.UserPreference.UserSelection.UpdateGIdsFromNIds(_DbConnection, _DbQuery)
@@ -461,7 +465,9 @@ Partial Public Class frmGraphWizard
                     Presentation.SaveToSidebar(gsFldrSidebar, lsFilePath, lsFileName, Presentation.PresentationType.Graph)
                     MessageBoxControl.ShowCustomMsg(DILanguage.GetLanguageString("DONE"), Msg_IconType.ICO_WARNING)
                 End If
-                moSpreadsheet.ReleaseLock()
+                Finally
+                    moSpreadsheet.ReleaseLock()
+                End Try
 
             End If
 
