@@ -1,4 +1,0 @@
-Partial Class frmProperties
-    Inherits UC.DI_UCRTLControl.RTLForm
-
-End Class
