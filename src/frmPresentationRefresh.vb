@@ -177,7 +177,7 @@ Public Class frmPresentationRefresh
     Dim UpdatePresentationDb As New GalleryDBBuild
     Dim msMaskFolder As String = Path.Combine(gsFldrFileTemplates, "Metadata\Mask")
 
-    ' Issue 1371 - Preserve Dimension of saved graph
+    ' Preserve Dimension of saved graph
     Dim ImageAspectRatio As Single = 1
 
     ' To define which save functionality is getting called. Appropriate Dialogs to be called according to save type
@@ -316,7 +316,6 @@ Public Class frmPresentationRefresh
                 strSQL = _DbQuery.Area.GetAreaByAreaLevel(strAreaLevel)
                 Dim dt As DataTable = _DbConnection.ExecuteDataTable(strSQL)
 
-                ' Issue 710 [ID: 1382]
                 Dim AreaWild As DataRow = dt.NewRow()
                 ' The primary key on Area_NId lets RefreshPresentation look areas up with
                 ' Rows.Find.
@@ -871,7 +870,7 @@ Public Class frmPresentationRefresh
                         ' new name is derived from the last one.
                         strPresentationFileName = System.IO.Path.GetFileName(strPresentationFileName)
 
-                        RefreshedPresentationIndicatorName = String.Empty ' Issue 1809
+                        RefreshedPresentationIndicatorName = String.Empty
                         Me.AreaNId = item.Key.ToString
                         ' Error in renaming of report/gallery items
                         If strPresentationFileName.ToLower.Contains(RefreshedPresentationAreaName.ToLower) Then
@@ -984,7 +983,7 @@ Public Class frmPresentationRefresh
                         strPresentationFileName = System.IO.Path.GetFileName(strPresentationFileName)
 
 
-                        RefreshedPresentationAreaName = String.Empty ' Issue 1809
+                        RefreshedPresentationAreaName = String.Empty
                         Me.IndicatorNId = item.Key.ToString
 
                         ' Error in renaming of report/gallery items
@@ -1124,11 +1123,10 @@ Public Class frmPresentationRefresh
 
         Dim culture As CultureInfo = Thread.CurrentThread.CurrentCulture
         Dim presentationType As Presentation.PresentationType
-        Dim RefreshedPresentationPath As String = String.Empty ' Issue #3426
+        Dim RefreshedPresentationPath As String = String.Empty
         Dim Presentation_InitializeComplete As Boolean = False
-        Dim ReplacePresentation As Boolean = True ' Issue #3426
+        Dim ReplacePresentation As Boolean = True
 
-        ' Issue #3426
         presentationType = Presentation.GetPresentationType(ImageInfo(presentaionIndex, 0))
         ' The file type comes from the file name. The settings come from the serialized text
         ' stored in the file, and empty text skips every step below.
@@ -1144,12 +1142,11 @@ Public Class frmPresentationRefresh
                     TP = Table.TablePresentation.LoadFromSerializeText(serializedText, _DbConnection, _DbQuery)
 
                     ' created to hold the old Area NId.
-                    If Me.AreaNId.Length > 0 AndAlso Convert.ToInt32(Me.AreaNId) > 0 Then ' issue 2760
+                    If Me.AreaNId.Length > 0 AndAlso Convert.ToInt32(Me.AreaNId) > 0 Then
                         Dim intAreaAlternateKeyFromDataview As Integer = -1
                         Dim AreaName As String = String.Empty
                         'Fill Area Name 
                         If Not IsNothing(cmbArea.DataSource) Then
-                            ' issue 776/1473
                             ' Get Area Name from drop down by Special Area NId 
                             intAreaAlternateKeyFromDataview = CType(Me.cmbArea.DataSource, DataTable).Rows.IndexOf(CType(Me.cmbArea.DataSource, DataTable).Rows.Find(TP.UserPreference.UserSelection.AreaNIds))
                             If intAreaAlternateKeyFromDataview > -1 Then
@@ -1168,7 +1165,6 @@ Public Class frmPresentationRefresh
 
                     If Presentation_InitializeComplete Then
 
-                        ' Issue #3426
                         TP.Title = String.Empty
                         ' With Title and Subtitle emptied, SetTitleAndSubtitle builds them
                         ' from the new selection instead of keeping the saved text.
@@ -1179,12 +1175,11 @@ Public Class frmPresentationRefresh
                 Case Presentation.PresentationType.Graph
 
                     GP = Graph.GraphPresentation.LoadFromSerializeText(serializedText, _DbConnection, _DbQuery)
-                    If Me.AreaNId.Length > 0 AndAlso Convert.ToInt32(Me.AreaNId) > 0 Then ' issue 2760
+                    If Me.AreaNId.Length > 0 AndAlso Convert.ToInt32(Me.AreaNId) > 0 Then
                         Dim intAreaAlternateKeyFromDataview As Integer = -1
                         Dim AreaName As String = String.Empty
                         'Fill Area Name 
                         If Not IsNothing(cmbArea.DataSource) Then
-                            ' issue 776/1473
                             ' Get Area Name from drop down by Special Area NId 
                             intAreaAlternateKeyFromDataview = CType(Me.cmbArea.DataSource, DataTable).Rows.IndexOf(CType(Me.cmbArea.DataSource, DataTable).Rows.Find(GP.TablePresentation.UserPreference.UserSelection.AreaNIds))
                             If intAreaAlternateKeyFromDataview > -1 Then
@@ -1198,7 +1193,6 @@ Public Class frmPresentationRefresh
 
 
                     If Presentation_InitializeComplete Then
-                        ' Issue #3426
                         GP.TablePresentation.HideTitleSubtitleRows = True
                         GP.TablePresentation.Title = String.Empty
                         GP.TablePresentation.Subtitle = String.Empty
@@ -1210,14 +1204,13 @@ Public Class frmPresentationRefresh
 
                     CurrentMap = Map.Map.LoadFromSerializeText(_DbConnection, _DbQuery, serializedText, MaskFolderPath, gsLanguageFilePath)
 
-                    ' Issue #3927
                     'To avoid excel application opening, when generating a report.
                     CurrentMap.UserPreference.General.ShowExcel = _DbUserPreference.General.ShowExcel
                     UpdateUserSelection(CurrentMap.UserPreference.UserSelection)
                     ' The map gets a data view built on the updated user preference, so it
                     ' draws the new selection.
                     CurrentMap.DIDataView = New GaltaRio.Lib.DI_LibBAL.UI.DataViewPage.DIDataView(CurrentMap.UserPreference, _
-                    _DbConnection, _DbQuery, MaskFolderPath, String.Empty)  ' issue 2740
+                    _DbConnection, _DbQuery, MaskFolderPath, String.Empty)
 
                     CurrentMap.SetDBConnection(_DbConnection, _DbQuery)
                     Try
@@ -1236,7 +1229,6 @@ Public Class frmPresentationRefresh
             Dim presentationDirectoryPath As String = String.Empty
             Dim presentationFileName As String = String.Empty
 
-            ' Issue #3490.
             Select Case presentationType
 
                 Case Presentation.PresentationType.Table
@@ -1251,7 +1243,7 @@ Public Class frmPresentationRefresh
 
                     ' The output name is the base name plus the year, month, day, hour, minute
                     ' and millisecond, not padded and not separated.
-                    RefreshedGalleryPresentationPath = TP.GeneratePresentation(outputFolder, presentationFileName) ' Issue #3426
+                    RefreshedGalleryPresentationPath = TP.GeneratePresentation(outputFolder, presentationFileName)
 
                     presentationDirectoryPath = Path.Combine(outputFolder, RefreshedGalleryPresentationPath)
                     Try
@@ -1300,7 +1292,7 @@ Public Class frmPresentationRefresh
                                 GP.Height = 600
                                 GP.Width = 800
 
-                                'Issue #3490 - Creating an instance of Chart using COM leave serveral Excel hung Process
+                                ' Creating an instance of Chart using COM leave serveral Excel hung Process
                                 ' Uses SpreadSheet Gear
                                 GP.CreateChartAndSetDataRange(presentationDirectoryPath)
                                 GP.UpdateTitle(presentationDirectoryPath)
@@ -1313,7 +1305,6 @@ Public Class frmPresentationRefresh
                                 Thread.CurrentThread.CurrentCulture = New CultureInfo("en-US")
 
                                 If Not IsNothing(goExcel) Then
-                                    ' issue 772
                                     clsExcel.DefineChartRange(goExcel, presentationDirectoryPath, GP.TablePresentation.ChartType, GP.TablePresentation.Title, GP.TablePresentation.Subtitle, 0, GP.TablePresentation.DataTableRowCount, LanguageString.GRAPH, ImageInfo(presentaionIndex, 0))
                                 End If
 
@@ -1379,7 +1370,7 @@ Public Class frmPresentationRefresh
                     presentationDirectoryPath = CurrentMap.GeneratePresentation(outputFolder)
 
                     If Not String.IsNullOrEmpty(presentationDirectoryPath) Then
-                        ' Issue 1371 - Preserve Dimension of saved graph
+                        ' Preserve Dimension of saved graph
                         ImageAspectRatio = CurrentMap.Width / CurrentMap.Height
                         Try
                             Thread.CurrentThread.CurrentCulture = New CultureInfo("en-US")
@@ -1389,7 +1380,6 @@ Public Class frmPresentationRefresh
                         Finally
                             Thread.CurrentThread.CurrentCulture = culture
                         End Try
-                        'issue #5637
                         If Not _DbUserPreference.General.ShowExcel Then
 
                             ImageFileName = System.IO.Path.GetFileNameWithoutExtension(ImageInfo(presentaionIndex, 0)) & _
@@ -1412,7 +1402,6 @@ Public Class frmPresentationRefresh
                 ' COMException, or when the map produced no file. Nothing is then copied into
                 ' the gallery.
                 If ReplacePresentation Then
-                    'issue #4778
                     If _DbUserPreference.General.ShowExcel Then
                         ' Excel's open copy of the workbook is closed before
                         ' SavePresentationIntoGallery copies the temp file.
@@ -1428,7 +1417,6 @@ Public Class frmPresentationRefresh
                 ' Only report refreshes put the new image back into the report sheet. The
                 ' ShowExcel preference decides whether Excel or SpreadsheetGear renders it.
                 If RefreshFileType = [Global].ReplicateType.Report AndAlso Not String.IsNullOrEmpty(RefreshedPresentationPath) Then
-                    'issue #4778
                     If goUserPreference.General.ShowExcel Then
                         CopyExcelObjects(RefreshedPresentationPath, _
                     presentationType, Path.GetDirectoryName(ImageInfo(presentaionIndex, 0)), presentaionIndex)
@@ -1519,7 +1507,6 @@ Public Class frmPresentationRefresh
 
                 goExcel.ExcelApp.Workbooks.Open(NewPresentationFilePath)
                 If PresentationType = Presentation.PresentationType.Table Then
-                    ' Issue 1001
                     Me.SelectAllOnSheet()
                     ' The box is first made square using its larger side (400x250 becomes
                     ' 400x400). SaveClipBoardImage then fits the clipboard bitmap inside it: a
@@ -1670,7 +1657,7 @@ Public Class frmPresentationRefresh
     Private Sub SelectAllOnSheet()
 
         Try
-            ' Retained old method, Issue 1001
+            ' Retained old method
             goExcel.ExcelApp.Worksheets(1).Select()
 
             Dim KiFC_LastColumn As String
@@ -2173,7 +2160,7 @@ Public Class frmPresentationRefresh
         Try
             ' Only a positive AreaNId replaces the saved area. The sentinel rows -1, -2 and -3
             ' from FillArea, and an empty string, leave the presentation's own area as it is.
-            If Me.AreaNId.Length > 0 AndAlso Convert.ToInt32(Me.AreaNId) > 0 Then ' issue 2760
+            If Me.AreaNId.Length > 0 AndAlso Convert.ToInt32(Me.AreaNId) > 0 Then
                 userSelection.AreaNIds = Me.AreaNId
 
                 Dim dTable As DataTable = CType(cmbArea.DataSource, DataTable)
@@ -2337,7 +2324,6 @@ Public Class frmPresentationRefresh
                                 ' The area name is passed as the prefix that
                                 ' SavePresentationIntoGallery puts into the new file name.
                                 ArearefreshedPresentationPath = RefreshPresentation(0, msFldrTemp, item.Value.ToString)
-                                'issue #4778
                                 Try
                                     Thread.CurrentThread.CurrentCulture = New CultureInfo("en-US")
                                     If goUserPreference.General.ShowExcel AndAlso goExcel.ExcelApp.Workbooks.Count > 0 Then
@@ -2390,7 +2376,6 @@ Public Class frmPresentationRefresh
                                 Me.RefreshedPresentationIndicatorName = item.Value
                                 Application.DoEvents()
                                 IUSrefreshedPresentationPath = RefreshPresentation(0, msFldrTemp, item.Value.ToString)
-                                'issue #4778
                                 Try
                                     Thread.CurrentThread.CurrentCulture = New CultureInfo("en-US")
                                     If goUserPreference.General.ShowExcel AndAlso goExcel.ExcelApp.Workbooks.Count > 0 Then
@@ -2487,7 +2472,7 @@ Public Class frmPresentationRefresh
             iImageWidth = CType(sgRange.Width, Int32)
             iImageHeight = CType(sgRange.Height, Int32)
             moSpreadSheet.ReleaseLock()
-            ' Issue 1673 - image width 75
+            ' image width 75
             ImageThumbnail = ImageThumnail.GetThumbnailImage(75, 75, abort, IntPtr)
             ImageThumbnail.Save(
                     Path.Combine(
@@ -2629,7 +2614,6 @@ Public Class frmPresentationRefresh
                 SelectedIndicatorArray = DICommon.SplitString(selected, "_{#}_")
                 ' The restored NId also becomes IndicatorNId.
                 IndicatorNId = SelectedIndicatorArray(0)
-                ' Issue 1678
                 Me.cmbIUS.Text = SelectedIndicatorArray(1)
                 Me.cmbIUS.Value = CType(SelectedIndicatorArray(0), Integer)
                 Me.cmbIUS.Rows.Band.Columns("IUSNId").Hidden = True
@@ -2768,14 +2752,14 @@ Public Class frmPresentationRefresh
                 ' Otherwise it is the source name.
                 If Me.cmbArea.Enabled AndAlso Me.cmbIUS.Enabled Then
                     If cmbYearFrom.SelectedIndex > 0 Then
-                        ReportFileName = DI_LibBAL.Utility.DICommon.GetValidFileName(cmbArea.Text & " " & Me.cmbYearFrom.Text & " - " & Me.cmbYearTo.Text & " " & cmbIUS.Text & "  " & Me.cmbIUS.SelectedRow.Cells.Item(3).Text) ' issue #3072
+                        ReportFileName = DI_LibBAL.Utility.DICommon.GetValidFileName(cmbArea.Text & " " & Me.cmbYearFrom.Text & " - " & Me.cmbYearTo.Text & " " & cmbIUS.Text & "  " & Me.cmbIUS.SelectedRow.Cells.Item(3).Text)
                     Else
-                        ReportFileName = DI_LibBAL.Utility.DICommon.GetValidFileName(cmbArea.Text & " - " & cmbIUS.Text & "  " & Me.cmbIUS.SelectedRow.Cells.Item(3).Text) ' issue #3072
+                        ReportFileName = DI_LibBAL.Utility.DICommon.GetValidFileName(cmbArea.Text & " - " & cmbIUS.Text & "  " & Me.cmbIUS.SelectedRow.Cells.Item(3).Text)
                     End If
                 ElseIf Me.cmbArea.Enabled AndAlso Not String.IsNullOrEmpty(Me.AreaNId) Then
                     ReportFileName = DI_LibBAL.Utility.DICommon.GetValidFileName(cmbArea.Text)
                 ElseIf (Me.cmbIUS.Enabled = True) Then
-                    ReportFileName = DI_LibBAL.Utility.DICommon.GetValidFileName(cmbIUS.Text & " - " & Me.cmbIUS.SelectedRow.Cells.Item(3).Text) ' issue #3072
+                    ReportFileName = DI_LibBAL.Utility.DICommon.GetValidFileName(cmbIUS.Text & " - " & Me.cmbIUS.SelectedRow.Cells.Item(3).Text)
                 Else
                     ReportFileName = DI_LibBAL.Utility.DICommon.GetValidFileName(System.IO.Path.GetFileNameWithoutExtension(Me._FilePath))
                 End If
@@ -2786,14 +2770,14 @@ Public Class frmPresentationRefresh
                 If Me.cmbArea.Enabled AndAlso Me.cmbIUS.Enabled Then
 
                     If cmbYearFrom.SelectedIndex > 0 Then
-                        ReportFileName = DI_LibBAL.Utility.DICommon.GetValidFileName(cmbArea.Text & " " & Me.cmbYearFrom.Text & " - " & Me.cmbYearTo.Text & " " & cmbIUS.Text & "  " & Me.cmbIUS.SelectedRow.Cells.Item(3).Text) ' issue #3072
+                        ReportFileName = DI_LibBAL.Utility.DICommon.GetValidFileName(cmbArea.Text & " " & Me.cmbYearFrom.Text & " - " & Me.cmbYearTo.Text & " " & cmbIUS.Text & "  " & Me.cmbIUS.SelectedRow.Cells.Item(3).Text)
                     Else
-                        ReportFileName = DI_LibBAL.Utility.DICommon.GetValidFileName(cmbArea.Text & " - " & cmbIUS.Text & "  " & Me.cmbIUS.SelectedRow.Cells.Item(3).Text) ' issue #3072
+                        ReportFileName = DI_LibBAL.Utility.DICommon.GetValidFileName(cmbArea.Text & " - " & cmbIUS.Text & "  " & Me.cmbIUS.SelectedRow.Cells.Item(3).Text)
                     End If
                 ElseIf Me.cmbArea.Enabled AndAlso Not String.IsNullOrEmpty(Me.AreaNId) Then
                     ReportFileName = DI_LibBAL.Utility.DICommon.GetValidFileName(cmbArea.Text)
                 ElseIf (Me.cmbIUS.Enabled = True) Then
-                    ReportFileName = DI_LibBAL.Utility.DICommon.GetValidFileName(cmbIUS.Text & " - " & Me.cmbIUS.SelectedRow.Cells.Item(3).Text) ' issue #3072
+                    ReportFileName = DI_LibBAL.Utility.DICommon.GetValidFileName(cmbIUS.Text & " - " & Me.cmbIUS.SelectedRow.Cells.Item(3).Text)
                 Else
                     ReportFileName = DI_LibBAL.Utility.DICommon.GetValidFileName(System.IO.Path.GetFileNameWithoutExtension(Me._FilePath))
                 End If
@@ -2803,7 +2787,6 @@ Public Class frmPresentationRefresh
             dlgSaveAs.FileName = DI_LibBAL.Utility.DICommon.GetValidFileName(ReportFileName)
 
             If dlgSaveAs.ShowDialog() = DialogResult.OK Then
-                'issue #7065
                 Me.Refresh()
 
                 ' For gallery items the chosen name gets " - Table", " - Graph" or " - Map"
@@ -2838,7 +2821,7 @@ Public Class frmPresentationRefresh
                 Me._OutputFolderPath = System.IO.Path.GetDirectoryName(dlgSaveAs.FileName)
                 ' _FilePath must point at the copy before btnSave_Click, which takes it as the
                 ' gallery item to refresh.
-                Me._FilePath = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(dlgSaveAs.FileName), DI_LibBAL.Utility.DICommon.GetValidFileName(System.IO.Path.GetFileName(dlgSaveAs.FileName))) ' issue #3072
+                Me._FilePath = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(dlgSaveAs.FileName), DI_LibBAL.Utility.DICommon.GetValidFileName(System.IO.Path.GetFileName(dlgSaveAs.FileName)))
 
                 btnSave_Click(Nothing, Nothing)
 
