@@ -1,5 +1,5 @@
 ' The map window's designer code: no file of the first commit holds it, so the controls declared in
-' frmMap.vb, frmMap.Designer.vb, frmMap.2.designer.vb and frmMap.3.Designer.vb are created and laid
+' frmMap.vb, frmMap.Designer.vb, frmMap.ChartControls.Designer.vb and frmMap.PanelToolbars.Designer.vb are created and laid
 ' out here, with the properties the form's code relies on.
 Partial Public Class frmMap
     Inherits GaltaRio.UC.DI_UCRTLControl.RTLForm

@@ -85,7 +85,7 @@ Namespace Reports
                 oSettings.ReportFilenameWPath = sReport
                 oSettings.Show()
                 oSettings.btnFinish.PerformClick()
-                ' As the reports window then shows the report's table (frmReports.6.vb).
+                ' As the reports window then shows the report's table (frmReports.StandardReports.vb).
                 Using oViewer As New frmTable1()
                     oViewer.WizardMode = Presentation.WizardMode.Presentation
                     oViewer.DbConnection = [Global].goDIConnection

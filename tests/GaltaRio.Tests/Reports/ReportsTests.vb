@@ -54,7 +54,7 @@ Namespace Reports
             Assert.Equal("4", TablePresentation.Load(sReport).UserPreference.UserSelection.TimePeriodNIds)
         End Sub
 
-        ''' <summary>Issue 17: the table window ends in its Load ("There is no data for the selection."), and the main window takes clicks again.</summary>
+        ''' <summary>The table window ends in its Load ("There is no data for the selection."), and the main window takes clicks again.</summary>
         <Fact>
         Public Sub ReportWithEverySourceUntickedEndsAtItsMessageAndLeavesTheMainWindowEnabled()
             Dim oMain As frmMain = Shell.MainWindow()

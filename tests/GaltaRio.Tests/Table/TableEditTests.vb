@@ -131,7 +131,7 @@ Namespace Table
         Public Sub GalleryEditSavesBackIntoTheGalleryFile()
             Dim sFile As String = Path.Combine(msFolder, "Edited - Table.xls")
             OpenTable(Sub(f) Assert.True(CBool(Run(f, "SavePresentation", sFile, True))))
-            ' As the gallery's Edit opens it (frmGallery.7.vb OpenPresentaionForEdit).
+            ' As the gallery's Edit opens it (frmGallery.Explorer.vb OpenPresentaionForEdit).
             Dim sText As String = Path.Combine([Global].gsFldrStock, "Temp", "Edited - Table.xml")
             File.WriteAllText(sText, Presentation.GetSerializedPresentationText(sFile, Presentation.PresentationType.Table))
             Dim oError As Exception = Nothing

@@ -144,7 +144,7 @@ Namespace Table
             oTable.Orientation = GaltaRio.Lib.DI_LibBAL.UI.Presentations.Table.Orientation.Landscape
             oTable.FitToPage = True
             Dim oSetup As IPageSetup = Factory.GetWorkbook(Path.Combine(msFolder, oTable.GeneratePresentation(msFolder))).Worksheets(0).PageSetup
-            Assert.Equal({CInt(8), CInt(PageOrientation.Landscape)}, {CInt(oSetup.PaperSize), CInt(oSetup.Orientation)})
+            Assert.Equal({8, CInt(PageOrientation.Landscape)}, {CInt(oSetup.PaperSize), CInt(oSetup.Orientation)})
             Assert.True(oSetup.FitToPages)
         End Sub
 
@@ -155,7 +155,7 @@ Namespace Table
             oTable.TemplateStyle.LevelFormat.Add(New AreaLevelFormat("1", New FontSetting("Arial", FontStyle.Bold, 8, Color.Black, Color.White, StringAlignment.Near)))
             Dim sReport As String = Path.Combine(msFolder, "Regional.xml")
             oTable.Save(sReport, True)
-            ' Reports' Edit and Run open the report as the table window does (frmTable1.5.vb).
+            ' Reports' Edit and Run open the report as the table window does (frmTable1.FormEvents.vb).
             Dim oReport As TablePresentation = TablePresentation.Load(sReport)
             Dim oConnection As New DIConnection(DIServerType.MSAccess, "", "", Path.Combine(Adaptation, "Data", "Sample.mdb"), "", "")
             Assert.True(oReport.IntializeTablePresentation(oConnection, New DIQueries("UT_", "_en"), String.Empty, msFolder))
@@ -172,7 +172,7 @@ Namespace Table
             Dim sFile As String = Path.Combine(msFolder, oTable.GeneratePresentation(msFolder))
             Presentation.InsertSelectionSheet(oTable, sFile, Presentation.PresentationType.Table)
             Presentation.SaveToSidebar(Path.Combine(msFolder, "Sidebar"), sFile, "Population - Table.xls", Presentation.PresentationType.Table)
-            ' Format import (frmTable1.16.vb) reads the presentation back from the saved workbook.
+            ' Format import (frmTable1.PageSetupAndSave.vb) reads the presentation back from the saved workbook.
             Dim sCopy As String = Path.Combine(msFolder, "Sidebar", "Table", "Population - Table.xls")
             Dim oImported As TablePresentation = TablePresentation.LoadFromSerializeText(Presentation.GetSerializedPresentationText(sCopy, Presentation.PresentationType.Table))
             Assert.Equal("Cyan", oImported.TemplateFileName)
@@ -215,7 +215,7 @@ Namespace Table
         Public Sub AutoFitReadsOnlyTheTableRows()
             Dim oTable As TablePresentation = NewTable()
             Dim sFile As String = Path.Combine(msFolder, oTable.GeneratePresentation(msFolder))
-            ' The toolbar's AutoFit (frmTable1.17.vb) fits from row 3, below the title, to the table's end.
+            ' The toolbar's AutoFit (frmTable1.Toolbar.vb) fits from row 3, below the title, to the table's end.
             Dim oExcel As New Global.GaltaRio.UC.DI_UCExcelControl.DIExcel(sFile)
             oExcel.AutoFitColumns(0, 3, 0, oTable.TableXLS.Rows.Count, oTable.TableXLS.Columns.Count - oTable.ExtraColumnCount)
             oExcel.Save()

@@ -105,7 +105,7 @@ Namespace Table
             Dim sFile As String = Path.Combine(msFolder, "Table window - Table.xls")
             Dim sImage As String = Path.Combine(msFolder, "Table window.png")
             OpenTable(Sub(f)
-                          ' Save As with the gallery type, then with the PNG type (frmTable1.16.vb OpenSaveDialogue).
+                          ' Save As with the gallery type, then with the PNG type (frmTable1.PageSetupAndSave.vb OpenSaveDialogue).
                           Assert.True(CBool(Run(f, "SavePresentation", sFile, True)))
                           Run(f, "CreateThumbnail", f.moSpreadsheet.ActiveWorkbook.FullName, sImage, Drawing.Imaging.ImageFormat.Png, New Size(160, 120))
                       End Sub)
@@ -186,7 +186,7 @@ Namespace Table
             Directory.CreateDirectory(Path.Combine([Global].gsFldrStock, "Temp", "Cache"))
             SpreadsheetGear.Factory.GetWorkbook().SaveAs(Path.Combine([Global].gsFldrStock, "Temp", "Cache", "Table.xls"), SpreadsheetGear.FileFormat.Excel8)
             Dim oError As Exception = Nothing
-            ' As the reports window runs a standard report after its settings (frmReports.6.vb).
+            ' As the reports window runs a standard report after its settings (frmReports.StandardReports.vb).
             Using oViewer As New frmTable1()
                 oViewer.WizardMode = Presentation.WizardMode.Presentation
                 oViewer.DbConnection = [Global].goDIConnection
