@@ -99,7 +99,7 @@ Partial Public Class frmGallery
         '' 10 PX GAP IS ALLOWED FROM TOP AND LEFT FOR EACH THUMBNAIL VIEWER
         TopLeftGap = 10
 
-        ThumbnailWidth = CInt(60)
+        ThumbnailWidth = 60
 
         ImageNotFound = "ImageNotFound" & Me.THUMBNAIL_EXTENSION
 
