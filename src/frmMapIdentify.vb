@@ -235,7 +235,7 @@ Public Class frmMapIdentify
                             End If
                         End While
 
-                        logicalBox.Dispose()
+                        If Not IsNothing(logicalBox) Then logicalBox.Dispose()
                         g.Dispose()
 
                 End Select

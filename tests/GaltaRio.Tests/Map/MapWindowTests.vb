@@ -67,6 +67,20 @@ Namespace Map
         End Sub
 
         <Fact>
+        Public Sub IdentifyOnABufferCountsNoAreasOfAnEmptyTargetLayer()
+            Dim oMap As GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map.Map = NewMap()
+            oMap.Layers.Add(New GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map.Layer With {.ID = "Empty", .LayerName = "Empty"})
+            Dim oBuffer As GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map.Layer = oMap.CreateBufferLayer(oMap.Layers("GAL_Districts"), 20)
+            oBuffer.ID = "Buffer"
+            oBuffer.BufferTargetLayerId = "Empty"
+            oMap.Layers.Add(oBuffer)
+            Using oIdentify As New frmMapIdentify(oMap)
+                oIdentify.SetInfo(New String() {"Buffer", "GAL002002", "Saltmarsh"})
+                Assert.Equal("0", oIdentify.lvIdentify.Items(8).SubItems(1).Text)
+            End Using
+        End Sub
+
+        <Fact>
         Public Sub ZoomBoxStaysAtThePressPointWhenTheDragComesBackPastIt()
             Dim oForm As frmMap = OpenWindow()
             Try
