@@ -187,7 +187,7 @@ Public Class frmMapIdentify
                                     iCountArea += 1
                                 End If
                             End While
-                            logicalBox.Dispose()
+                            If Not IsNothing(logicalBox) Then logicalBox.Dispose()
                             g.Dispose()
 
                     End Select

@@ -81,6 +81,21 @@ Namespace Map
         End Sub
 
         <Fact>
+        Public Sub IdentifyOnABufferOverAllLayersPassesAnEmptyFirstLayer()
+            Dim oMap As GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map.Map = NewMap()
+            Dim oBuffer As GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map.Layer = oMap.CreateBufferLayer(oMap.Layers("GAL_Districts"), 20)
+            oBuffer.ID = "Buffer"
+            oMap.Layers.Add(oBuffer)
+            Using oIdentify As New frmMapIdentify(oMap)
+                oIdentify.SetInfo(New String() {"Buffer", "GAL002002", "Saltmarsh"})
+                Dim sCount As String = oIdentify.lvIdentify.Items(8).SubItems(1).Text
+                oMap.Layers.Insert(0, New GaltaRio.Lib.DI_LibBAL.UI.Presentations.Map.Layer With {.ID = "Empty", .LayerName = "Empty"})
+                oIdentify.SetInfo(New String() {"Buffer", "GAL002002", "Saltmarsh"})
+                Assert.Equal(sCount, oIdentify.lvIdentify.Items(8).SubItems(1).Text)
+            End Using
+        End Sub
+
+        <Fact>
         Public Sub ZoomBoxStaysAtThePressPointWhenTheDragComesBackPastIt()
             Dim oForm As frmMap = OpenWindow()
             Try
