@@ -211,7 +211,7 @@ Partial Public Class frmMap
             Me.OpenDlg.Filter = "Presentation Files(*.xls)|*.xls"
             ' Only files whose presentation type is MAP go on to be read.
             If Me.OpenDlg.ShowDialog() = Windows.Forms.DialogResult.OK AndAlso Presentation.GetPresentationType(Me.OpenDlg.FileName) = Presentation.PresentationType.MAP Then
-                sPresentationSerializedText = Presentation.GetSerializedPresentationText(Me.OpenDlg.FileName, Presentation.PresentationType.TABLE)
+                sPresentationSerializedText = Presentation.GetSerializedPresentationText(Me.OpenDlg.FileName, Presentation.PresentationType.MAP)
                 oMap = Map.LoadFromSerializeText(sPresentationSerializedText, Me._DbConnection, Me._DbQuery)
                 ' The style is applied only when both the map and its template were read.
                 If Not IsNothing(oMap) AndAlso Not IsNothing(oMap.TemplateStyle) Then
