@@ -530,7 +530,8 @@ Partial Public Class frmTable1
                     Dim selIndex As Integer = 0
                     For Each Item As ListViewItem In lvwSort.SelectedItems
                         selIndex = Item.Index
-                        If selIndex < lvwSort.Items.Count - 1 Then
+                        ' Sort fields are listed first; the last one stays above the unsorted ones.
+                        If selIndex < TablePresentation.Fields.Sort.Count - 1 Then
                             ' The clone must land after the next item, so it goes in at selIndex +
                             ' 2 before the original, still at selIndex, is removed. For example,
                             ' moving index 1 of 4 inserts at 3, removes 1, and leaves the item at
@@ -546,7 +547,7 @@ Partial Public Class frmTable1
                     UpdatePresentation()
 
                     SuppressCheckedEvents = False
-                    If selIndex < lvwSort.Items.Count - 1 Then
+                    If selIndex < TablePresentation.Fields.Sort.Count - 1 Then
                         lvwSort.Items(selIndex + 1).Selected = True
                     End If
                 End If

@@ -141,6 +141,20 @@ Namespace Table
         End Sub
 
         <Fact>
+        Public Sub SortBoxMoveDownKeepsTheLastSortFieldAboveTheUnsortedOnes()
+            OpenTable(Sub(f)
+                          Dim iLast As Integer = f.TablePresentation.Fields.Sort.Count - 1
+                          Dim sLast As String = f.TablePresentation.Fields.Sort(iLast).FieldID
+                          Assert.True(f.lvwSort.Items.Count > iLast + 1)
+                          f.lvwSort.Items(iLast).Selected = True
+                          Run(f, "btnSortDown_Click", f, EventArgs.Empty)
+                          Assert.Equal(f.TablePresentation.Fields.Sort.Select(Function(s) s.FieldID).ToArray(), f.lvwSort.Items.Cast(Of ListViewItem)().Take(iLast + 1).Select(Function(i) i.Tag.ToString()).ToArray())
+                          Assert.True(f.lvwSort.Items(iLast).Checked)
+                          Assert.Equal(sLast, f.lvwSort.Items(iLast).Tag.ToString())
+                      End Sub)
+        End Sub
+
+        <Fact>
         Public Sub RowsAndColumnsPopupAddsAColumnFieldToTheTable()
             OpenTable(Sub(f)
                           Dim bDone As Boolean = False
