@@ -383,12 +383,11 @@ Partial Public Class frmTable1
 
    Private Sub lnlSaveToSidebar_LinkClicked(ByVal sender As Object, ByVal e As LinkLabelLinkClickedEventArgs) Handles lnlSaveToSidebar.LinkClicked
 
+      Dim oldCultureInfo As CultureInfo = Thread.CurrentThread.CurrentCulture
       Try
          Dim sfilename As String = String.Empty
          Dim stringFileName As String = String.Empty
-         Dim oldCultureInfo As CultureInfo = Thread.CurrentThread.CurrentCulture
-         ' en-US is used while the file is built and restored afterwards. An exception before the
-         ' restore leaves en-US in place.
+         ' en-US is used while the file is built and restored in Finally, also after an error.
          Thread.CurrentThread.CurrentCulture = New System.Globalization.CultureInfo("en-US")
          ' A name from title and subtitle is built only for an "_en" database; otherwise it is
          ' "Table". For example, Title "Literacy" and Subtitle "Rural" give "Literacy Rural -
@@ -407,32 +406,37 @@ Partial Public Class frmTable1
             sfilename = "Table"
          End If
          moSpreadsheet.GetLock()
-         stringFileName = moSpreadsheet.ActiveWorkbook.FullName
-         'Insert UserSelection
-         TablePresentation.UserPreference.UserSelection.UpdateGIdsFromNIds(_DbConnection, _DbQuery)
-         Presentation.InsertSelectionSheet(TablePresentation, stringFileName, Presentation.PresentationType.Table)
-         If gbSidebarSpecialMode Then
-            'Copy file with original name to presentation folder 
-            Try
+         Try
+            stringFileName = moSpreadsheet.ActiveWorkbook.FullName
+            'Insert UserSelection
+            TablePresentation.UserPreference.UserSelection.UpdateGIdsFromNIds(_DbConnection, _DbQuery)
+            Presentation.InsertSelectionSheet(TablePresentation, stringFileName, Presentation.PresentationType.Table)
+            If gbSidebarSpecialMode Then
+               'Copy file with original name to presentation folder 
+               Try
 
-               ' In special mode the name built above is replaced by the report name with ".xls"
-               ' in _PresentationPath. The copy overwrites any file there, and a failed copy is
-               ' ignored.
-               sfilename = Path.Combine(_PresentationPath, Path.GetFileNameWithoutExtension(_ReportName) & ".xls")
-               File.Copy(stringFileName, sfilename, True)
-            Catch ex As Exception
+                  ' In special mode the name built above is replaced by the report name with ".xls"
+                  ' in _PresentationPath. The copy overwrites any file there, and a failed copy is
+                  ' shown.
+                  sfilename = Path.Combine(_PresentationPath, Path.GetFileNameWithoutExtension(_ReportName) & ".xls")
+                  File.Copy(stringFileName, sfilename, True)
+               Catch ex As Exception
+                  ShowErrorMessage(ex)
+               End Try
+            Else
+               'Save new file with new name to sidebar
+               Presentation.SaveToSidebar(gsFldrSidebar, stringFileName, sfilename & ".xls", Presentation.PresentationType.Table)
+               MessageBoxControl.ShowCustomMsg(DILanguage.GetLanguageString("DONE"), Msg_IconType.Inf_Icon, Msg_ButtonType.OK_Only, True)
 
-            End Try
-         Else
-            'Save new file with new name to sidebar
-            Presentation.SaveToSidebar(gsFldrSidebar, stringFileName, sfilename & ".xls", Presentation.PresentationType.Table)
-            MessageBoxControl.ShowCustomMsg(DILanguage.GetLanguageString("DONE"), Msg_IconType.Inf_Icon, Msg_ButtonType.OK_Only, True)
+            End If
 
-         End If
-
-         moSpreadsheet.ReleaseLock()
-         System.Threading.Thread.CurrentThread.CurrentCulture = oldCultureInfo
+         Finally
+            moSpreadsheet.ReleaseLock()
+         End Try
       Catch ex As Exception
+         ShowErrorMessage(ex)
+      Finally
+         System.Threading.Thread.CurrentThread.CurrentCulture = oldCultureInfo
       End Try
 
    End Sub

@@ -192,6 +192,27 @@ Namespace Table
         End Sub
 
         <Fact>
+        Public Sub SaveToSidebarShowsACopyThatFailsAndGivesBackTheCulture()
+            Dim sSidebar As String = Path.Combine([Global].gsFldrSidebar, "Table")
+            Directory.CreateDirectory(sSidebar)
+            Dim sHeld As String = Path.Combine(sSidebar, "Table.xls")
+            File.WriteAllText(sHeld, "")
+            Dim sCulture As String = Threading.Thread.CurrentThread.CurrentCulture.Name
+            Try
+                Using oHeld As New FileStream(sHeld, FileMode.Open, FileAccess.ReadWrite, FileShare.None)
+                    OpenTable(Sub(f)
+                                  ' A table with no title goes to the sidebar as "Table.xls".
+                                  f.TablePresentation.Title = String.Empty
+                                  Assert.Equal(1, Gallery.GalleryFormTests.AnswerMessages(Sub() Run(f, "lnlSaveToSidebar_LinkClicked", f, New LinkLabelLinkClickedEventArgs(Nothing))))
+                                  Assert.Equal(sCulture, Threading.Thread.CurrentThread.CurrentCulture.Name)
+                              End Sub)
+                End Using
+            Finally
+                File.Delete(sHeld)
+            End Try
+        End Sub
+
+        <Fact>
         Public Sub ReportRunShowsTheTableOfTheReport()
             Dim sReport As String = Path.Combine(msFolder, "Mortality by area.xml")
             Reports.Report.WriteStandardReport(sReport, "1", "1,2")
