@@ -595,6 +595,8 @@ Partial Public Class frmTable1
 
 
       Catch ex As Exception
+         ShowErrorMessage(ex)
+         bSaved = False
       End Try
       Return bSaved
    End Function

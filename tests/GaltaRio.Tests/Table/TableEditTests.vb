@@ -122,6 +122,19 @@ Namespace Table
             End Using
         End Sub
 
+        <Fact>
+        Public Sub SaveIntoAFileHeldOpenElsewhereIsShownAndNotTakenAsSaved()
+            Dim sFile As String = Path.Combine(msFolder, "Held - Table.xls")
+            File.WriteAllText(sFile, "")
+            Using oHeld As New FileStream(sFile, FileMode.Open, FileAccess.ReadWrite, FileShare.None)
+                OpenTable(Sub(f)
+                              Dim bSaved As Boolean = True
+                              Assert.Equal(1, Gallery.GalleryFormTests.AnswerMessages(Sub() bSaved = CBool(Run(f, "SavePresentation", sFile, False))))
+                              Assert.False(bSaved)
+                          End Sub)
+            End Using
+        End Sub
+
         ''' <summary>The plain combo boxes of a file dialog: the file name and the file type.</summary>
         Private Shared Function Boxes(ByVal dialog As Form) As ComboBox()
             Return dialog.Controls.OfType(Of ComboBox)().Where(Function(c) c.GetType() Is GetType(ComboBox)).ToArray()
