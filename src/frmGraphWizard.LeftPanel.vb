@@ -348,7 +348,7 @@ Partial Public Class frmGraphWizard
                     Threading.Thread.CurrentThread.CurrentCulture = New System.Globalization.CultureInfo("en-US")
                     Try
                         ' The view is locked while its ActiveWorkbook is closed, replaced and
-                        ' changed, then released after the display settings are set.
+                        ' changed, and released in Finally, also when one of these steps fails.
                         ParentRef.moSpreadsheet.GetLock()
                         ParentRef.moSpreadsheet.ActiveWorkbook.Close()
 
@@ -371,9 +371,9 @@ Partial Public Class frmGraphWizard
                         End Try
                         ParentRef.moSpreadsheet.ActiveWorksheetWindowInfo.DisplayHeadings = False
                         ParentRef.moSpreadsheet.ActiveWorkbook.DisplayDrawingObjects = SpreadsheetGear.DisplayDrawingObjects.DisplayShapes
-                        ParentRef.moSpreadsheet.ReleaseLock()
                     Catch ex As Exception
                     Finally
+                        ParentRef.moSpreadsheet.ReleaseLock()
                         Threading.Thread.CurrentThread.CurrentCulture = ci
                     End Try
                 End If
