@@ -588,7 +588,10 @@ Partial Public Class frmGraphWizard
                     If DialogueMessage = Msg_Buttons.CANCEL Then e.Cancel = True : Exit Sub
 
                 Catch ex As Exception
-
+                    ' A save that failed is shown and stops the close as Cancel does, so the graph
+                    ' stays open and is not lost.
+                    ShowErrorMessage(ex)
+                    e.Cancel = True : Exit Sub
                 End Try
 
 
