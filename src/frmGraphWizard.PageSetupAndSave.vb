@@ -426,15 +426,18 @@ Partial Public Class frmGraphWizard
             If _DbUserPreference.General.ShowExcel = True Then
                 lsFilePath = CType(goExcel.ExcelApp.ActiveWorkbook, Excel._Workbook).FullName
                 ' The selection sheet is inserted into the file at lsFilePath, so the workbook is
-                ' saved and closed first and reopened afterwards.
+                ' saved and closed first and reopened afterwards, also when the insert fails.
                 CType(goExcel.ExcelApp.ActiveWorkbook, Excel._Workbook).Close(True)
 
+                Dim wb
+                Try
                 ' GIds are refreshed from NIds before the selection sheet is written, so the sheet
                 ' reflects the current selection.
                 GraphPresentation.TablePresentation.UserPreference.UserSelection.UpdateGIdsFromNIds(_DbConnection, _DbQuery)
                 Presentation.InsertSelectionSheet(GraphPresentation, lsFilePath, Presentation.PresentationType.Graph)
-                Dim wb
-                wb = goExcel.ExcelApp.Workbooks.Open(lsFilePath)
+                Finally
+                    wb = goExcel.ExcelApp.Workbooks.Open(lsFilePath)
+                End Try
                 ' Chart sheets are selected only when the reopened workbook has any.
                 If wb.Charts.Count > 0 Then
                     wb.Charts.Select()
@@ -476,16 +479,17 @@ Partial Public Class frmGraphWizard
 
                 Try
                     ' The copy goes to _PresentationPath, named after the report with an ".xls"
-                    ' extension, and overwrites any existing file. A failed copy is ignored; the
+                    ' extension, and overwrites any existing file. A failed copy is shown; the
                     ' workbook shown may be that file itself, which is not copied onto itself.
                     lsFileName = System.IO.Path.Combine(_PresentationPath, System.IO.Path.GetFileNameWithoutExtension(_ReportName) & ".xls")
                     If System.IO.Path.GetFullPath(lsFilePath) <> System.IO.Path.GetFullPath(lsFileName) Then System.IO.File.Copy(lsFilePath, lsFileName, True)
                 Catch ex As Exception
-
+                    ShowErrorMessage(ex)
                 End Try
             End If
 
         Catch ex As Exception
+            ShowErrorMessage(ex)
         Finally
             System.Threading.Thread.CurrentThread.CurrentCulture = culture
         End Try

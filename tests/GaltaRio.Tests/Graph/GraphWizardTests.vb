@@ -316,6 +316,14 @@ Namespace Graph
             Assert.Equal("Population", GraphPresentation.LoadFromSerializeText(Presentation.GetSerializedPresentationText(sCopy, Presentation.PresentationType.Graph)).TablePresentation.Title)
         End Sub
 
+        <Fact>
+        Public Sub SidebarSaveThatFailsSaysSo()
+            Dim oWizard As frmGraphWizard = Open()
+            ' The sidebar copy is named after the title, here too long for a file name.
+            oWizard.GraphPresentation.TablePresentation.Title = New String("P"c, 250)
+            Assert.Equal(1, Answer(Sub() Run(oWizard, "lnlSlidebarSave_LinkClicked", Nothing, Nothing)))
+        End Sub
+
         ''' <summary>
         ''' Finishes the wizard's graph as "Regions", then opens the saved graph in the mode given,
         ''' as the gallery (or the sidebar) hands it over; gives the saved file.
