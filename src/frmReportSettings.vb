@@ -854,7 +854,9 @@ Public Class frmReportSettings
         Dim newDataRow As DataRow
         Dim DeletedArray As String
 
-        If TablePresentation.UserPreference.UserSelection.DataViewFilters.ShowSourceByIUS Then
+        ' The grid has no rows to read until the Source step has found sources; until then the
+        ' saved deletions stay as they are.
+        If TablePresentation.UserPreference.UserSelection.DataViewFilters.ShowSourceByIUS AndAlso Not IsNothing(dgvSource.DataSource) Then
             ' Entries in DeletedSourceNIds have the form 'IUSNId_IC_NId', quotes included. For
             ' example, IUSNId 12 and IC_NId 7 give '12_7'.
             For Each newDataRow In CType(dgvSource.DataSource, DataTable).Rows

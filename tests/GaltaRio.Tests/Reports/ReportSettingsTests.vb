@@ -61,6 +61,20 @@ Namespace Reports
             End Using
         End Sub
 
+        <Fact>
+        Public Sub FinishOnTheAreaStepOfAReportWithoutRecommendedSourcesClosesWithOK()
+            Program.Start()
+            Dim sReport As String = Path.Combine(NewFolder(), "Mortality by source.xml")
+            WriteReportWithoutRecommendedSources(sReport, "4")
+            Using oForm As New frmReportSettings()
+                oForm.ReportFilenameWPath = sReport
+                oForm.Show()
+                ' Finish before the Source step has filled its grid.
+                oForm.btnFinish.PerformClick()
+                Assert.Equal(DialogResult.OK, oForm.DialogResult)
+            End Using
+        End Sub
+
         ''' <summary>The settings dialog of a standard report over the IUS (comma list), without recommended sources, on its Source step.</summary>
         Private Shared Function ShowSourceStep(ByVal name As String, ByVal iusNIds As String) As frmReportSettings
             Program.Start()
