@@ -183,6 +183,10 @@ Public Class frmReportSettings
                         ' With the Source tab gone, only steps 0 and 1 remain. TotalSteps = 2
                         ' makes ChangeStep disable Next on step 1.
                         TotalSteps -= 1
+                    Else
+                        ' Finish reads the left-out ranks or labels back from this control, also
+                        ' when the Source step was never shown, so it starts with the saved ones.
+                        DiRecommendedSourceUIControl1.UndoChanges(TablePresentation.UserPreference.UserSelection.DataViewFilters.DeletedRanks, TablePresentation.UserPreference.UserSelection.DataViewFilters.ShowRecommendedSourceByRank)
                     End If
 
 

@@ -75,6 +75,22 @@ Namespace Reports
             End Using
         End Sub
 
+        <Fact>
+        Public Sub FinishOnTheAreaStepKeepsTheRanksTheReportLeavesOut()
+            Program.Start()
+            Dim sReport As String = Path.Combine(NewFolder(), "Mortality by rank.xml")
+            WriteReportWithoutRecommendedSources(sReport, "4")
+            Dim oReport As TablePresentation = TablePresentation.Load(sReport)
+            oReport.UserPreference.UserSelection.DataViewFilters.DeletedRanks = "2"
+            oReport.Save(sReport, True)
+            Using oForm As New frmReportSettings()
+                oForm.ReportFilenameWPath = sReport
+                oForm.Show()
+                oForm.btnFinish.PerformClick()
+                Assert.Equal("2", oForm.DbUserPreference.UserSelection.DataViewFilters.DeletedRanks)
+            End Using
+        End Sub
+
         ''' <summary>The settings dialog of a standard report over the IUS (comma list), without recommended sources, on its Source step.</summary>
         Private Shared Function ShowSourceStep(ByVal name As String, ByVal iusNIds As String) As frmReportSettings
             Program.Start()
