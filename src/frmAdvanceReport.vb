@@ -85,8 +85,11 @@ Public Class frmAdvanceReport
                         If Not IO.File.Exists(IO.Path.Combine(gsFldrReports, txtReportName.Text.Trim() & ".xls")) Then
                             FullFileName = IO.Path.Combine(gsFldrReports, txtReportName.Text.Trim() & ".xls")
                             Me.moPreviewSpreadsheet.GetLock()
-                            Me.moPreviewSpreadsheet.ActiveWorkbook.SaveAs(FullFileName, SpreadsheetGear.FileFormat.Excel8)
-                            Me.moPreviewSpreadsheet.ReleaseLock()
+                            Try
+                                Me.moPreviewSpreadsheet.ActiveWorkbook.SaveAs(FullFileName, SpreadsheetGear.FileFormat.Excel8)
+                            Finally
+                                Me.moPreviewSpreadsheet.ReleaseLock()
+                            End Try
                             Me.Close()
                         Else
                             MessageBoxControl.ShowMsg(DIMessage.MSG0195_Report_Exists, Msg_IconType.exclamation, Msg_ButtonType.OK)
@@ -100,8 +103,11 @@ Public Class frmAdvanceReport
                         Else
                             FullFileName = IO.Path.Combine(gsFldrReports, txtReportName.Text.Trim() & ".xls")
                             Me.moPreviewSpreadsheet.GetLock()
-                            Me.moPreviewSpreadsheet.ActiveWorkbook.SaveAs(FullFileName, SpreadsheetGear.FileFormat.Excel8)
-                            Me.moPreviewSpreadsheet.ReleaseLock()
+                            Try
+                                Me.moPreviewSpreadsheet.ActiveWorkbook.SaveAs(FullFileName, SpreadsheetGear.FileFormat.Excel8)
+                            Finally
+                                Me.moPreviewSpreadsheet.ReleaseLock()
+                            End Try
                             Me.Close()
                         End If
 
@@ -110,8 +116,8 @@ Public Class frmAdvanceReport
                 MessageBoxControl.ShowMsg(DIMessage.MSG0213_ReportName_Blank, Msg_IconType.exclamation, Msg_ButtonType.OK)
             End If
         Catch ex As Exception
-            ' Any exception, including a failed save, closes the form with no message.
-            Me.Close()
+            ' A failed save is shown and the form stays open, so the report can be saved again.
+            ShowErrorMessage(ex)
         End Try
     End Sub
 

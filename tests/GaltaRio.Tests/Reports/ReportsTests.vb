@@ -173,6 +173,19 @@ Namespace Reports
         End Sub
 
         <Fact>
+        Public Sub AdvancedReportThatCannotBeSavedShowsTheErrorAndStaysOpen()
+            Program.Start()
+            Using oForm As New frmAdvanceReport()
+                oForm.Show()
+                oForm.DI5_NavigationBar1.diprop_SelectedItem = "3"
+                ' The slash points into a folder the reports folder does not have.
+                oForm.txtReportName.Text = "2010/2015 book"
+                Assert.Equal(1, Gallery.GalleryFormTests.AnswerMessages(Sub() GetType(frmAdvanceReport).GetMethod("DI5_NavigationBar1_DINav_Finish_Clicked", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(oForm, Nothing)))
+                Assert.True(oForm.Visible)
+            End Using
+        End Sub
+
+        <Fact>
         Public Sub AdvancedReportEditKeepsItsPresentationsAndPlacesAnotherPicture()
             Program.Start()
             Dim sGallery As String = NewFolder()
