@@ -221,7 +221,7 @@ Public Class frmPresentationRefresh
     Private Sub frmPresentationRefresh_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
         If (RefreshFileType = [Global].ReplicateType.Report) Then
-            If RefreshFileType = [Global].ReplicateType.Report Then
+            If RefreshFileType = [Global].ReplicateType.Report AndAlso Not IsNothing(moAdvanceReportSpreadSheet) Then
                 moAdvanceReportSpreadSheet.Dispose()
             End If
 
@@ -252,7 +252,9 @@ Public Class frmPresentationRefresh
                 Dim WorkBook As IWorkbook = Factory.GetWorkbook(Me._FilePath)
                 moAdvanceReportSpreadSheet = New SpreadsheetGear.Windows.Forms.WorkbookView(WorkBook)
             Catch ex As Exception
-
+                ShowErrorMessage(ex)
+                Me.Close()
+                Exit Sub
             End Try
 
         Else

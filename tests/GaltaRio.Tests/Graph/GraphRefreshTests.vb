@@ -13,7 +13,8 @@ Namespace Graph
     ''' A graph of the total population (IUS 1) of the three regions in 2000 and 2010, made and
     ''' saved by the graph wizard, then replicated from the gallery (Replicate, Indicator
     ''' "Advanced") for the female and the male population (IUS 2 and 3), with "Show Excel" off
-    ''' (the workbook through SpreadsheetGear) and on (through Excel, from the graph template).
+    ''' (the workbook through SpreadsheetGear) and on (through Excel, from the graph template); and
+    ''' reports refreshed in the same dialog.
     ''' </summary>
     Public Class GraphRefreshTests
         Implements IDisposable
@@ -116,6 +117,19 @@ Namespace Graph
             Assert.Equal(ChartType.ColumnClustered, oChart.ChartType)
             Assert.Equal({"Male", "392000", "454719"}, Saved("Male", oChart))
             Assert.Equal("Population" & vbLf & "Number", oChart.ChartTitle.Text)
+        End Sub
+
+        ''' <summary>The refresh dialog opened for a report file that is no workbook: it shows the error and closes.</summary>
+        <Fact>
+        Public Sub ReportThatIsNoWorkbookShowsTheErrorAndClosesTheDialog()
+            Dim sReport As String = Path.Combine(msFolder, "Book.xls")
+            File.WriteAllText(sReport, "Not a workbook")
+            Using oForm As New frmPresentationRefresh()
+                oForm.FilePath = sReport
+                oForm.RefreshFileType = [Global].ReplicateType.Report
+                Assert.Equal(1, Gallery.GalleryFormTests.AnswerMessages(Sub() oForm.ShowDialog()))
+                Assert.False(oForm.Visible)
+            End Using
         End Sub
 
     End Class
