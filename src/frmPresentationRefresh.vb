@@ -1584,7 +1584,7 @@ Public Class frmPresentationRefresh
 #Region "Copy Spreadsheetgear objects Function"
     ''' <summary>
     ''' SpreadsheetGear version of CopyExcelObjects: builds the table, graph or map image
-    ''' without Excel and adds it at the matching shape's position.
+    ''' without Excel and puts it in place of the matching shape.
     ''' </summary>
     Private Sub CopySpreadsheetGearObjects(ByVal NewPresentationFilePath As String, _
                                       ByVal PresentationType As Presentation.PresentationType, _
@@ -1608,6 +1608,7 @@ Public Class frmPresentationRefresh
                     Dim image As System.Drawing.Image = Table.TablePresentation.GetTableImage(NewPresentationFilePath, ImageSize)
                     image.Save(NewThumbnailPath)
                     InsertImage(NewPresentationFilePath, NewThumbnailPath, shape.Top, shape.Left, ImageSize)
+                    shape.Delete()
 
                 ElseIf PresentationType = Presentation.PresentationType.Graph Then
 
@@ -1623,6 +1624,7 @@ Public Class frmPresentationRefresh
                                     shape.Top, _
                                     shape.Left, _
                                     New Size(ImageInfo(presentationIndex, 3), ImageInfo(presentationIndex, 4)))
+                        shape.Delete()
 
                     Catch ex As Exception
                         ShowErrorMessage(ex)
@@ -1640,6 +1642,7 @@ Public Class frmPresentationRefresh
                                       shape.Top, _
                                       shape.Left, _
                                       ImageSize)
+                        shape.Delete()
                     Catch ex As Exception
                         ShowErrorMessage(ex)
                     End Try

@@ -132,6 +132,21 @@ Namespace Graph
             End Using
         End Sub
 
+        ''' <summary>A report of one table refreshed with Save: its picture is replaced by the one of the table made again.</summary>
+        <Fact>
+        Public Sub RefreshedReportHoldsOnlyThePictureOfTheRegeneratedTable()
+            Dim sTable As String = Gallery.SamplePresentation.WriteTable([Global].goDIConnection.ConnectionStringParameters, msFolder, "Mortality", 4, "1,2,3,4", 4)
+            Dim sReport As String = Reports.WriteAdvancedReport(Path.Combine(msFolder, "Book.xls"), sTable)
+            Using oForm As New frmPresentationRefresh()
+                oForm.FilePath = sReport
+                oForm.OutputFolderPath = msFolder
+                oForm.RefreshFileType = [Global].ReplicateType.Report
+                Answer(Of frmPresentationRefresh)(Sub(f) f.btnSave.PerformClick(), Sub() oForm.ShowDialog())
+            End Using
+            Dim sNames As String() = Factory.GetWorkbook(sReport).Worksheets(0).Shapes.Cast(Of SpreadsheetGear.Shapes.IShape)().Select(Function(s) s.Name).ToArray()
+            Assert.Equal({Path.Combine(msFolder, "Infant mortality rate Total - Table.xls")}, sNames)
+        End Sub
+
     End Class
 
 End Namespace
