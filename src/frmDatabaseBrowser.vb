@@ -24,7 +24,7 @@ Public Class frmDatabaseBrowser
     Private _SplashLoad As Boolean = False
     ''' <summary>
     ''' Callers read this after the dialog closes. Cancel and Esc set it True. OK sets it False only
-    ''' outside gallery mode.
+    ''' outside gallery mode, and True again when the database change fails.
     ''' </summary>
     Public mbCanceled As Boolean
     ''' <summary>
@@ -98,6 +98,10 @@ Public Class frmDatabaseBrowser
                 End If
             End If
         Catch ex As Exception
+            ' A change that failed is shown and counts as cancelled, so the caller does not take
+            ' the database as changed.
+            mbCanceled = True
+            ShowErrorMessage(ex)
         End Try
         ' The form closes whether or not the database change succeeded.
         Me.Close()

@@ -42,6 +42,27 @@ Namespace Shell
             Assert.Equal(sSample, [Global].goDIConnection.ConnectionStringParameters.DbName)
         End Sub
 
+        ''' <summary>OK on a saved server connection whose server does not answer shows the error and counts as cancelled.</summary>
+        <Fact>
+        Public Sub BrowserOkOnAServerThatDoesNotAnswerShowsTheErrorAndCancels()
+            Program.Start()
+            Dim oStopped As New UserPreference.DatabasePreference.OnlineConnectionDetail With {.Connection = "Stopped server", .DIConnectionDetails = New DIConnectionDetails(DIServerType.MicrosoftSQLServer2005, Path.GetDirectoryName(SampleCopy("x.mdb")), "", "galtario_sample", "postgres", "")}
+            oStopped.OnlineDatasetInfo.Add(New UserPreference.DatabasePreference.DatasetInfo With {.Prefix = "UT", .DatasetName = "Galtaria Sample"})
+            [Global].goUserPreference.Database.OnlineDatabaseDetails.Add(oStopped)
+            Try
+                Using oForm As New frmDatabaseBrowser
+                    oForm.Show()
+                    oForm.DatabaseBrowserControl.SelectedTabIndex = 1
+                    Dim oServers As TreeView = Controls(Of TreeView)(oForm.DatabaseBrowserControl).Single()
+                    oServers.SelectedNode = oServers.Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = "Stopped server").Nodes(0)
+                    Assert.Equal(1, Gallery.GalleryFormTests.AnswerMessages(Sub() oForm.btnOK.PerformClick()))
+                    Assert.True(oForm.mbCanceled)
+                End Using
+            Finally
+                [Global].goUserPreference.Database.OnlineDatabaseDetails.Remove(oStopped)
+            End Try
+        End Sub
+
         <Fact>
         Public Sub ServerTabSavesANewConnectionWithItsDatasets()
             Program.Start()
