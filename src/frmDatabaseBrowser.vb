@@ -296,8 +296,13 @@ Public Class frmDatabaseBrowser
             ' For a selected file "C:\data\Sample.mdb" the report file name is
             ' "DB_SummaryReport_Sample.xls".
             sFileName = "DB_SummaryReport_" + System.IO.Path.GetFileNameWithoutExtension(Me.DatabaseBrowserControl.SelectedOfflineDB) + ".xls"
-            ' The report connection for a local file uses the Access server type.
-            odiConnection = New DIConnection(DIServerType.MsAccess, String.Empty, String.Empty, SelectedOfflineDBForSummeryReport, String.Empty, "<ACCESS_DB_PASSWORD>")
+            ' As when the file is opened, an .mdb file is read with the Access server type and any
+            ' other local file through the SQL Server Express instance.
+            If System.IO.Path.GetExtension(SelectedOfflineDBForSummeryReport) = ".mdb" Then
+                odiConnection = New DIConnection(DIServerType.MsAccess, String.Empty, String.Empty, SelectedOfflineDBForSummeryReport, String.Empty, "<ACCESS_DB_PASSWORD>")
+            Else
+                odiConnection = New DIConnection(DIServerType.SqlServerExpress, "." & goUserPreference.Database.SqlExpressInstanceName, String.Empty, SelectedOfflineDBForSummeryReport, String.Empty, String.Empty)
+            End If
             ' The queries use the file's default dataset and that dataset's default language.
             odiQuery = New DIQueries(odiConnection.DIDataSetDefault(), odiConnection.DILanguageCodeDefault(odiConnection.DIDataSetDefault))
         ElseIf Not String.IsNullOrEmpty(msSelectedConnectionName) AndAlso Not IsNothing(msSelectedConnectionDetails) AndAlso Not String.IsNullOrEmpty(msSelectedDatasetPrefix) Then
