@@ -98,9 +98,6 @@ Public Class DataGridGlobalTextBoxColumn
         If dEnableArgs.ApplyBGClr Then
             myBackBrush = New SolidBrush(ColorTranslator.FromHtml(dEnableArgs.BackClr))
             backBrush = myBackBrush
-            ' The fore brush matches the back brush, so text painted by the base draws in the
-            ' background colour.
-            foreBrush = myBackBrush
         End If
 
         If dEnableArgs.ApplyForeClr Then

@@ -82,6 +82,33 @@ Namespace DataView
             Assert.Equal("SHOW", sIUS)
         End Sub
 
+        ''' <summary>A grid cell given a background colour and no text colour keeps the grid's text colour, so its text shows.</summary>
+        <Fact>
+        Public Sub GridCellWithABackgroundColourKeepsItsTextColour()
+            Program.Start()
+            Dim dtRows As New DataTable("Rows")
+            dtRows.Columns.Add("Area_Name", GetType(String))
+            dtRows.Rows.Add("Galtaria")
+            Using oForm As New Form, oGrid As New DataGrid, oCell As New Bitmap(150, 30)
+                Dim oStyle As New DataGridTableStyle With {.MappingName = "Rows"}
+                Dim oColumn As New DataGridGlobalTextBoxColumn(0) With {.MappingName = "Area_Name", .Width = 150}
+                AddHandler oColumn.CheckCellGlobal, Sub(s, e)
+                                                        e.ApplyBGClr = True
+                                                        e.BackClr = "#FFFF00"
+                                                    End Sub
+                oStyle.GridColumnStyles.Add(oColumn)
+                oGrid.TableStyles.Add(oStyle)
+                oGrid.DataSource = dtRows
+                oForm.Controls.Add(oGrid)
+                oForm.Show()
+                Using g As Graphics = Graphics.FromImage(oCell)
+                    GetType(DataGridGlobalTextBoxColumn).GetMethod("Paint", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic, Nothing, {GetType(Graphics), GetType(Rectangle), GetType(CurrencyManager), GetType(Integer), GetType(Brush), GetType(Brush), GetType(Boolean)}, Nothing).Invoke(oColumn, {g, New Rectangle(0, 0, 150, 30), oGrid.BindingContext(dtRows), 0, Brushes.White, Brushes.Black, False})
+                End Using
+                Assert.Equal(Color.FromArgb(255, 255, 0).ToArgb(), oCell.GetPixel(148, 28).ToArgb())
+                Assert.True(Enumerable.Range(0, 150).Any(Function(x) Enumerable.Range(0, 30).Any(Function(y) oCell.GetPixel(x, y).GetBrightness() < 0.2)))
+            End Using
+        End Sub
+
         Private Shared Function OpenPage() As frmData
             Program.Start()
             With [Global].goUserPreference.UserSelection
