@@ -550,8 +550,12 @@ Partial Public Class frmGallery
             End If
             sPresentations = BALGallerySearch.GetAllPresentaions(searchType, LastUsedGalleryId)
 
-            If Not String.IsNullOrEmpty(sPresentations) Then
-                UpdateGalleryPresentationsFromSearchResult(GetDatasetFromSearchResult(sPresentations))
+            ' A search that finds nothing gives a result with no tables; the list is then emptied.
+            Dim dsPresentations As DataSet = GetDatasetFromSearchResult(sPresentations)
+            If dsPresentations.Tables.Count > 0 Then
+                UpdateGalleryPresentationsFromSearchResult(dsPresentations)
+            Else
+                GalleryPresentaions.Clear()
             End If
 
             ' The total is refreshed only for ViewAll. Other search types keep the previous total

@@ -132,6 +132,15 @@ Namespace Gallery
         End Sub
 
         <Fact>
+        Public Sub ReloadOfATypeTheGalleryLacksShowsNoPresentations()
+            Open()
+            moGallery.ReloadPresentations(GallerySearch.SearchType.Map)
+            Assert.Empty(CType(Field("GalleryPresentaions"), Dictionary(Of Integer, String)))
+            Assert.Empty(Tiles())
+            Assert.EndsWith(" 0/2", moGallery.lblSearchResult.Text)
+        End Sub
+
+        <Fact>
         Public Sub DetailsAndClassicViewsListTheResultsAndKeepTheChecks()
             Open()
             Tiles()(1).ThumbnailSelected = True
