@@ -431,10 +431,10 @@ Partial Public Class frmGraphWizard
 
                 Dim wb
                 Try
-                ' GIds are refreshed from NIds before the selection sheet is written, so the sheet
-                ' reflects the current selection.
-                GraphPresentation.TablePresentation.UserPreference.UserSelection.UpdateGIdsFromNIds(_DbConnection, _DbQuery)
-                Presentation.InsertSelectionSheet(GraphPresentation, lsFilePath, Presentation.PresentationType.Graph)
+                    ' GIds are refreshed from NIds before the selection sheet is written, so the sheet
+                    ' reflects the current selection.
+                    GraphPresentation.TablePresentation.UserPreference.UserSelection.UpdateGIdsFromNIds(_DbConnection, _DbQuery)
+                    Presentation.InsertSelectionSheet(GraphPresentation, lsFilePath, Presentation.PresentationType.Graph)
                 Finally
                     wb = goExcel.ExcelApp.Workbooks.Open(lsFilePath)
                 End Try
