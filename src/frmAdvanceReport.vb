@@ -651,15 +651,15 @@ Public Class frmAdvanceReport
         Dim oNewSize As New Size(requiredSize.Width, requiredSize.Height)
         Try
 
-            ' Example: a 400x200 image with a required 200x150 box gives ratio 2 and a 200x75
-            ' result. A 100x200 image gives ratio 0.5 and a 100x150 result. If the calculation
+            ' Example: a 400x200 image with a required 200x150 box gives ratio 2 and a 200x100
+            ' result. A 100x200 image gives ratio 0.5 and a 75x150 result. If the calculation
             ' throws, for instance on a zero-sized image, requiredSize is returned unchanged.
             Dim aspectRatio As Single = CSng(presentationImageSize.Width / presentationImageSize.Height)
 
             If aspectRatio > 1 Then
-                oNewSize.Height = CInt((requiredSize.Height / aspectRatio))
+                oNewSize.Height = CInt((requiredSize.Width / aspectRatio))
             Else
-                oNewSize.Width = CInt((requiredSize.Width * aspectRatio))
+                oNewSize.Width = CInt((requiredSize.Height * aspectRatio))
             End If
 
         Catch ex As Exception

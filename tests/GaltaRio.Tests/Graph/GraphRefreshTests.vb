@@ -147,6 +147,36 @@ Namespace Graph
             Assert.Equal({Path.Combine(msFolder, "Infant mortality rate Total - Table.xls")}, sNames)
         End Sub
 
+        ''' <summary>With Excel, a graph placed by Edit into an advanced report at 200 by 100: the picture keeps the graph's proportions.</summary>
+        <Fact>
+        Public Sub GraphPlacedIntoAnAdvancedReportWithExcelKeepsItsProportions()
+            Dim sGraph As String = SaveGraph(True)
+            Dim sSaved As String = Path.Combine([Global].gsFldrReports, "Book.xls")
+            Dim sGalleryBefore As String = [Global].gsFldrGall
+            [Global].gsFldrGall = msFolder
+            Try
+                Using oForm As New frmAdvanceReport()
+                    oForm.WizardType = frmAdvanceReport.ReportWizardType.EditReport
+                    oForm.ReportName = Reports.WriteAdvancedReport(Path.Combine(msFolder, "Book.xls"), sGraph)
+                    oForm.Show()
+                    oForm.DI5_NavigationBar1.diprop_SelectedItem = "2"
+                    Gallery.GalleryFormTests.Answer(Of frmPresentationImageSize)(Sub(f)
+                                                                                    f.txtWidth.Text = "200"
+                                                                                    f.txtHeight.Text = "100"
+                                                                                    f.btnOk.PerformClick()
+                                                                                End Sub, Sub() GetType(frmAdvanceReport).GetMethod("picThumbnail_DoubleClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(oForm, {oForm.pnlPreview.Controls(0), EventArgs.Empty}))
+                    GetType(frmAdvanceReport).GetMethod("DI5_NavigationBar1_DINav_Finish_Clicked", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(oForm, Nothing)
+                End Using
+                Dim oPicture As SpreadsheetGear.Shapes.IShape = Factory.GetWorkbook(sSaved).Worksheets(0).Shapes(1)
+                Using oImage As Image = Image.FromFile(Path.Combine([Global].gsFldrStock, "Temp", "Regions - Graph.jpg"))
+                    Assert.Equal(oImage.Width / oImage.Height, oPicture.Width / oPicture.Height, 1)
+                End Using
+            Finally
+                [Global].gsFldrGall = sGalleryBefore
+                File.Delete(sSaved)
+            End Try
+        End Sub
+
     End Class
 
 End Namespace
