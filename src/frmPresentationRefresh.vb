@@ -2008,6 +2008,9 @@ Public Class frmPresentationRefresh
                         Table.TablePresentation.SaveTableImage(presentationPath, Path.Combine(System.IO.Path.GetDirectoryName(presentationPath), System.IO.Path.GetFileNameWithoutExtension(presentationPath) & THUMBNAIL_EXTENSION), ThumbnailImageSize)
                     Case Presentation.PresentationType.Graph
 
+                        ' A report refresh has released GP by the time it redraws the linked
+                        ' graphs' thumbnails, and a new graph draws them from their files.
+                        If GP Is Nothing Then GP = New Graph.GraphPresentation
                         GP.Width = ThumbnailImageSize.Width
                         GP.Height = ThumbnailImageSize.Height
                         GP.GenerateGraphImageFromExcel(presentationPath, Path.Combine(System.IO.Path.GetDirectoryName(presentationPath), System.IO.Path.GetFileNameWithoutExtension(presentationPath) & THUMBNAIL_EXTENSION))

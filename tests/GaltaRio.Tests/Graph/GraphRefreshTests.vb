@@ -14,7 +14,7 @@ Namespace Graph
     ''' saved by the graph wizard, then replicated from the gallery (Replicate, Indicator
     ''' "Advanced") for the female and the male population (IUS 2 and 3), with "Show Excel" off
     ''' (the workbook through SpreadsheetGear) and on (through Excel, from the graph template); and
-    ''' reports refreshed in the same dialog.
+    ''' reports refreshed in the same dialog; and a graph placed into an advanced report.
     ''' </summary>
     Public Class GraphRefreshTests
         Implements IDisposable
@@ -145,6 +145,20 @@ Namespace Graph
             End Using
             Dim sNames As String() = Factory.GetWorkbook(sReport).Worksheets(0).Shapes.Cast(Of SpreadsheetGear.Shapes.IShape)().Select(Function(s) s.Name).ToArray()
             Assert.Equal({Path.Combine(msFolder, "Infant mortality rate Total - Table.xls")}, sNames)
+        End Sub
+
+        ''' <summary>A report of one graph refreshed with Save: the graph it was made from keeps its thumbnail.</summary>
+        <Fact>
+        Public Sub RefreshedReportOfAGraphLeavesTheGraphItsThumbnail()
+            Dim sGraph As String = SaveGraph(False)
+            Dim sReport As String = Reports.WriteAdvancedReport(Path.Combine(msFolder, "Book.xls"), sGraph)
+            Using oForm As New frmPresentationRefresh()
+                oForm.FilePath = sReport
+                oForm.OutputFolderPath = msFolder
+                oForm.RefreshFileType = [Global].ReplicateType.Report
+                Answer(Of frmPresentationRefresh)(Sub(f) f.btnSave.PerformClick(), Sub() oForm.ShowDialog())
+            End Using
+            Assert.True(File.Exists(Path.ChangeExtension(sGraph, ".jpg")))
         End Sub
 
         ''' <summary>With Excel, a graph placed by Edit into an advanced report at 200 by 100: the picture keeps the graph's proportions.</summary>
