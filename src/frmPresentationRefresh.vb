@@ -1078,10 +1078,13 @@ Public Class frmPresentationRefresh
                     ProgressControl.Refresh()
 
                     ' Rebuilt in "Indicator_{#}_Unit_{#}_Subgroup" form from the combo's
-                    ' visible cells 1 to 3.
-                    Me.RefreshedPresentationIndicatorName = Me.cmbIUS.SelectedRow.Cells.Item(1).Text & "_{#}_" & _
-                                                       Me.cmbIUS.SelectedRow.Cells.Item(2).Text & "_{#}_" & _
-                                                    Me.cmbIUS.SelectedRow.Cells.Item(3).Text
+                    ' visible cells 1 to 3. With the combo disabled the indicator is kept, and so
+                    ' is the name.
+                    If Me.cmbIUS.Enabled Then
+                        Me.RefreshedPresentationIndicatorName = Me.cmbIUS.SelectedRow.Cells.Item(1).Text & "_{#}_" & _
+                                                           Me.cmbIUS.SelectedRow.Cells.Item(2).Text & "_{#}_" & _
+                                                        Me.cmbIUS.SelectedRow.Cells.Item(3).Text
+                    End If
 
                     refreshedPresentationPath = GenerateIUSReport(ImageInfo, basePresentation)
 

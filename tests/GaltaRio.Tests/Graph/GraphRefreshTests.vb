@@ -52,11 +52,11 @@ Namespace Graph
         End Sub
 
         ''' <summary>Makes the graph in the wizard and finishes it as "Regions"; gives the saved workbook.</summary>
-        Private Function SaveGraph(ByVal showExcel As Boolean) As String
+        Private Function SaveGraph(ByVal showExcel As Boolean, Optional ByVal iusNIds As String = "1") As String
             [Global].goUserPreference.General.ShowExcel = showExcel
             Dim oPreference As UserPreference = CType([Global].goUserPreference.Clone(), UserPreference)
             oPreference.UserSelection.ShowIUS = True
-            oPreference.UserSelection.IndicatorNIds = "1"
+            oPreference.UserSelection.IndicatorNIds = iusNIds
             oPreference.UserSelection.AreaNIds = "2,3,4"
             oPreference.UserSelection.TimePeriodNIds = "1,3"
             oPreference.Chart.ChartType = 51
@@ -147,10 +147,10 @@ Namespace Graph
             Assert.Equal({Path.Combine(msFolder, "Infant mortality rate Total - Table.xls")}, sNames)
         End Sub
 
-        ''' <summary>A report of one graph refreshed with Save: the graph it was made from keeps its thumbnail.</summary>
+        ''' <summary>A report of one graph of three subgroups refreshed with Save: the graph it was made from keeps its thumbnail, and the regenerated graph its name.</summary>
         <Fact>
-        Public Sub RefreshedReportOfAGraphLeavesTheGraphItsThumbnail()
-            Dim sGraph As String = SaveGraph(False)
+        Public Sub RefreshedReportOfAGraphLeavesTheGraphItsThumbnailAndItsName()
+            Dim sGraph As String = SaveGraph(False, "1,2,3")
             Dim sReport As String = Reports.WriteAdvancedReport(Path.Combine(msFolder, "Book.xls"), sGraph)
             Using oForm As New frmPresentationRefresh()
                 oForm.FilePath = sReport
@@ -159,6 +159,7 @@ Namespace Graph
                 Answer(Of frmPresentationRefresh)(Sub(f) f.btnSave.PerformClick(), Sub() oForm.ShowDialog())
             End Using
             Assert.True(File.Exists(Path.ChangeExtension(sGraph, ".jpg")))
+            Assert.Equal(Path.Combine(msFolder, "Copy Of Regions - Graph.xls"), Factory.GetWorkbook(sReport).Worksheets(0).Shapes(0).Name)
         End Sub
 
         ''' <summary>With Excel, a graph placed by Edit into an advanced report at 200 by 100: the picture keeps the graph's proportions.</summary>
