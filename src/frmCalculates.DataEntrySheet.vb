@@ -147,7 +147,7 @@ Partial Public Class frmCalculates
                 goExcel.SetParent(pnl2_4.Handle.ToInt32)
                 goExcel.SetAppSize(pnl2_4, False, True)
 
-            Case WizardType.HundredMinus
+            Case WizardType.CompositeIndex
                 goExcel.SetParent(pnl3_5.Handle.ToInt32)
                 goExcel.SetAppSize(pnl3_5, False, True)
 
@@ -159,7 +159,7 @@ Partial Public Class frmCalculates
                 goExcel.SetParent(pnl5_5.Handle.ToInt32)
                 goExcel.SetAppSize(pnl5_5, False, True)
 
-            Case WizardType.TransformUnit
+            Case WizardType.UserDefinedFormula
                 goExcel.SetParent(pnl6_4.Handle.ToInt32)
                 goExcel.SetAppSize(pnl6_4, False, True)
 
