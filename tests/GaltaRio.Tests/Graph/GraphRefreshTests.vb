@@ -132,17 +132,23 @@ Namespace Graph
             End Using
         End Sub
 
-        ''' <summary>A report of one table refreshed with Save: its picture is replaced by the one of the table made again.</summary>
-        <Fact>
-        Public Sub RefreshedReportHoldsOnlyThePictureOfTheRegeneratedTable()
-            Dim sTable As String = Gallery.SamplePresentation.WriteTable([Global].goDIConnection.ConnectionStringParameters, msFolder, "Mortality", 4, "1,2,3,4", 4)
-            Dim sReport As String = Reports.WriteAdvancedReport(Path.Combine(msFolder, "Book.xls"), sTable)
+        ''' <summary>Writes an advanced report holding the presentation and refreshes it with Save; gives the report.</summary>
+        Private Function RefreshReportOf(ByVal presentation As String) As String
+            Dim sReport As String = Reports.WriteAdvancedReport(Path.Combine(msFolder, "Book.xls"), presentation)
             Using oForm As New frmPresentationRefresh()
                 oForm.FilePath = sReport
                 oForm.OutputFolderPath = msFolder
                 oForm.RefreshFileType = [Global].ReplicateType.Report
                 Answer(Of frmPresentationRefresh)(Sub(f) f.btnSave.PerformClick(), Sub() oForm.ShowDialog())
             End Using
+            Return sReport
+        End Function
+
+        ''' <summary>A report of one table refreshed with Save: its picture is replaced by the one of the table made again.</summary>
+        <Fact>
+        Public Sub RefreshedReportHoldsOnlyThePictureOfTheRegeneratedTable()
+            Dim sTable As String = Gallery.SamplePresentation.WriteTable([Global].goDIConnection.ConnectionStringParameters, msFolder, "Mortality", 4, "1,2,3,4", 4)
+            Dim sReport As String = RefreshReportOf(sTable)
             Dim sNames As String() = Factory.GetWorkbook(sReport).Worksheets(0).Shapes.Cast(Of SpreadsheetGear.Shapes.IShape)().Select(Function(s) s.Name).ToArray()
             Assert.Equal({Path.Combine(msFolder, "Infant mortality rate Total - Table.xls")}, sNames)
         End Sub
@@ -151,13 +157,7 @@ Namespace Graph
         <Fact>
         Public Sub RefreshedReportOfAGraphLeavesTheGraphItsThumbnailAndItsName()
             Dim sGraph As String = SaveGraph(False, "1,2,3")
-            Dim sReport As String = Reports.WriteAdvancedReport(Path.Combine(msFolder, "Book.xls"), sGraph)
-            Using oForm As New frmPresentationRefresh()
-                oForm.FilePath = sReport
-                oForm.OutputFolderPath = msFolder
-                oForm.RefreshFileType = [Global].ReplicateType.Report
-                Answer(Of frmPresentationRefresh)(Sub(f) f.btnSave.PerformClick(), Sub() oForm.ShowDialog())
-            End Using
+            Dim sReport As String = RefreshReportOf(sGraph)
             Assert.True(File.Exists(Path.ChangeExtension(sGraph, ".jpg")))
             Assert.Equal(Path.Combine(msFolder, "Copy Of Regions - Graph.xls"), Factory.GetWorkbook(sReport).Worksheets(0).Shapes(0).Name)
         End Sub
